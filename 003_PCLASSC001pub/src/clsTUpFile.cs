@@ -1,0 +1,144 @@
+using System;
+using System.Web;
+
+namespace PCLASS_C001.pub
+{
+	public class clsTUpFile
+	{
+		public clsTUpFile()
+		{
+			path="\\upfiles\\";
+			fileType="jpg|gif|bmp";
+			sizes=200;
+		}
+		private string path=null;
+		private string fileType=null;
+		private int sizes=0;
+		public string Path
+		{
+			set
+			{
+				path="\\"+value+"\\";
+			}
+		}
+		public int Sizes
+		{
+			get
+			{
+				return sizes;
+			}
+			set
+			{
+				sizes=value;
+			}
+		}
+		public string FileType
+		{
+			set
+			{
+				fileType=value;
+			}
+		}
+
+		public string SaveFileAs(HttpPostedFile name,bool creatDirectory)
+		{
+
+			string filename = DateTime.Now.ToString("yyyyMMddHHssfffffff");
+
+			return SaveFile(name,filename,creatDirectory);
+		}
+		private void  message(string msg,string url)
+		{
+			HttpResponse h=HttpContext.Current.Response;
+			h.Write("<script language=javascript>alert('"+msg+"');window.location='"+url+"'</script>");
+		}
+		private void  message(string msg)
+		{
+			HttpResponse h=HttpContext.Current.Response;
+			h.Write("<script language=javascript>alert('"+msg+"');</script>");
+		}
+		public string SaveFile(HttpPostedFile name,string strRemoteFileName,bool creatDirectory)
+		{
+            
+			try
+			{
+				string huray = null;
+				string path1 = null;
+
+				//判断是否需要建目录
+				if (creatDirectory)
+                    path1 = HttpContext.Current.Server.MapPath(".") + "\\" +DateTime.Now.ToString("yyyyMMdd") + "\\";
+				else
+                    path1 = HttpContext.Current.Server.MapPath(".") + path;
+
+				string fileName=name.FileName.Trim();
+
+				if(fileName=="" || fileName==null)
+				{
+					message("您没有上传数据呀，是不是搞错了呀!");
+					return null;
+				}
+				//文件扩展名
+				string extension=fileName.Substring(fileName.LastIndexOf(".")+1);
+				long iSize=name.ContentLength ;
+				string [] filetypes=fileType.Split('|');
+				bool flag=false;
+				if (iSize/1024>=sizes)
+				{
+					message("上传的图片不能大于"+sizes+"KB");
+					return null;
+				}
+				foreach(string s in filetypes)
+				{
+					if (s==extension)
+					{
+						flag=true;
+						break;
+					}
+				}
+				if (!flag)
+				{
+					message("目前本系统支持的格式为:"+fileType);
+					return null;
+				}
+				System.IO.DirectoryInfo dir = new System.IO.DirectoryInfo(path1);
+				if(!dir.Exists)
+				{
+					message("程序设置的文件存放目录不存在！");
+					return null;
+				}
+				huray=System.IO.Path.GetFullPath(path1+strRemoteFileName+"."+extension);
+				if (!huray.StartsWith(System.IO.Path.GetFullPath(path1),StringComparison.OrdinalIgnoreCase))
+				{
+					message("文件名不正确！");
+					return null;
+				}
+				name.SaveAs(huray);
+				huray =path+strRemoteFileName+"."+extension;
+				huray=huray.Replace('\\','/');
+				return huray;
+			}
+			catch
+			{
+				message("出现未知错误！");
+				return null;
+			}
+		}
+
+        public string SaveFile(HttpPostedFile name, bool creatDirectory)
+        {
+            string strRemoteFileName = System.IO.Path.GetFileName(name.FileName.Trim());
+        
+            return SaveFile(name, strRemoteFileName,  creatDirectory);
+        }
+
+        public string SavePicFile(HttpPostedFile name, string strRemoteFileName, bool creatDirectory) {
+            Sizes = 4000;
+            Path = "upfiles";
+
+            //没给文件名的时候，以源文件名保存
+            if (strRemoteFileName == string.Empty) return SaveFile(name, creatDirectory);
+            else return SaveFile(name, strRemoteFileName, creatDirectory);
+        }
+	}
+}

@@ -1,0 +1,20 @@
+Imports System.Data.OleDb
+Imports System.Security.Cryptography
+
+''' <summary>
+''' Database kinds: remote SQL, local SQL and local MDB, numbered 0 to 2.
+''' </summary>
+Public Enum EnumDbType
+    DbType_RemoteSql = 0
+    DbType_LocalSql = 1
+    DbType_LocalMdb = 2
+End Enum
+
+''' <summary>
+''' Position kinds: start, middle and end, numbered 0 to 2.
+''' </summary>
+Public Enum EStrPosType
+    StartPos = 0
+    MidPos = 1
+    EndPos = 2
+End Enum

@@ -1,0 +1,22 @@
+Option Strict Off
+Option Explicit On
+Imports System.Data.Odbc
+Imports System.Windows.Forms
+Namespace pub
+Public Class clsTCombo
+
+	'绑定CombBox数据源
+
+    Sub SetComboBox(ByVal dsCsbIn As srvCache.dsCsb, ByVal cbxIn As ComboBox, ByVal TypeName As String)
+        Dim dr() As DataRow
+
+        dr = dsCsbIn.参数表.Select("CS_TypeName='" & Replace(TypeName, "'", "''") & "'")
+        With cbxIn
+            .DataSource = dr
+            .DisplayMember = "CS_ParaName"
+            .ValueMember = "CS_ParaCode"
+        End With
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,58 @@
+Public Class DisKeep
+
+    Public Sub New()
+        MyBase.New()
+
+        '该调用是 Windows 窗体设计器所必需的。
+        InitializeComponent()
+
+        '在 InitializeComponent() 调用之后添加任何初始化
+    End Sub
+
+    ''' <summary>
+    ''' Fills the grid from dsGdd.xml only when dsGdsp.xml exists; if that file is missing or the
+    ''' table has no rows, OK is disabled so nothing can be confirmed.
+    ''' </summary>
+    Private Sub DisKeep_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If System.IO.File.Exists("dsGdsp.xml") = True Then
+            dsXsd.ReadXml("dsGdd.xml")
+            If dsXsd.Tables(0).Rows.Count > 0 Then
+                dgMain.DataSource = dsXsd
+                dgMain.DataMember = "tblXsd"
+            Else
+                btnOk.Enabled = False
+            End If
+        Else
+            btnOk.Enabled = False
+        End If
+    End Sub
+
+    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
+        ' CurrentRowIndex is -1 when the grid has no current row; setting DialogResult closes the
+        ' modal dialog and hands OK back to the caller.
+        If dgMain.CurrentRowIndex >= 0 Then
+            Me.DialogResult = DialogResult.OK
+        Else
+            MsgBox("请选择你要解挂的销售单", 64, "提示")
+        End If
+    End Sub
+
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+        Me.DialogResult = DialogResult.Cancel
+    End Sub
+
+    ''' <summary>
+    ''' KeyPreview lets the form see these keys before the grid does; the row moves only within 0 to
+    ''' Count-1, so with 3 rows Down stops at index 2.
+    ''' </summary>
+    Private Sub DisKeep_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+        Select Case e.KeyCode
+            Case Keys.Up
+                If dgMain.CurrentRowIndex > 0 Then dgMain.CurrentRowIndex = dgMain.CurrentRowIndex - 1
+            Case Keys.Down
+                If dgMain.CurrentRowIndex < dsXsd.Tables(0).Rows.Count - 1 Then dgMain.CurrentRowIndex = dgMain.CurrentRowIndex + 1
+            Case Keys.Escape
+                Me.Close()
+        End Select
+    End Sub
+End Class
