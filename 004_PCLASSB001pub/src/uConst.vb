@@ -8,6 +8,9 @@ Public Enum EnumDbType
     DbType_RemoteSql = 0
     DbType_LocalSql = 1
     DbType_LocalMdb = 2
+    SqlServer = 0
+    LocalSqlServer = 1
+    Access = 2
 End Enum
 
 ''' <summary>

@@ -1,0 +1,34 @@
+#!/bin/bash
+# 生成全部项目并运行测试: ./build.sh        只生成: ./build.sh build
+set -euo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+
+# 能编译的项目;尚未编译通过的项目暂不列入,在此说明
+PROJECTS=(
+    001_libSpxx/src/libSpxx.vbproj
+    007_libCity/src/libCity.vbproj
+    009_libReg/src/libReg.vbproj
+    010_libLog/src/libLog.vbproj
+    011_libTmxx/src/libTmxx.vbproj
+    005_DCLASS001/src/DCLASS001.vbproj
+    tests/Tests.vbproj
+)
+LEFT_OUT=(
+    "006_ralreMex (issue 7)" "002_CALDAVIO (issue 8)" "008_POS (issue 9)"
+)
+for p in "${LEFT_OUT[@]}"; do echo "left out of the build: $p"; done
+for p in "${PROJECTS[@]}"; do dotnet build "$p" -nologo -v:q -clp:ErrorsOnly; done
+[ "${1:-}" = build ] && exit 0
+
+XUNIT="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+cd tests/bin
+set +e
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$XUNIT" Tests.dll -noshadow | tee ../../.test.log
+rc=${PIPESTATUS[0]}
+set -e
+cd ../..
+# 按 "N passed, N failed" 的形式汇总
+sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' .test.log | tail -1 |
+    while read t e f s; do echo "$((t - e - f - s)) passed, $((e + f)) failed, $s skipped"; done
+exit $rc
