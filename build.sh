@@ -6,24 +6,30 @@ export MONO_IOMAP=all
 
 # 能编译的项目;尚未编译通过的项目暂不列入,在此说明
 PROJECTS=(
+    stubs/SqlServer/SqlServer.vbproj
     001_libSpxx/src/libSpxx.vbproj
     007_libCity/src/libCity.vbproj
     009_libReg/src/libReg.vbproj
     010_libLog/src/libLog.vbproj
     011_libTmxx/src/libTmxx.vbproj
     005_DCLASS001/src/DCLASS001.vbproj
+    006_ralreMex/src/ralreMex.vbproj
+    008_POS/src/POS.vbproj
     tests/Tests.vbproj
 )
 LEFT_OUT=(
-    "006_ralreMex (issue 7)" "002_CALDAVIO (issue 8)" "008_POS (issue 9)"
+    "002_CALDAVIO (issue 8)"
 )
 for p in "${LEFT_OUT[@]}"; do echo "left out of the build: $p"; done
 for p in "${PROJECTS[@]}"; do dotnet build "$p" -nologo -v:q -clp:ErrorsOnly; done
 # 本机替身库(DES64.dll、kernel32、advapi32)放到测试与程序的输出目录
-for d in tests/bin; do make -s -C stubs/native OUT="$PWD/$d"; done
+for d in tests/bin 008_POS/src/bin/Debug; do make -s -C stubs/native OUT="$PWD/$d"; done
 [ "${1:-}" = build ] && exit 0
 
 XUNIT="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+. stubs/services.sh
+trap services_stop EXIT
+services_start "$PWD/tests/bin/services"
 cd tests/bin
 set +e
 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$XUNIT" Tests.dll -noshadow | tee ../../.test.log

@@ -37,6 +37,7 @@ Public Class PosH
         sbpStatus.Text = "销售状态:待销售状态"
         bSaleState = False
         sbpTime.Text = Now.ToString
+        Timer1.Enabled = True
         lblCzid.Text = sComm.GetCZID("XSD")
         lblUser.Text = CStr(gVvUserInfo.VV_ID) & "(等级:" & CStr(gVvUserInfo.GRADE) & ")"
         AddXsxx()
@@ -71,9 +72,9 @@ Public Class PosH
             Case Keys.F10
                 Dim url As String = "http://evletec.example/sale/wfrmLoginHide.aspx?user=" + strUser + "&pass=" + strPass
                 Process.Start(url)
-            Case Keys.F11
-
-            Case Keys.F12
+            Case Keys.F11, Keys.F12
+                Dim frmXz As New frmSP_SPXZ
+                frmXz.ShowDialog()
 
             Case Keys.Delete
                 If dgMain.CurrentRowIndex >= 0 Then
@@ -93,10 +94,26 @@ Public Class PosH
             Case Keys.End
                 ClearAllData()
             Case Keys.PageUp
-
+                If bSaleState = True Then
+                    DisKeep.KeepXsd(dsSpxs1, dSpSum)
+                    InitFaceData()
+                    sbpStatus.Text = "销售状态:待销售状态"
+                    bSaleState = False
+                End If
             Case Keys.Home
                 If Not bSaleState Then
-
+                    Dim frmKeep As New DisKeep
+                    If frmKeep.ShowDialog() = DialogResult.OK Then
+                        lblCzid.Text = frmKeep.TakeKeepXsd(dsSpxs1)
+                        dsSpxs1.POS销售单(0).操作ID = lblCzid.Text
+                        dSpSum = dsSpxs1.POS销售商品.Compute("sum(销售总金额)", "")
+                        iSpCount = dsSpxs1.POS销售商品.Compute("sum(销售数量)", "")
+                        dgMain.DataSource = dsSpxs1
+                        dgMain.DataMember = "POS销售商品"
+                        lblJe.Text = dSpSum.ToString
+                        sbpStatus.Text = "销售状态:销售状态"
+                        bSaleState = True
+                    End If
                 Else
                     MsgBox("当前处理销售状态,不能解挂", vbOKOnly + vbInformation, "提示")
                 End If

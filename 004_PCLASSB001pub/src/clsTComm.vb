@@ -434,7 +434,7 @@ Public Class clsTComm
     '''-----------------------------------------------------------------------------
     Public Function CheckIsConnectToNet() As Boolean
         Try
-            Dim hst As IPHostEntry = Dns.GetHostByName("masterhost.example")
+            Dim hst As IPHostEntry = Dns.GetHostByName(IIf(GetConfigKeyValue("NetCheckHost") <> "", GetConfigKeyValue("NetCheckHost"), "masterhost.example"))
             If Not hst Is Nothing Then
                 Return True
             Else

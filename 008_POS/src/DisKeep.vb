@@ -37,6 +37,46 @@ Public Class DisKeep
         End If
     End Sub
 
+    ''' <summary>
+    ''' 挂单:当前销售单的单头追加到 dsGdd.xml,商品行追加到 dsGdsp.xml。
+    ''' </summary>
+    Public Shared Sub KeepXsd(ByVal dsSpxsIn As libSpxx.dsSpxs, ByVal dZje As Decimal)
+        Dim frmKeep As New DisKeep
+        Dim dsGdsp As New libSpxx.dsSpxs
+        If System.IO.File.Exists("dsGdsp.xml") = True Then
+            frmKeep.dsXsd.ReadXml("dsGdd.xml")
+            dsGdsp.ReadXml("dsGdsp.xml")
+        End If
+        Dim rowXsd As libSpxx.dsSpxs.POS销售单Row = dsSpxsIn.POS销售单(0)
+        frmKeep.dtXsd.Rows.Add(rowXsd.操作ID, rowXsd.操作员, dZje, rowXsd.会员操作ID, "", Now.ToString, dZje)
+        dsGdsp.Merge(dsSpxsIn.POS销售商品)
+        frmKeep.dsXsd.WriteXml("dsGdd.xml")
+        dsGdsp.WriteXml("dsGdsp.xml")
+    End Sub
+
+    ''' <summary>
+    ''' 解挂:把所选挂单的商品行放回 dsSpxsIn,并从两个文件中去掉,返回该单的操作ID。
+    ''' </summary>
+    Public Function TakeKeepXsd(ByVal dsSpxsIn As libSpxx.dsSpxs) As String
+        Dim rowXsd As DataRow = dtXsd.Rows(dgMain.CurrentRowIndex)
+        Dim strCzid As String = rowXsd("CZID")
+        Dim dsGdsp As New libSpxx.dsSpxs
+        dsGdsp.ReadXml("dsGdsp.xml")
+        For Each rowSp As DataRow In dsGdsp.POS销售商品.Select("销售操作ID='" & strCzid.Replace("'", "''") & "'")
+            dsSpxsIn.POS销售商品.ImportRow(rowSp)
+            rowSp.Delete()
+        Next
+        rowXsd.Delete()
+        If dtXsd.Select().Length = 0 Then
+            System.IO.File.Delete("dsGdsp.xml")
+            System.IO.File.Delete("dsGdd.xml")
+        Else
+            dsXsd.WriteXml("dsGdd.xml")
+            dsGdsp.WriteXml("dsGdsp.xml")
+        End If
+        Return strCzid
+    End Function
+
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.DialogResult = DialogResult.Cancel
     End Sub

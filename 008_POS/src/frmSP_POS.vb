@@ -42,6 +42,7 @@ Public Class frmSP_POS
         sbpStatus.Text = "销售状态:待销售状态"
         bSaleState = False
         sbpTime.Text = Now.ToString
+        Timer1.Enabled = True
         lblCzid.Text = sComm.GetCZID("XSD")
         iCurSalesCount = gVvUserInfo.REMAIN   ' 获取用户当前可销售的次数
         lblUser.Text = gVvUserInfo.VV_ID & "(等级:" & gVvUserInfo.GRADE & ",剩余:" & iCurSalesCount & ")"
@@ -108,6 +109,8 @@ Public Class frmSP_POS
 
             Case 118 'F7
                 If bSaleState = False Then
+                    Dim frmConfig As New Config
+                    frmConfig.ShowDialog()
                 Else
                     MsgBox("当前处理销售状态,不能进行参数配置", 64, "提示")
                 End If
@@ -159,9 +162,27 @@ Public Class frmSP_POS
             Case 35 '全部删除
                 ClearAllData()
             Case 33 '挂单 PAGE UP
+                If bSaleState = True Then
+                    DisKeep.KeepXsd(dsSpxs1, dSpSum)
+                    InitFaceData()
+                    sbpStatus.Text = "销售状态:待销售状态"
+                    bSaleState = False
+                End If
 
             Case 36 '解挂 HOME
                 If bSaleState = False Then
+                    Dim frmKeep As New DisKeep
+                    If frmKeep.ShowDialog() = DialogResult.OK Then
+                        lblCzid.Text = frmKeep.TakeKeepXsd(dsSpxs1)
+                        dsSpxs1.POS销售单(0).操作ID = lblCzid.Text
+                        dSpSum = dsSpxs1.POS销售商品.Compute("sum(销售总金额)", "")
+                        iSpCount = dsSpxs1.POS销售商品.Compute("sum(销售数量)", "")
+                        dgMain.DataSource = dsSpxs1
+                        dgMain.DataMember = "POS销售商品"
+                        lblJe.Text = dSpSum.ToString
+                        sbpStatus.Text = "销售状态:销售状态"
+                        bSaleState = True
+                    End If
                 Else
                     MsgBox("当前处理销售状态,不能解挂", 64, "提示")
                 End If

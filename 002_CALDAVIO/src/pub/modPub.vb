@@ -73,7 +73,7 @@ Module modPub
 
     '工程共用数据变量
     '------------------------------------------------------------------------
-    Public DsGolCsb As dsCsb = New dsCsb
+    Public DsGolCsb As libSpxx.dsCsb = New libSpxx.dsCsb
 
     ''' <summary>
     ''' Merge rather than replacement keeps the same DsGolCsb instance, so windows already holding a
@@ -88,7 +88,9 @@ Module modPub
     ''' path and needs to download the file.
     ''' </summary>
     Public Sub InitSrv()
-        sFtp.Init("ftp.example", "/ixderen/web/down/", "ixderen", "<FTP_PASSWORD>", 21)
+        Dim sFtpServer As String = ConfigurationSettings.AppSettings("FtpServer")
+        Dim sFtpPort As String = ConfigurationSettings.AppSettings("FtpPort")
+        sFtp.Init(IIf(sFtpServer = "", "ftp.example", sFtpServer), "/ixderen/web/down/", "ixderen", "<FTP_PASSWORD>", IIf(sFtpPort = "", 21, sFtpPort))
         ' A bare file name, so the log is written relative to the current directory.
         sFileLog.LogFile = Path.GetFileName(Application.ExecutablePath) & ".log"
     End Sub
@@ -183,6 +185,7 @@ Module modPub
     Public Sub InitDb(ByVal strSrvType As String)
         Dim strServer, strDatabase, strUid, strPwd As String
         strServer = "203.0.113.10"
+        If ConfigurationSettings.AppSettings("RemoteServer") <> "" Then strServer = ConfigurationSettings.AppSettings("RemoteServer")
         strDatabase = "sq_jalderix"
         strUid = "sq_jalderix"
         strPwd = "<REMOTE_DB_PASSWORD>"

@@ -42,10 +42,13 @@ Module modPub
         DsGolCsb.Merge(sCsb.GetCsb(DsGolCsb))
     End Sub
     Public Sub InitSrv()
-        sFtp.Init("files.example", "/ftpuser/web/down/", "ftpuser", "<ftp-password>", 21)
+        Dim sFtpServer As String = System.Configuration.ConfigurationSettings.AppSettings("FtpServer")
+        Dim sFtpPort As String = System.Configuration.ConfigurationSettings.AppSettings("FtpPort")
+        sFtp.Init(IIf(sFtpServer = "", "files.example", sFtpServer), "/ftpuser/web/down/", "ftpuser", "<ftp-password>", IIf(sFtpPort = "", 21, sFtpPort))
     End Sub
     Public Sub InitRemoteDb()
         Dim strSrv As String = "203.0.113.10"
+        If System.Configuration.ConfigurationSettings.AppSettings("RemoteServer") <> "" Then strSrv = System.Configuration.ConfigurationSettings.AppSettings("RemoteServer")
         Dim strDb As String = "sq_appdb"
         Dim strUid As String = "sq_appdb"
         Dim strPwd As String = "<db-password>"

@@ -81,10 +81,11 @@ Module modPub
 
     Public Sub InitSrv()
         Dim sFtpServer As String = "ftp.example"
+        If ConfigurationSettings.AppSettings("FtpServer") <> "" Then sFtpServer = ConfigurationSettings.AppSettings("FtpServer")
         Dim sFtpPath As String = "/shop/web/down/"
         Dim sUser As String = "ftpuser"
         Dim sPass As String = "<PASSWORD>"
-        sFtp.Init(sFtpServer, sFtpPath, sUser, sPass, 21)
+        sFtp.Init(sFtpServer, sFtpPath, sUser, sPass, IIf(ConfigurationSettings.AppSettings("FtpPort") <> "", ConfigurationSettings.AppSettings("FtpPort"), 21))
         ' The log name follows the executable name the same way, for example pos.exe gives
         ' pos.exe.log.
         sFileLog.LogFile = System.IO.Path.GetFileName(Application.ExecutablePath) & ".log"
@@ -123,11 +124,11 @@ Module modPub
             frm1.Top = 0
             frm1.Width = Screen.PrimaryScreen.Bounds.Width
             frm1.Height = Screen.PrimaryScreen.Bounds.Height - 28
-            ' This blocks until the sales window closes, so the code tables are refreshed and the
-            ' exit entry is logged only at the end of the session.
+            GetCsb()
+            ' This blocks until the sales window closes; the exit entry is logged only at the end
+            ' of the session.
             frm1.ShowDialog()
 
-            GetCsb()
             login1.Close()
             sFileLog.LogOper("登陆", gVvUserInfo.VV_ID, "", "用户退出")
             Return True
@@ -140,6 +141,7 @@ Module modPub
     End Function
     Public Sub InitDb(ByVal strSrvType As String)
         Dim strDbSrv As String = "203.0.113.10"
+        If ConfigurationSettings.AppSettings("RemoteServer") <> "" Then strDbSrv = ConfigurationSettings.AppSettings("RemoteServer")
         Dim strDbName As String = "sq_shop"
         Dim Serial As String = "sq_shop"
         Dim password As String = "<PASSWORD>"
