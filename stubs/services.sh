@@ -17,6 +17,7 @@ services_start() {
     local dir=$1
     rm -rf "$dir"
     mkdir -p "$dir/ftp"
+    /usr/bin/python3 stubs/ydsale/make_ydsale.py "$dir/ftp" || return 1
     dotnet stubs/SqlServer/bin/Debug/SqlServer.dll 14330 "$dir/remote.db" db/schema.sql > "$dir/sql-remote.log" 2>&1 &
     SERVICE_PIDS+=($!)
     dotnet stubs/SqlServer/bin/Debug/SqlServer.dll 14331 "$dir/local.db" db/schema.sql > "$dir/sql-local.log" 2>&1 &

@@ -291,9 +291,9 @@ Public Class clsTSpxx
     Public Function GetQryPosSpxs(ByVal dsSpxsIn As DataSet, ByVal strWhere As String) As DataSet
         Dim strSql As String
         If strWhere <> "" Then
-            strSql = "select c.商品条码,c.商品名称,sum(a.销售数量) as 商品数量,sum(a.折后金额) as 商品金额 from POS销售商品 a,商品信息 c  where  a.商品操作ID=c.操作ID  " & strWhere & " group by c.商品条码,c.商品名称"
+            strSql = "select c.商品条码,c.商品名称,sum(a.销售数量) as 商品数量,sum(a.销售总金额) as 商品金额 from POS销售商品 a,商品信息 c  where  a.商品操作ID=c.操作ID  " & strWhere & " group by c.商品条码,c.商品名称"
         Else
-            strSql = "select c.商品条码,c.商品名称,sum(a.销售数量) as 商品数量,sum(a.折后金额) as 商品金额 from POS销售商品 a,商品信息 c  where  a.商品操作ID=c.操作ID  group by c.商品条码,c.商品名称"
+            strSql = "select c.商品条码,c.商品名称,sum(a.销售数量) as 商品数量,sum(a.销售总金额) as 商品金额 from POS销售商品 a,商品信息 c  where  a.商品操作ID=c.操作ID  group by c.商品条码,c.商品名称"
         End If
         dsSpxsIn.Clear()
         dsSpxsIn.Merge(DataMe.GetDataSet(strSql, "POS销售商品"))

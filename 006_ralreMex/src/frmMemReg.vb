@@ -120,7 +120,7 @@ Public Class frmMemReg
     End Sub
     Private Sub btnFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFind.Click
         '查重
-        If sVvUser.IsExistByUserName(txtName.Text & "'") Then
+        If sVvUser.IsExistByUserName(txtName.Text) Then
             MsgBox("姓名已被注册", 64, "提示")
         Else
             MsgBox("该用户名可以使用!", 64, "提示")

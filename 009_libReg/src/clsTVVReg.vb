@@ -73,7 +73,7 @@ Public Class clsTVVReg
         dsVVUser.Clear()
         strSQL = "select * from VVUSERS where VV_NAME='" & SqlText(strUsername) & "'"
         Try
-            If Not IsNothing(DataMe.GetDataSet(strSQL, "VVUSERS")) Then
+            If DataMe.GetDataSet(strSQL, "VVUSERS").Tables(0).Rows.Count > 0 Then
                 Return True
             Else
                 Return False
@@ -91,7 +91,7 @@ Public Class clsTVVReg
         dsVVUser.Clear()
         strSQL = "select * from VVUSERS where VV_MOBILE='" & SqlText(strPhone) & "'"
         Try
-            If Not IsNothing(DataMe.GetDataSet(strSQL, "VVUSERS")) Then
+            If DataMe.GetDataSet(strSQL, "VVUSERS").Tables(0).Rows.Count > 0 Then
                 Return True
             Else
                 Return False
