@@ -1,0 +1,21 @@
+#!/bin/bash
+# 启动程序及其所需的替身服务: ./start.sh CALDAVIO  或  ./start.sh POS
+# 先用 ./build.sh build 生成。程序从自己的输出目录启动(clsTConfig 按当前目录找 <exe>.config)。
+set -euo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+case "${1:-}" in
+    CALDAVIO) dir=002_CALDAVIO/src/bin/Debug ;;
+    POS) dir=008_POS/src/bin/Debug ;;
+    *) echo "usage: $0 CALDAVIO|POS" >&2; exit 2 ;;
+esac
+mkdir -p .run
+. stubs/services.sh
+trap services_stop EXIT
+services_start "$PWD/.run/services"
+# 小票打印机与钱箱(LPT1)写入的文件;浏览器替身记下的网址
+export LPT1_FILE="${LPT1_FILE:-$PWD/.run/LPT1.txt}"
+export BROWSER_LOG="${BROWSER_LOG:-$PWD/.run/browser.log}"
+export PATH="$PWD/stubs/browser:$PATH"
+cd "$dir"
+mono "$1.exe"
