@@ -29,6 +29,7 @@ for d in tests/bin 008_POS/src/bin/Debug; do make -s -C stubs/native OUT="$PWD/$
 XUNIT="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 . stubs/services.sh
 trap services_stop EXIT
+rm -rf tests/bin/services
 services_start "$PWD/tests/bin/services"
 cd tests/bin
 set +e

@@ -2,6 +2,7 @@
 #   SQL Server 替身:远程服务器 127.0.0.1:14330,本地服务器 127.0.0.1:14331(每次运行各用一个新库)
 #   FTP:127.0.0.1:2121,各程序 InitSrv 所指目录下放 ydsale.rar
 # 用法: . stubs/services.sh; services_start 工作目录; ...; services_stop
+# 库文件留在工作目录里,下次启动接着用;删去工作目录即得新库。
 SERVICE_PIDS=()
 
 wait_port() {
@@ -15,7 +16,6 @@ wait_port() {
 
 services_start() {
     local dir=$1
-    rm -rf "$dir"
     mkdir -p "$dir/ftp"
     /usr/bin/python3 stubs/ydsale/make_ydsale.py "$dir/ftp" || return 1
     dotnet stubs/SqlServer/bin/Debug/SqlServer.dll 14330 "$dir/remote.db" db/schema.sql > "$dir/sql-remote.log" 2>&1 &
