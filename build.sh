@@ -23,7 +23,7 @@ LEFT_OUT=(
 for p in "${LEFT_OUT[@]}"; do echo "left out of the build: $p"; done
 for p in "${PROJECTS[@]}"; do dotnet build "$p" -nologo -v:q -clp:ErrorsOnly; done
 # 本机替身库(DES64.dll、kernel32、advapi32)放到测试与程序的输出目录
-for d in tests/bin 008_POS/src/bin/Debug; do make -s -C stubs/native OUT="$PWD/$d"; done
+for d in tests/bin 002_CALDAVIO/src/bin/Debug 008_POS/src/bin/Debug; do make -s -C stubs/native OUT="$PWD/$d"; done
 [ "${1:-}" = build ] && exit 0
 
 XUNIT="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
