@@ -64,7 +64,6 @@ Partial Class Login
         '
         'btnOK
         '
-        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Location = New System.Drawing.Point(131, 117)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.TabIndex = 3

@@ -62,6 +62,7 @@ Public Class Login
                 gVvUser.VVUSERS.AddVVUSERSRow(gVvUserInfo)
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             Else
+                MsgBox("用户或密码不对,请检查", MsgBoxStyle.Information, "提示")
                 Me.DialogResult = Windows.Forms.DialogResult.Ignore
             End If
         Else
@@ -74,8 +75,8 @@ Public Class Login
                     sCfgFile = System.IO.Path.GetFileName(Application.ExecutablePath) + ".config"
                     Dim sList As String
                     sList = sConfig.GetConfigValue("VVID_List")
-                    If sList.IndexOf(cbxUser.Text) < 0 Then
-                        sList &= "," + cbxUser.Text
+                    If ("," & sList & ",").IndexOf("," & cbxUser.Text & ",") < 0 Then
+                        sList &= If(sList = "", "", ",") + cbxUser.Text
                         sConfig.SetConfigValue("VVID_List", sList)
                     End If
                     sConfig.SetConfigValue("ServerType", cbxSrvType.Text)

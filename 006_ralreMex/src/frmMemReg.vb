@@ -105,8 +105,8 @@ Public Class frmMemReg
             Dim strVVList As String = sConfig.GetConfigValue("VVID_List")
             ' Appends the new number to the comma-separated list only if its text is not found in
             ' it already, e.g. "1001,1002" with new number 1003 becomes "1001,1002,1003".
-            If strVVList.IndexOf(txtVV.Text) < 0 Then
-                strVVList = strVVList & "," & txtVV.Text
+            If ("," & strVVList & ",").IndexOf("," & txtVV.Text & ",") < 0 Then
+                strVVList = strVVList & If(strVVList = "", "", ",") & txtVV.Text
                 sConfig.SetConfigValue("VVID_List", strVVList)
             End If
 

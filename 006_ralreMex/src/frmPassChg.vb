@@ -22,6 +22,7 @@ Public Class frmPassChg
             ' zero counts as success and closes with OK. Otherwise the dialog stays open.
             strPass = pub.sSafe.EnCrypt(txtPass.Text)
             If pub.sVvUser.PassChg(gUserId, strPass) > 0 Then
+                If pub.sConfig.GetConfigValue("VVID") = gUserId Then pub.sConfig.SetConfigValue("VVIDPWD", strPass)
                 MsgBox("密码修改成功", MsgBoxStyle.OKOnly, "系统提示")
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
                 Me.Close()

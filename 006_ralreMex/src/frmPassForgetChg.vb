@@ -51,6 +51,7 @@ Partial Public Class frmPassForgetChg
             ' Only a result above zero counts as success, and only then is DialogResult set to OK,
             ' letting callers tell success from failure or cancel.
             If pub.modPub.sVvUser.PassChg(Me.gUserId, sPass) > 0 Then
+                If pub.modPub.sConfig.GetConfigValue("VVID") = gUserId Then pub.modPub.sConfig.SetConfigValue("VVIDPWD", sPass)
                 MsgBox("密码修改成功", MsgBoxStyle.OkOnly, "系统提示")
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
                 Me.Close()
