@@ -15,12 +15,11 @@ PROJECTS=(
     005_DCLASS001/src/DCLASS001.vbproj
     006_ralreMex/src/ralreMex.vbproj
     008_POS/src/POS.vbproj
+    002_CALDAVIO/src/CALDAVIO.vbproj
     tests/Tests.vbproj
 )
-LEFT_OUT=(
-    "002_CALDAVIO (issue 8)"
-)
-for p in "${LEFT_OUT[@]}"; do echo "left out of the build: $p"; done
+LEFT_OUT=()
+for p in "${LEFT_OUT[@]+"${LEFT_OUT[@]}"}"; do echo "left out of the build: $p"; done
 for p in "${PROJECTS[@]}"; do dotnet build "$p" -nologo -v:q -clp:ErrorsOnly; done
 # 本机替身库(DES64.dll、kernel32、advapi32)放到测试与程序的输出目录
 for d in tests/bin 002_CALDAVIO/src/bin/Debug 008_POS/src/bin/Debug; do make -s -C stubs/native OUT="$PWD/$d"; done
