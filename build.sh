@@ -3,6 +3,8 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# ODBC 数据源 wtsb(unixODBC + FreeTDS,指向 SQL Server 替身)
+export ODBCSYSINI="$PWD/stubs/odbc" ODBCINI="$PWD/stubs/odbc/odbc.ini"
 
 # 能编译的项目;尚未编译通过的项目暂不列入,在此说明
 PROJECTS=(
@@ -16,6 +18,11 @@ PROJECTS=(
     006_ralreMex/src/ralreMex.vbproj
     008_POS/src/POS.vbproj
     002_CALDAVIO/src/CALDAVIO.vbproj
+    stubs/xsp4/Xsp4Tls.vbproj
+    stubs/WebServices/WebServices.vbproj
+    examples/DCLASS001Web/DCLASS001Web.vbproj
+    examples/PCLASSB001Demo/PCLASSB001Demo.vbproj
+    examples/PCLASSC001Demo/PCLASSC001Demo.vbproj
     tests/Tests.vbproj
 )
 LEFT_OUT=()

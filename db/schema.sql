@@ -303,3 +303,48 @@ INSERT INTO 商品信息 (操作ID, 所属类别, 商品条码, 商品名称, �
     (N'311260101120000090', N'文具办公', N'99009', N'中性笔', N'ZXB', N'0.5mm', N'个', N'黑色', N'', 2.00, '2026-01-01 12:00:00', N'', 0, 1, 0, 0),
     (N'311260101120000100', N'文具办公', N'99010', N'文件夹', N'WJJ', N'A4', N'个', N'', N'', 6.50, '2026-01-01 12:00:00', N'', 0, 1, 0, 0)
 GO
+
+-- Web library (005): two employees, one with a 权限级别 that clsTUser counts as a power user (超级管理员 or
+-- 系统管理员) and one without; their operator logins; a code list; the document tree (root '00', children
+-- under it, '99…' left out of the first-level list).
+INSERT INTO 员工信息 (员工ID, 姓名, 权限级别, 单位, 单位电话, 性别, 操作ID, 电子信箱, 移动电话, 项目列表, 最后访问, 访问次数) VALUES
+    (N'A001', N'王管理', N'系统管理员', N'总店', N'0571-00000001', N'男', N'350260101120000001', N'admin@example.com', N'13800000001', N'零售', NULL, 0),
+    (N'B002', N'李收银', N'收银员', N'一分店', N'0571-00000002', N'女', N'350260101120000002', N'', N'13800000002', N'零售', NULL, 0)
+GO
+
+INSERT INTO 操作员 (CZ_ID, CZ_Password, 备注, 修改时间) VALUES
+    (N'A001', N'admin', N'系统管理员', '2026-01-01 12:00:00'),
+    (N'B002', N'cashier', N'收银员', '2026-01-01 12:00:00')
+GO
+
+INSERT INTO 代码表 (类型, 代码, 名称) VALUES
+    (N'职务', N'01', N'店长'),
+    (N'职务', N'02', N'收银员'),
+    (N'职务', N'03', N'理货员')
+GO
+
+INSERT INTO 文档信息 (节点ID, 父节点ID, 标题) VALUES
+    (N'00', N'', N'文档'),
+    (N'01', N'00', N'使用说明'),
+    (N'02', N'00', N'常见问题'),
+    (N'99', N'00', N'回收站'),
+    (N'0101', N'01', N'收银'),
+    (N'0102', N'01', N'商品管理'),
+    (N'0201', N'02', N'登录问题')
+GO
+
+-- Sys_menu: a web project's menu tree (项目名称 → CATTITLE1-3 → RESTITLE), read by 004's clsTOleDbData.GetDsMenuCat/GetDsMenuList.
+CREATE TABLE Sys_menu (
+    项目名称    nvarchar(50)  NULL,
+    CATTITLE1   nvarchar(50)  NULL,
+    CATTITLE2   nvarchar(50)  NULL,
+    CATTITLE3   nvarchar(50)  NULL,
+    RESTITLE    nvarchar(100) NULL
+)
+GO
+
+INSERT INTO Sys_menu (项目名称, CATTITLE1, CATTITLE2, CATTITLE3, RESTITLE) VALUES
+    (N'零售', N'商品', N'资料', N'', N'商品信息'),
+    (N'零售', N'商品', N'资料', N'', N'商品调价'),
+    (N'零售', N'销售', N'查询', N'', N'销售查询')
+GO

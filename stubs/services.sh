@@ -1,6 +1,8 @@
 # 替身服务的启动与停止,由 build.sh(测试)和 start.sh(运行程序)调用:
 #   SQL Server 替身:远程服务器 127.0.0.1:14330,本地服务器 127.0.0.1:14331(每次运行各用一个新库)
 #   FTP:127.0.0.1:2121,各程序 InitSrv 所指目录下放 ydsale.rar
+#   SOAP 服务 S_SESS、S_YD、S_DB、S_LOG(stubs/WebServices):Debian 的 xsp4 在 127.0.0.1:8090,站点复制到 工作目录/web,日志 web/s_log.txt
+#   SMTP:127.0.0.1:2525(python3-aiosmtpd),信存于 工作目录/mail
 # 用法: . stubs/services.sh; services_start 工作目录; ...; services_stop
 # 库文件留在工作目录里,下次启动接着用;删去工作目录即得新库。
 SERVICE_PIDS=()
@@ -24,6 +26,16 @@ services_start() {
     SERVICE_PIDS+=($!)
     /usr/bin/python3 stubs/ftp/ftpserver.py 2121 "$dir/ftp" > "$dir/ftp.log" 2>&1 &
     SERVICE_PIDS+=($!)
+    # SMTP:Debian 的 python3-aiosmtpd 听 127.0.0.1:2525,收到的信存为 Maildir($dir/mail/new)
+    mkdir -p "$dir/mail/tmp" "$dir/mail/new" "$dir/mail/cur"
+    /usr/bin/python3 -m aiosmtpd -n -l 127.0.0.1:2525 -c aiosmtpd.handlers.Mailbox "$dir/mail" > "$dir/smtp.log" 2>&1 &
+    SERVICE_PIDS+=($!)
+    wait_port 2525 || return 1
+    # SOAP 服务:stubs/WebServices 的 .asmx、web.config 与生成的 bin 复制到 $dir/web,由 xsp4(stubs/xsp4 使之能在 Mono 6.8 上启动)运行
+    mkdir -p "$dir/web" && cp -r stubs/WebServices/*.asmx stubs/WebServices/web.config stubs/WebServices/bin "$dir/web/"
+    MONO_PATH="$PWD/stubs/xsp4/bin" mono stubs/xsp4/bin/xsp4.exe --root "$dir/web" --applications "/:$dir/web" --address 127.0.0.1 --port 8090 --nonstop > "$dir/web.log" 2>&1 &
+    SERVICE_PIDS+=($!)
+    wait_port 8090 || return 1
     wait_port 14330 && wait_port 14331 && wait_port 2121
 }
 

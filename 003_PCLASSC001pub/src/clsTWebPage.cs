@@ -63,7 +63,7 @@ namespace PCLASS_C001.pub
 			string strTemp;
 			int i=0;
 			Array ary=Array.CreateInstance(typeof(string),hasIn.Count);
-			hasIn.Values.CopyTo(ary,0);
+			for (int k=0;k<hasIn.Count;k++) ary.SetValue(hasIn[k],k);
 			hasIn.Clear();
 			for (int j=ary.GetLowerBound(0);j<=ary.GetUpperBound(0);j++)
 			{
@@ -109,21 +109,21 @@ namespace PCLASS_C001.pub
 		}
 		public Hashtable  MatchLinkHttp(string strWebPageContent)
 		{
-			string strPat = @"\<a.+?href=['""]http[^>]*?\""";
+			string strPat = @"\<a[^>]+?href=['""]http[^>]*?\""";
 			Hashtable hasOut=null;
 			hasOut=MatchPat(strWebPageContent,strPat);
 			return hasOut;	
 		}
 		public Hashtable  MatchLinkLocal(string strWebPageContent)
 		{
-			string strPat = @"\<a.+?href=['""][/][^>]*?\""";
+			string strPat = @"\<a[^>]+?href=['""][/][^>]*?\""";
 			Hashtable hasOut=null;
 			hasOut=MatchPat(strWebPageContent,strPat);
 			return hasOut;	
 		}
 		public Hashtable  MatchLinkMailto(string strWebPageContent)
 		{
-			string strPat = @"\<a.+?href=['""]mailto[^>]*?\""";
+			string strPat = @"\<a[^>]+?href=['""]mailto[^>]*?\""";
 			Hashtable hasOut=null;
 			hasOut=MatchPat(strWebPageContent,strPat);
 			return hasOut;	

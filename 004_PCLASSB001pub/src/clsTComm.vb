@@ -117,6 +117,7 @@ Public Class clsTComm
     ''' </history>
     '''-----------------------------------------------------------------------------
     Public Function GetEnterToHtml(ByVal sIn As String) As String
+        Return Replace(Replace(sIn, vbCrLf, "<br>"), vbLf, "<br>")
     End Function
 
 

@@ -1,3 +1,4 @@
+Imports System.Configuration
 Imports System.Web.Mail
 
 Public Class clsTMail
@@ -22,7 +23,8 @@ Public Class clsTMail
         mMailObj.Fields.Add("http://schemas.microsoft.com/cdo/configuration/sendpassword", DefaultMailPass)
 
 
-        SmtpMail.SmtpServer = DefaultSmtpServer
+        If ConfigurationSettings.AppSettings("SmtpServerPort") <> "" Then mMailObj.Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpserverport", ConfigurationSettings.AppSettings("SmtpServerPort"))
+        SmtpMail.SmtpServer = IIf(ConfigurationSettings.AppSettings("SmtpServer") <> "", ConfigurationSettings.AppSettings("SmtpServer"), DefaultSmtpServer)
 
         Try
             SmtpMail.Send(mMailObj)
@@ -65,7 +67,7 @@ Public Class clsTMail
 #Region "Python方法"
     Function UseSmtpMailMe() As String
         Dim smailme As New clsTSmtpMailMe
-        smailme.SmtpServer = "smtp.gmail.com"
+        smailme.SmtpServer = IIf(ConfigurationSettings.AppSettings("SmtpMailMeServer") <> "", ConfigurationSettings.AppSettings("SmtpMailMeServer"), "smtp.gmail.com")
         smailme.smtpUserName = "mailer@mail.example"
         smailme.chkSmtp = True
         smailme.smtpPassWord = DefaultMailPass

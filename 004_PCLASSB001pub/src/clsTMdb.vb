@@ -61,6 +61,11 @@ Public Class clsTMdb
 
     End Function
 
+    Public Function GetTopNDataSet(ByVal strSQL As String, ByVal strTable As String, ByVal TopN As Integer) As DataSet
+        If TopN > 0 Then strSQL = strSQL.ToUpper.Replace("SELECT", "SELECT TOP " & TopN.ToString)
+        Return GetDataSet(strSQL, strTable)
+    End Function
+
     Public Function ExecuteSQL(ByVal strSQL As String) As Integer
         If cnnData.ConnectionString = "" Then Exit Function
         Dim cmdQry As New OleDbCommand(strSQL, cnnData)

@@ -32,18 +32,13 @@ Public Class clsTOdbc
 
     Sub ConnToODBC(ByVal strDSN As String, ByVal strUserID As String, ByVal strDataBase As String)
         Dim strConnection As String
-        strConnection = "Provider=MSDASQL.1" & _
-            ";Persist Security Info=False" & _
-            ";User ID=" & strUserID & _
-            ";Data Source=" & strDSN & _
-            ";Extended Properties='DSN=" & strDSN & _
+        strConnection = "DSN=" & strDSN & _
             ";UID=" & strUserID & _
             ";DATABASE=" & strDataBase & _
             ";APP=YDAPP" & _
             ";WSID=SRV" & _
             ";Network=YDNET" & _
-            ";Trusted_Connection=Yes'" & _
-            ";Initial Catalog=" & strDataBase
+            ";Trusted_Connection=Yes"
 
         cnnData.ConnectionString = strConnection
 

@@ -12,7 +12,7 @@ Public Class clsTSmtpMailMe
 
     Public Function send(ByVal strFrom As String, ByVal strTo As String, ByVal strText As String) As Boolean
         Dim strHost() As String = SmtpServer.Split(":"c)
-        Dim smtp As New SmtpClient(strHost(0), IIf(strHost.Length > 1, CInt(strHost(strHost.Length - 1)), 25))
+        Dim smtp As New SmtpClient(strHost(0), If(strHost.Length > 1, CInt(strHost(strHost.Length - 1)), 25))
         If chkSmtp Then smtp.Credentials = New NetworkCredential(smtpUserName, smtpPassWord)
         Try
             smtp.Send(strFrom, strTo, strText, strText)

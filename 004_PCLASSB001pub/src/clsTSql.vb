@@ -332,7 +332,8 @@ Public Class clsTSql
         Dim iFor As Integer
         Dim irows As Integer = dsB.Tables(0).Rows.Count
         For iFor = 0 To irows - 1
-            dsA.Tables(0).Rows.Remove(dsB.Tables(0).Rows(iFor))
+            Dim rowA As DataRow = dsA.Tables(0).Rows.Find(dsB.Tables(0).Rows(iFor).Item(0))
+            If Not IsNothing(rowA) Then dsA.Tables(0).Rows.Remove(rowA)
         Next
         Return dsA
     End Function

@@ -498,8 +498,11 @@ Public Class TdsSession
             End If
             Dim stmt = DirectCast(ps(0).Value, String)
             Dim bound As New Dictionary(Of String, Object)
+            ' Unnamed values (FreeTDS's ODBC driver sends them so) take the declared names in order, as SQL Server binds them.
+            Dim decl = Text.RegularExpressions.Regex.Matches(If(ps.Count > 1, Convert.ToString(ps(1).Value), ""), "@\w+")
             For k = 2 To ps.Count - 1
                 Dim n = ps(k).Name.ToLowerInvariant()
+                If n = "" AndAlso k - 2 < decl.Count Then n = decl(k - 2).Value.ToLowerInvariant()
                 If Not n.StartsWith("@") Then n = "@" & n
                 bound(n) = ToSqliteValue(ps(k).Value)
             Next

@@ -31,6 +31,10 @@ Namespace srvCache
             ' Every new instance points at this fixed endpoint. To use another host, set Url on
             ' the instance after construction and before the first call.
             Me.Url = "http://www.service-host.example/service/s_db.asmx"
+            Dim urlSetting As String = System.Configuration.ConfigurationSettings.AppSettings("DCLASS_001.srvCache.S_DB")
+            If (Not (urlSetting) Is Nothing) Then
+                Me.Url = String.Concat(urlSetting, "")
+            End If
         End Sub
         
         '''<remarks/>

@@ -20,6 +20,10 @@ Namespace srvData
         Public Sub New()
             MyBase.New
             Me.Url = "http://www.dataservice.example/service/s_yd.asmx"
+            Dim urlSetting As String = System.Configuration.ConfigurationSettings.AppSettings("DCLASS_001.srvData.S_YD")
+            If (Not (urlSetting) Is Nothing) Then
+                Me.Url = String.Concat(urlSetting, "")
+            End If
         End Sub
         
         <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://www.dataservice.example/SrvData/S_YD.asmx/GetDsCSB", RequestNamespace:="http://www.dataservice.example/SrvData/S_YD.asmx", ResponseNamespace:="http://www.dataservice.example/SrvData/S_YD.asmx", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _

@@ -33,6 +33,10 @@ Namespace srvDoc
         Public Sub New()
             MyBase.New
             Me.Url = "http://docs.example/service/s_doc.asmx"
+            Dim urlSetting As String = System.Configuration.ConfigurationSettings.AppSettings("DCLASS_001.srvDoc.S_DOC")
+            If (Not (urlSetting) Is Nothing) Then
+                Me.Url = String.Concat(urlSetting, "")
+            End If
         End Sub
         
         ''' <summary>

@@ -36,6 +36,10 @@ Namespace srvSale
         Public Sub New()
             MyBase.New
             Me.Url = "http://www.evletec.example/service/s_sale.asmx"
+            Dim urlSetting As String = System.Configuration.ConfigurationSettings.AppSettings("DCLASS_001.srvSale.S_SALE")
+            If (Not (urlSetting) Is Nothing) Then
+                Me.Url = String.Concat(urlSetting, "")
+            End If
         End Sub
         
         ''' <summary>

@@ -20,6 +20,10 @@ Public Class S_SESS
         ' Url is a plain settable property, so a caller can point an instance at another session
         ' server before its first call; the blocking and Begin methods all read it when they send.
         Me.Url = "http://sessions.example/service/s_sess.asmx"
+        Dim urlSetting As String = System.Configuration.ConfigurationSettings.AppSettings("DCLASS_001.srvSess.S_SESS")
+        If (Not (urlSetting) Is Nothing) Then
+            Me.Url = String.Concat(urlSetting, "")
+        End If
     End Sub
     
     '''<remarks/>
