@@ -6,7 +6,7 @@ export MONO_IOMAP=all
 # ODBC 数据源 wtsb(unixODBC + FreeTDS,指向 SQL Server 替身)
 export ODBCSYSINI="$PWD/stubs/odbc" ODBCINI="$PWD/stubs/odbc/odbc.ini"
 
-# 能编译的项目;尚未编译通过的项目暂不列入,在此说明
+# 全部项目
 PROJECTS=(
     stubs/SqlServer/SqlServer.vbproj
     001_libSpxx/src/libSpxx.vbproj
@@ -25,8 +25,6 @@ PROJECTS=(
     examples/PCLASSC001Demo/PCLASSC001Demo.vbproj
     tests/Tests.vbproj
 )
-LEFT_OUT=()
-for p in "${LEFT_OUT[@]+"${LEFT_OUT[@]}"}"; do echo "left out of the build: $p"; done
 for p in "${PROJECTS[@]}"; do dotnet build "$p" -nologo -v:q -clp:ErrorsOnly; done
 # 本机替身库(DES64.dll、kernel32、advapi32)放到测试与程序的输出目录
 for d in tests/bin 002_CALDAVIO/src/bin/Debug 008_POS/src/bin/Debug; do make -s -C stubs/native OUT="$PWD/$d"; done
