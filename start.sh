@@ -19,7 +19,7 @@ services_start "$PWD/.run/services"
 export LPT1_FILE="${LPT1_FILE:-$PWD/.run/LPT1.txt}"
 export BROWSER_LOG="${BROWSER_LOG:-$PWD/.run/browser.log}"
 export PATH="$PWD/stubs/browser:$PATH"
-# 窗体字体宋体、隶书由文泉驿正黑代替(fonts-wqy-zenhei)
+# 窗体字体宋体、隶书由 AR PL UMing 代替(fonts-arphic-uming)
 export FONTCONFIG_FILE="$PWD/stubs/fonts/fonts.conf"
 cd "$dir"
 mono "$1.exe"
