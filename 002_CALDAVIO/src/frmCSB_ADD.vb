@@ -65,6 +65,7 @@ Public Class frmCSB_ADD
             Return True
         End If
 
+        If txtParaName.Text.Trim.Length = 0 Then sError &= "参数名称" & vbCrLf
         If sError.Length > 0 Then
             MsgBox("未保存,请检查以下项:" & vbCrLf & sError, 64, "提示信息")
             Return True

@@ -41,21 +41,19 @@ Public Class frmSP_BDJG
     End Sub
 
     ''' <summary>
-    ''' Reloads the grid for the selected category. The "所有类别" node leaves the current grid contents
-    ''' untouched. "其它" is not equal to "所有类别", so it first runs the ordinary query for category
-    ''' '其它' and then replaces that result with the query for an empty category.
+    ''' Reloads the grid for the selected category; the "所有类别" node lists all goods. "其它" is not
+    ''' equal to "所有类别", so it first runs the ordinary query for category '其它' and then replaces
+    ''' that result with the query for an empty category.
     ''' </summary>
     Private Sub ExecuteFilter()
         strNode = Me.TreeView1.SelectedNode.Text
         Me.gbxSplb.Text = "商品类别:" & strNode
-        If strNode <> "所有类别" Then
-            ' The set is cleared before it is passed in, so rows from the previous filter don't
-            ' mix with the new result.
-            dsSpxx1.Clear()
-            dsSpxx1 = sSpxx.GetQrySpxxLocal(dsSpxx1, "所属类别='" & strNode.Replace("'", "''") & "'")
-            dgSpxx.DataSource = dsSpxx1
-            dgSpxx.DataMember = "商品信息"
-        End If
+        ' The set is cleared before it is passed in, so rows from the previous filter don't
+        ' mix with the new result.
+        dsSpxx1.Clear()
+        dsSpxx1 = sSpxx.GetQrySpxxLocal(dsSpxx1, If(strNode = "所有类别", "", "所属类别='" & strNode.Replace("'", "''") & "'"))
+        dgSpxx.DataSource = dsSpxx1
+        dgSpxx.DataMember = "商品信息"
         If strNode = "其它" Then
             dsSpxx1.Clear()
             dsSpxx1 = sSpxx.GetQrySpxxLocal(dsSpxx1, "所属类别=''")

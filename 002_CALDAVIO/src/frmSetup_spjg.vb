@@ -65,6 +65,10 @@ Public Class frmSetup_spjg
             MsgBox("预设价与原先价相同", 0, "提示")
             Exit Sub
         End If
+        If Not IsNumeric(txtYssj.Text) Then
+            MsgBox("预设售价须是数字", 0, "提示")
+            Exit Sub
+        End If
         Dim ds As New dsSptj, dr As dsSptj.商品调价Row
         dr = ds.商品调价.NewRow
         dr.操作ID = sComm.GetCZID("311", 0)

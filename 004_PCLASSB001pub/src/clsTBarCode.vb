@@ -291,9 +291,9 @@ Public Class clsTBarCode
 #End Region
 
     ''' <summary>
-    ''' Returns a leading part of strCode chosen by its first three characters, compared as
-    ''' numbers: 690 or 691 gives the first 7 characters, and 692 to 694 gives the first 8. Any
-    ''' other prefix, or a code shorter than 4 characters, gives an empty string. E.g.
+    ''' Returns a leading part of strCode chosen by its first three characters, compared as text:
+    ''' 690 or 691 gives the first 7 characters, and 692 to 694 gives the first 8. Any other prefix
+    ''' (letters too), or a code shorter than 4 characters, gives an empty string. E.g.
     ''' "6921234567890" returns "69212345".
     ''' </summary>
     Public Function GetCoCodeFromBarCode(ByVal strCode As String) As String
@@ -301,10 +301,10 @@ Public Class clsTBarCode
             Return ""
         End If
         Dim strPrefix As String = strCode.Substring(0, 3)
-        If strPrefix = 690 Or strPrefix = 691 Then
+        If strPrefix = "690" Or strPrefix = "691" Then
             Return strCode.Substring(0, 7)
         Else
-            If strPrefix = 692 Or strPrefix = 693 Or strPrefix = 694 Then
+            If strPrefix = "692" Or strPrefix = "693" Or strPrefix = "694" Then
                 Return strCode.Substring(0, 8)
             End If
         End If
