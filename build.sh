@@ -37,7 +37,7 @@ rm -rf tests/bin/services
 services_start "$PWD/tests/bin/services"
 cd tests/bin
 set +e
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$XUNIT" Tests.dll -noshadow | tee ../../.test.log
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$XUNIT" Tests.dll -noshadow -parallel none | tee ../../.test.log
 rc=${PIPESTATUS[0]}
 set -e
 cd ../..
