@@ -139,12 +139,12 @@ Public Class frmSP_POS
                 End Try
 
             Case 46 'Delete  暂时删除,调试用
-                If dgMain.CurrentRowIndex >= 0 Then
+                If dgMain.CurrentRowIndex >= 0 And dgMain.CurrentRowIndex < dsSpxs1.POS销售商品.Count Then
                     rowSpxs_d = dsSpxs1.POS销售商品.Rows(dgMain.CurrentRowIndex)
                     dSpSum = dSpSum - rowSpxs_d.销售总金额
                     iSpCount = iSpCount - 1
+                    If dsSpxs1.POS销售商品.Count > 1 Then dgMain.CurrentRowIndex = dsSpxs1.POS销售商品.Count - 2 '删除前先移到删除后的末行(Mono 的表格在当前行被删后再设当前行会出错)
                     dsSpxs1.POS销售商品.Rows.Remove(rowSpxs_d)
-                    dgMain.CurrentRowIndex = dsSpxs1.POS销售商品.Count - 1
                     lblJe.Text = dSpSum.ToString
                 End If
 
@@ -162,7 +162,7 @@ Public Class frmSP_POS
             Case 35 '全部删除
                 ClearAllData()
             Case 33 '挂单 PAGE UP
-                If bSaleState = True Then
+                If bSaleState = True And dsSpxs1.POS销售商品.Count > 0 Then
                     DisKeep.KeepXsd(dsSpxs1, dSpSum)
                     InitFaceData()
                     sbpStatus.Text = "销售状态:待销售状态"
@@ -199,7 +199,7 @@ Public Class frmSP_POS
                 If frmPosModi.Top > (Me.dgMain.Parent.Top + Me.dgMain.Height - frmPosModi.Height) Then
                     frmPosModi.Top = Me.dgMain.Parent.Top + 200
                 End If
-                If dgMain.CurrentRowIndex >= 0 Then
+                If dgMain.CurrentRowIndex >= 0 And dgMain.CurrentRowIndex < dsSpxs1.POS销售商品.Count Then
                     rowSpxs_d = dsSpxs1.POS销售商品.Rows(dgMain.CurrentRowIndex)
                     frmPosModi.lblSpmc.Text = rowSpxs_d.商品名称
                     frmPosModi.lblSpsl.Text = rowSpxs_d.销售数量
@@ -508,7 +508,6 @@ Public Class frmSP_POS
             iSpCount = 0
             dsSpxs1.POS销售商品.Rows.Clear() '清空表中数据!
             dsSpxs1.POS销售单.Rows.Clear() '清空表中数据!
-            dgMain.CurrentRowIndex = -1
             lblJe.Text = dSpSum.ToString
             lblCzid.Text = sComm.GetCZID("XSD")
             iCurSalesCount = gVvUserInfo.REMAIN - iSalesCount
@@ -518,6 +517,7 @@ Public Class frmSP_POS
                 gVvUserInfo.GRADE += 1
                 gVvUserInfo.REMAIN = 99
                 iSalesCount = 0
+                iCurSalesCount = gVvUserInfo.REMAIN
             End If
             lblUser.Text = gVvUserInfo.VV_ID & "(等级:" & gVvUserInfo.GRADE & ",剩余:" & iCurSalesCount & ")"
 
@@ -532,6 +532,8 @@ Public Class frmSP_POS
         If MessageBox.Show("是否清除全部销售记录?", "星辰网销售系统", MessageBoxButtons.YesNo, _
         MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = vbYes Then
             InitFaceData()
+            sbpStatus.Text = "销售状态:待销售状态"
+            bSaleState = False
         End If
     End Sub
 

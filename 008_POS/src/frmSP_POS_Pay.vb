@@ -90,6 +90,8 @@ Public Class frmSP_POS_Pay
     ''' An empty or "0" payment disables OK.
     ''' </summary>
     Private Sub txtPay_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPay.LostFocus
+        If bPayCheck Then Exit Sub '消息框夺走焦点时不再重入
+        bPayCheck = True
         Try
             If txtPay.Text.Trim.Length = 0 Or txtPay.Text.Trim = "0" Then
                 btnOk.Enabled = False
@@ -113,8 +115,11 @@ Public Class frmSP_POS_Pay
             MsgBox("数字格式有误，请检查", 16 + 0, "提示")
             txtPay.Focus()
             txtPay.SelectAll()
+        Finally
+            bPayCheck = False
         End Try
     End Sub
+    Private bPayCheck As Boolean
 
     ''' <summary>
     ''' Repeats the range check, so even Cancel or Esc cannot close while the change is out of
