@@ -688,7 +688,7 @@ Public Class PosTests
         Assert.Equal(1, res.Windows.FindAll(Function(w) w.StartsWith("Config ")).Count)
     End Sub
 
-    <Fact(Skip:="Mono 6.8 does not start xdg-open for Process.Start(url): its ShellExecuteEx finds xdg-open on the PATH but then gives up (Win32Exception: Cannot find the specified file)")>
+    <Fact>
     Public Sub F10OpensTheWebSiteInTheBrowser()
         Dim strLog As String = Path.Combine(Pos.Folder, "browser.log")
         Pos.SetEnv("BROWSER_LOG", strLog)

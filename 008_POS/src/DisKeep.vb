@@ -17,8 +17,7 @@ Public Class DisKeep
         If System.IO.File.Exists("dsGdsp.xml") = True Then
             dsXsd.ReadXml("dsGdd.xml")
             If dsXsd.Tables(0).Rows.Count > 0 Then
-                dgMain.DataSource = dsXsd
-                dgMain.DataMember = "tblXsd"
+                CType(BindingContext(dsXsd, "tblXsd"), CurrencyManager).Refresh()
             Else
                 btnOk.Enabled = False
             End If

@@ -169,6 +169,7 @@ Partial Class frmSP_POS
         '
         Me.dgMain.AlternatingBackColor = System.Drawing.Color.Black
         Me.dgMain.BackColor = System.Drawing.Color.Black
+        Me.dgMain.ForeColor = System.Drawing.Color.White
         Me.dgMain.BackgroundColor = System.Drawing.Color.Black
         Me.dgMain.CaptionFont = New System.Drawing.Font("宋体", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.dgMain.CaptionText = "欢迎使用星辰网销售系统,星辰网网址:http://www.evletec.example"

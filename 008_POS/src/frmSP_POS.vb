@@ -120,7 +120,8 @@ Public Class frmSP_POS
             Case 121 'F10
                 Dim s1 As String
                 s1 = "http://www.evletec.example"
-                System.Diagnostics.Process.Start(s1)
+                '在 Mono 上 Process.Start(网址) 不交给浏览器,直接用 xdg-open
+                If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", s1) Else System.Diagnostics.Process.Start(s1)
 
 
             Case 122 'F11
@@ -177,8 +178,7 @@ Public Class frmSP_POS
                         dsSpxs1.POS销售单(0).操作ID = lblCzid.Text
                         dSpSum = dsSpxs1.POS销售商品.Compute("sum(销售总金额)", "")
                         iSpCount = dsSpxs1.POS销售商品.Compute("sum(销售数量)", "")
-                        dgMain.DataSource = dsSpxs1
-                        dgMain.DataMember = "POS销售商品"
+                        dgMain.SetDataBinding(dsSpxs1, "POS销售商品")
                         lblJe.Text = dSpSum.ToString
                         sbpStatus.Text = "销售状态:销售状态"
                         bSaleState = True
@@ -557,8 +557,7 @@ Public Class frmSP_POS
             rowSpxs_d.操作时间 = Now.ToString
             dSpSum += rowSpxs_d.销售总金额  ''计算总金额
             dsSpxs1.POS销售商品.AddPOS销售商品Row(rowSpxs_d)
-            dgMain.DataSource = dsSpxs1
-            dgMain.DataMember = "POS销售商品"
+            dgMain.SetDataBinding(dsSpxs1, "POS销售商品")
             dgMain.CurrentRowIndex = dsSpxs1.POS销售商品.Rows.Count - 1
             lblJe.Text = dSpSum.ToString
             txtSl.Text = "1"
