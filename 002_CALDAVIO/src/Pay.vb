@@ -90,14 +90,15 @@ Partial Public Class Pay
     End Sub
 
     ''' <summary>
-    ''' Silently vetoes the close on the same range test, for Cancel as well as OK; a parse failure
-    ''' lets the form close.
+    ''' Silently vetoes an OK close on the same range test, the change taken as paid minus due (txtRet
+    ''' follows only typed payments, so F5 with nothing typed would pass with nothing paid); Cancel
+    ''' closes, and a parse failure lets the form close.
     ''' </summary>
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
         Try
             Me.txtPay.Text = Decimal.Parse(Me.txtPay.Text)
-            Dim d As Decimal = Decimal.Parse(txtRet.Text, Globalization.NumberStyles.Currency)
-            If CType(d, Double) < -0.1 Or d >= 100 Then
+            Dim d As Decimal = Decimal.Parse(Me.txtPay.Text) - Decimal.Parse(Me.lblJe.Text, Globalization.NumberStyles.Currency)
+            If Me.DialogResult = DialogResult.OK AndAlso (CType(d, Double) < -0.1 Or d >= 100) Then
                 e.Cancel = True
             End If
         Catch ex As Exception

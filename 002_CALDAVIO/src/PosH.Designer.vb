@@ -168,6 +168,9 @@ Partial Class PosH
         '
         Me.dgMain.AlternatingBackColor = System.Drawing.Color.Black
         Me.dgMain.BackColor = System.Drawing.Color.Black
+        Me.dgMain.ForeColor = System.Drawing.Color.White
+        '表格只显示,不取焦点(Mono 的 DataGrid 换当前行时把焦点拿进表格,扫码就进不了条码框)
+        Me.dgMain.Enabled = False
         Me.dgMain.BackgroundColor = System.Drawing.Color.Black
         Me.dgMain.CaptionFont = New System.Drawing.Font("宋体", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.dgMain.CaptionText = "欢迎使用微利网销售系统,微利网网址:http://www.evletec.example"

@@ -71,18 +71,20 @@ Public Class PosH
                 txtSl.SelectAll()
             Case Keys.F10
                 Dim url As String = "http://evletec.example/sale/wfrmLoginHide.aspx?user=" + strUser + "&pass=" + strPass
-                Process.Start(url)
+                '在 Mono 上 Process.Start(网址) 不交给浏览器,直接用 xdg-open
+                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", url) Else Process.Start(url)
             Case Keys.F11, Keys.F12
                 Dim frmXz As New frmSP_SPXZ
                 frmXz.ShowDialog()
 
             Case Keys.Delete
-                If dgMain.CurrentRowIndex >= 0 Then
+                If dgMain.CurrentRowIndex >= 0 And dgMain.CurrentRowIndex < dsSpxs1.POS销售商品.Count Then
                     rowSpxs_d = CType(dsSpxs1.POS销售商品.Rows(dgMain.CurrentRowIndex), dsSpxs.POS销售商品Row)
                     dSpSum = dSpSum - rowSpxs_d.销售总金额
                     iSpCount -= 1
+                    '先移到删除后的末行再删:Mono 的 DataGrid 删行后不调整当前行,删后再设会越界
+                    If dsSpxs1.POS销售商品.Count > 1 Then dgMain.CurrentRowIndex = dsSpxs1.POS销售商品.Count - 2
                     dsSpxs1.POS销售商品.Rows.Remove(rowSpxs_d)
-                    dgMain.CurrentRowIndex = dsSpxs1.POS销售商品.Count - 1
                     Me.lblJe.Text = dSpSum.ToString
                 End If
             Case Keys.Up
@@ -94,7 +96,7 @@ Public Class PosH
             Case Keys.End
                 ClearAllData()
             Case Keys.PageUp
-                If bSaleState = True Then
+                If bSaleState = True And dsSpxs1.POS销售商品.Count > 0 Then
                     DisKeep.KeepXsd(dsSpxs1, dSpSum)
                     InitFaceData()
                     sbpStatus.Text = "销售状态:待销售状态"
@@ -108,8 +110,7 @@ Public Class PosH
                         dsSpxs1.POS销售单(0).操作ID = lblCzid.Text
                         dSpSum = dsSpxs1.POS销售商品.Compute("sum(销售总金额)", "")
                         iSpCount = dsSpxs1.POS销售商品.Compute("sum(销售数量)", "")
-                        dgMain.DataSource = dsSpxs1
-                        dgMain.DataMember = "POS销售商品"
+                        dgMain.SetDataBinding(dsSpxs1, "POS销售商品")
                         lblJe.Text = dSpSum.ToString
                         sbpStatus.Text = "销售状态:销售状态"
                         bSaleState = True
@@ -218,6 +219,7 @@ Public Class PosH
             strName = frmSp.txtSPMC.Text
             strPrice = frmSp.txtDj.Text
             sSpxx.InsertLocalSpxx(CStr(gVvUserInfo.VV_ID), strSpbm, strName, strPrice)
+            AddNewRow(sSpxx.GetLocalSpxxFindByBarCode(New dsSpxx, strSpbm).商品信息(0))
         End If
     End Sub
 
@@ -261,7 +263,6 @@ Public Class PosH
         iSpCount = 0
         dsSpxs1.POS销售商品.Rows.Clear()
         dsSpxs1.POS销售单.Rows.Clear()
-        dgMain.CurrentRowIndex = -1
         lblJe.Text = dSpSum.ToString()
         lblCzid.Text = sComm.GetCZID("XSD")
         AddXsxx()
@@ -272,6 +273,8 @@ Public Class PosH
         result = MessageBox.Show("是否清除全部销售记录?", "中国微利网销售系统", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
         If result = DialogResult.Yes Then
             InitFaceData()
+            sbpStatus.Text = "销售状态:待销售状态"
+            bSaleState = False
         End If
     End Sub
 
@@ -292,8 +295,7 @@ Public Class PosH
             rowSpxs_d.操作时间 = Now.ToString
             dSpSum = dSpSum + rowSpxs_d.销售总金额
             dsSpxs1.POS销售商品.AddPOS销售商品Row(rowSpxs_d)
-            dgMain.DataSource = dsSpxs1
-            dgMain.DataMember = "POS销售商品"
+            dgMain.SetDataBinding(dsSpxs1, "POS销售商品")
             dgMain.CurrentRowIndex = dsSpxs1.POS销售商品.Rows.Count - 1
             Me.lblJe.Text = dSpSum.ToString()
             txtSl.Text = "1"

@@ -40,7 +40,9 @@ Public Class frmSP_SPXZ
                         sSplb2 = sSplb2 & CType(Me.CheckedListBox1.CheckedItems.Item(iCount), String).Replace("'", "''") & "','"
                     End If
                 Next
-                If sSplb2.Length > 0 Then
+                If Me.CheckedListBox1.CheckedItems.Contains("全部") Then
+                    '全部:不按类别筛选
+                ElseIf sSplb2.Length > 0 Then
                     sSplb2 = sSplb2.Remove(sSplb2.Length - 3, 3)
                     strWhere = strWhere & " and 所属类别 in ('" & sSplb2 & "') "
                 Else
@@ -66,7 +68,6 @@ Public Class frmSP_SPXZ
                             End If
                         Else
                             iResult = sSpxx.UpdateSpxxSplb(dr.操作ID, dr.所属类别)
-                            If iResult > 0 Then iAddcount = iAddcount + iResult
                         End If
                         ProgressBar1.Value = ProgressBar1.Value + 1
                         Me.ProgressBar1.Refresh()

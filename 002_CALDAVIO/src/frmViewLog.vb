@@ -14,8 +14,7 @@ Public Class frmViewLog
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         dsLog1.Clear()
         dsLog1.Merge(pub.modPub.sLog.GetLog(dsLog1, GetSearchSql))
-        DataGrid1.DataSource = dsLog1
-        DataGrid1.DataMember = "操作信息表"
+        DataGrid1.SetDataBinding(dsLog1, "操作信息表")
     End Sub
 
     Function GetSearchSql() As String
