@@ -19,7 +19,7 @@ Public Class SqlTests
     <Fact>
     Public Sub GetDataSetRunsAJoinWithTopAndWhere()
         Dim ds = Connect().GetDataSet("select top 2 a.商品条码, a.商品名称, a.预设售价, b.CS_TypeCode from 商品信息 a, 参数表 b " &
-                                      "where a.所属类别 = b.CS_ParaName and b.CS_TypeName = '商品类别' order by a.商品条码", "商品信息")
+                                      "where a.所属类别 = b.CS_ParaName and b.CS_TypeName = '商品类别' and a.商品条码 like '990%' order by a.商品条码", "商品信息")
         Dim t = ds.Tables("商品信息")
         Assert.Equal(2, t.Rows.Count)
         Assert.Equal("99001", t.Rows(0)("商品条码"))
@@ -30,7 +30,7 @@ Public Class SqlTests
 
     <Fact>
     Public Sub ExecuteSqlReturnsTheRowsChanged()
-        Assert.Equal(3, Connect().ExecuteSQL("update 商品信息 set 规格型号 = 规格型号 where 所属类别 = '文具办公'"))
+        Assert.Equal(3, Connect().ExecuteSQL("update 商品信息 set 规格型号 = 规格型号 where 所属类别 = '文具办公' and 商品条码 like '990%'"))
     End Sub
 
     <Fact>
