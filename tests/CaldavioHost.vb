@@ -36,7 +36,7 @@ Friend NotInheritable Class CaldavioHost
     Public Const TestUser As String = "10009"
 
     Private Const AnyMember As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
-    Private Shared ReadOnly ModPubType As Type = InitModPub()
+    Private Shared ReadOnly ModPubType As Type = InitModPub(GetType(frmMain).Assembly.GetType("CALDAVIO.pub.modPub", True), "frmMain.Text")
 
     ''' <summary>
     ''' Runs modPub's initializer, which makes the SOAP proxies S_DB and S_YD. Mono's System.Web then puts its own
@@ -44,13 +44,13 @@ Friend NotInheritable Class CaldavioHost
     ''' xunit's test domain has no web application, and that system finds no appSettings there, so frmMain.Text,
     ''' RemoteServer and Server would read as missing. The process's configuration system (Tests.dll.config) is put
     ''' back once the initializer has run, or, if something in the process had already let System.Web in, a new one.
+    ''' The POS tests run POS.pub.modPub's initializer the same way; strKey is a setting the process's config holds.
     ''' </summary>
-    Private Shared Function InitModPub() As Type
-        Dim t As Type = GetType(frmMain).Assembly.GetType("CALDAVIO.pub.modPub", True)
+    Friend Shared Function InitModPub(ByVal t As Type, ByVal strKey As String) As Type
         Dim fields() As FieldInfo = {GetType(Configuration.ConfigurationManager).GetField("configSystem", BindingFlags.NonPublic Or BindingFlags.Static),
                                      GetType(Configuration.ConfigurationSettings).GetField("config", BindingFlags.NonPublic Or BindingFlags.Static)}
         Dim saved(fields.Length - 1) As Object
-        Configuration.ConfigurationManager.AppSettings.Get("frmMain.Text")   ' the process's system, loaded
+        Configuration.ConfigurationManager.AppSettings.Get(strKey)   ' the process's system, loaded
         For i As Integer = 0 To fields.Length - 1
             If fields(i) IsNot Nothing Then saved(i) = fields(i).GetValue(Nothing)
         Next
@@ -58,7 +58,7 @@ Friend NotInheritable Class CaldavioHost
         For i As Integer = 0 To fields.Length - 1
             If fields(i) IsNot Nothing AndAlso saved(i) IsNot Nothing Then fields(i).SetValue(Nothing, saved(i))
         Next
-        If Configuration.ConfigurationManager.AppSettings("frmMain.Text") Is Nothing AndAlso fields(0) IsNot Nothing Then
+        If Configuration.ConfigurationManager.AppSettings(strKey) Is Nothing AndAlso fields(0) IsNot Nothing Then
             Dim client As Type = GetType(Configuration.ConfigurationManager).Assembly.GetType("System.Configuration.ClientConfigurationSystem")
             If client IsNot Nothing Then fields(0).SetValue(Nothing, Activator.CreateInstance(client, True))
         End If

@@ -29,7 +29,8 @@ Friend NotInheritable Class PosHost
     Implements IDisposable
 
     Private Const AnyMember As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
-    Private Shared ReadOnly ModPubType As Type = InitModPub()
+    ' modPub's SOAP proxies (S_YD, S_SALE) bring in Mono's System.Web; CaldavioHost.InitModPub puts the process's config back.
+    Private Shared ReadOnly ModPubType As Type = CaldavioHost.InitModPub(GetType(frmSP_POS).Assembly.GetType("POS.pub.modPub", True), "RemoteServer")
 
     ''' <summary>The program's folder and its ydsale.mdb.</summary>
     Public ReadOnly Db As New TempMdb()
@@ -76,26 +77,6 @@ Friend NotInheritable Class PosHost
     End Sub
 
 #Region "The program"
-    ''' <summary>
-    ''' Runs modPub's initializer, whose SOAP proxies (S_YD, S_SALE) bring in Mono's System.Web, which puts a
-    ''' configuration system of its own in place of the process's; the process's (Tests.dll.config: RemoteServer,
-    ''' FtpServer, the Config window's keys) is put back afterwards.
-    ''' </summary>
-    Private Shared Function InitModPub() As Type
-        Dim t As Type = GetType(frmSP_POS).Assembly.GetType("POS.pub.modPub", True)
-        Dim fields() As FieldInfo = {GetType(Configuration.ConfigurationManager).GetField("configSystem", BindingFlags.NonPublic Or BindingFlags.Static),
-                                     GetType(Configuration.ConfigurationSettings).GetField("config", BindingFlags.NonPublic Or BindingFlags.Static)}
-        Dim saved(fields.Length - 1) As Object
-        Configuration.ConfigurationManager.AppSettings.Get("RemoteServer")
-        For i As Integer = 0 To fields.Length - 1
-            If fields(i) IsNot Nothing Then saved(i) = fields(i).GetValue(Nothing)
-        Next
-        Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(t.TypeHandle)
-        For i As Integer = 0 To fields.Length - 1
-            If fields(i) IsNot Nothing AndAlso saved(i) IsNot Nothing Then fields(i).SetValue(Nothing, saved(i))
-        Next
-        Return t
-    End Function
 
     ''' <summary>A global of POS.pub.modPub (a Friend module of the program).</summary>
     Public Shared Function PubValue(Of T)(ByVal name As String) As T
