@@ -35,6 +35,8 @@ XUNIT="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools
 trap services_stop EXIT
 rm -rf tests/bin/services
 services_start "$PWD/tests/bin/services"
+# 测试在宿主的区域与代码页(zh-CN,936)下运行,同 start.sh
+host_locale "$PWD/.run/locale"
 cd tests/bin
 set +e
 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$XUNIT" Tests.dll -noshadow -parallel none | tee ../../.test.log

@@ -15,6 +15,8 @@ mkdir -p .run
 . stubs/services.sh
 trap services_stop EXIT
 services_start "$PWD/.run/services"
+# 宿主的区域与代码页(zh-CN,936):小票、钱箱指令按 GBK 写出,金额显示 ¥
+host_locale "$PWD/.run/locale"
 # 小票打印机与钱箱(LPT1)写入的文件;浏览器替身记下的网址
 export LPT1_FILE="${LPT1_FILE:-$PWD/.run/LPT1.txt}"
 export BROWSER_LOG="${BROWSER_LOG:-$PWD/.run/browser.log}"

@@ -33,13 +33,25 @@ services_start() {
     wait_port 2525 || return 1
     # SOAP 服务:stubs/WebServices 的 .asmx、web.config 与生成的 bin 复制到 $dir/web,由 xsp4(stubs/xsp4 使之能在 Mono 6.8 上启动)运行
     mkdir -p "$dir/web" && cp -r stubs/WebServices/*.asmx stubs/WebServices/web.config stubs/WebServices/bin "$dir/web/"
-    MONO_PATH="$PWD/stubs/xsp4/bin" mono stubs/xsp4/bin/xsp4.exe --root "$dir/web" --applications "/:$dir/web" --address 127.0.0.1 --port 8090 --nonstop > "$dir/web.log" 2>&1 &
+    MONO_IOMAP=all MONO_PATH="$PWD/stubs/xsp4/bin" mono stubs/xsp4/bin/xsp4.exe --root "$dir/web" --applications "/:$dir/web" --address 127.0.0.1 --port 8090 --nonstop > "$dir/web.log" 2>&1 &
     SERVICE_PIDS+=($!)
     wait_port 8090 || return 1
     wait_port 14330 && wait_port 14331 && wait_port 2121
 }
 
 services_stop() {
-    [ ${#SERVICE_PIDS[@]} -gt 0 ] && kill "${SERVICE_PIDS[@]}" 2>/dev/null
+    # 等它们结束,端口空出来,下次启动才不冲突
+    if [ ${#SERVICE_PIDS[@]} -gt 0 ]; then
+        kill "${SERVICE_PIDS[@]}" 2>/dev/null || true
+        wait "${SERVICE_PIDS[@]}" 2>/dev/null || true
+    fi
     SERVICE_PIDS=()
+}
+
+# 程序在宿主(中文 Windows)上的区域:zh-CN,ANSI 代码页 936。由 Debian 的 locales 数据生成 zh_CN.GBK 到目录 $1
+# (首次),导出 LOCPATH、LC_ALL:Mono 的 Encoding.Default 即为 gb2312(936),当前区域为 zh-CN。替身服务不用它。
+host_locale() {
+    [ -d "$1/zh_CN.GBK" ] || { mkdir -p "$1" && localedef -i zh_CN -f GBK "$1/zh_CN.GBK"; } || return 1
+    # (bash 自己不按 LOCPATH 找区域,会警告;它导出给程序即可)
+    export LOCPATH="$1" LC_ALL=zh_CN.GBK 2>/dev/null
 }

@@ -7,13 +7,13 @@ Imports PCLASS_B001.pub
 ''' SmtpServer/SmtpServerPort (System.Web.Mail) and SmtpMailMeServer (clsTSmtpMailMe) at it.
 ''' </summary>
 Public Class MailTests
-    ''' <summary>The text of the mail that holds token, waited for up to five seconds; Nothing if none came.</summary>
+    ''' <summary>The text (GB2312, as the mails are labelled) of the mail that holds token, waited for up to five seconds; Nothing if none came.</summary>
     Friend Shared Function Received(ByVal token As String) As String
         Dim strDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "services", "mail", "new")
         For i As Integer = 1 To 50
             If Directory.Exists(strDir) Then
                 For Each f As String In Directory.GetFiles(strDir)
-                    Dim s As String = File.ReadAllText(f)
+                    Dim s As String = File.ReadAllText(f, Text.Encoding.GetEncoding("gb2312"))
                     If s.Contains(token) Then Return s
                 Next
             End If

@@ -25,7 +25,9 @@ Public Class NativeTests
 
     <Fact>
     Public Sub PrintStringAndOpenMoneyBoxAppendToTheLpt1File()
-        Dim drawer As String = ChrW(27) & "p" & ChrW(0) & ChrW(60) & ChrW(255)
+        ' as on the host (code page 936): the text in GBK, the drawer's pulse ESC p 0 60 255 byte for byte
+        Dim gbk As Encoding = Encoding.GetEncoding(936)
+        Dim drawer As Byte() = {27, 112, 0, 60, 255}
         Dim file As String = Path.Combine(Path.GetTempPath(), "lpt1-" & Guid.NewGuid().ToString("N") & ".txt")
         Dim before As String = Environment.GetEnvironmentVariable("LPT1_FILE")
         Environment.SetEnvironmentVariable("LPT1_FILE", file)
@@ -33,9 +35,9 @@ Public Class NativeTests
             Dim printer As New clsTPosPrint()
             Dim nl As String = Environment.NewLine
             printer.PrintString("小票 合计 12.50")
-            Assert.Equal("小票 合计 12.50" & nl & nl & drawer, IO.File.ReadAllText(file, Encoding.Default))
+            Assert.Equal(gbk.GetBytes("小票 合计 12.50" & nl & nl).Concat(drawer), IO.File.ReadAllBytes(file))
             printer.OpenMoneyBox()
-            Assert.Equal("小票 合计 12.50" & nl & nl & drawer & drawer, IO.File.ReadAllText(file, Encoding.Default))
+            Assert.Equal(gbk.GetBytes("小票 合计 12.50" & nl & nl).Concat(drawer).Concat(drawer), IO.File.ReadAllBytes(file))
         Finally
             Environment.SetEnvironmentVariable("LPT1_FILE", before)
             IO.File.Delete(file)

@@ -75,11 +75,18 @@ Friend Module AspNet
         Inherits SimpleWorkerRequest
         Private ReadOnly _cookie As String
         Private ReadOnly _body As Byte()
+        Private ReadOnly _output As TextWriter
 
         Public Sub New(ByVal page As String, ByVal output As TextWriter, ByVal cookie As String, ByVal body As Byte())
             MyBase.New(page, "", output)
             _cookie = cookie
             _body = body
+            _output = output
+        End Sub
+
+        ''' <summary>The response's bytes read in its encoding, UTF-8 (ASP.NET's responseEncoding), not the code page's.</summary>
+        Public Overrides Sub SendResponseFromMemory(ByVal data As Byte(), ByVal length As Integer)
+            _output.Write(Encoding.UTF8.GetString(data, 0, length))
         End Sub
 
         Public Overrides Function GetHttpVerbName() As String
