@@ -93,8 +93,14 @@ Module modPub
 
 <STAThread()> _
     Public Sub Main()
+        '窗口事件里未处理的异常:如 Windows 上的默认做法,显示 ThreadExceptionDialog,用户可继续
+        AddHandler Application.ThreadException, AddressOf ShowThreadException
         InitSrv()
         Call ShowLogin()
+    End Sub
+
+    Private Sub ShowThreadException(ByVal sender As Object, ByVal e As System.Threading.ThreadExceptionEventArgs)
+        If New ThreadExceptionDialog(e.Exception).ShowDialog() = DialogResult.Abort Then Application.Exit()
     End Sub
 
     Public Function ShowLogin() As Boolean
