@@ -73,11 +73,22 @@ Public Class CaldavioTests
         Return Nothing
     End Function
 
-    ''' <summary>Makes the grid row with this index the current one, selected, as a click on its row header does.</summary>
+    ''' <summary>Clicks the row header of the grid row with this index (mouse down and up), as a user does.</summary>
     Private Shared Sub SelectGridRow(ByVal dg As DataGrid, ByVal i As Integer)
-        dg.CurrentRowIndex = i
-        dg.Select(i)
+        Dim r As Drawing.Rectangle = dg.GetCellBounds(i, 0)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X - dg.RowHeaderWidth \ 2, r.Y + r.Height \ 2, 0)
+        For Each strEvent As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(strEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dg, {e})
+        Next
     End Sub
+
+    ''' <summary>The category node under the tree's root with this text.</summary>
+    Private Shared Function CategoryNode(ByVal tv As TreeView, ByVal strText As String) As TreeNode
+        For Each n As TreeNode In tv.Nodes(0).Nodes
+            If n.Text = strText Then Return n
+        Next
+        Throw New InvalidOperationException("no category node " & strText)
+    End Function
 
     Private Shared Function IndexOf(ByVal dg As DataGrid, ByVal strColumn As String, ByVal value As Object) As Integer
         Dim list As List(Of DataRowView) = CaldavioHost.GridRows(dg)
@@ -332,10 +343,11 @@ Public Class CaldavioTests
                     ' reloaded: both boxes hold the new price, the history lists the change
                     Assert.Equal(9.9D, CDec(UiDriver.Find(Of TextBox)(d, "txtYxsj").Text))
                     Assert.Equal(9.9D, CDec(UiDriver.Find(Of TextBox)(d, "txtYssj").Text))
-                    Dim his As List(Of DataRowView) = CaldavioHost.GridRows(UiDriver.Find(Of DataGrid)(d, "DataGrid1"))
-                    Assert.Equal(1, his.Count)
-                    Assert.Equal(9.9D, CDec(his(0)("预设售价")))
-                    Assert.Equal(8.8D, CDec(his(0)("原先售价")))
+                    ' (in the grid's own columns 操作时间, 原先售价, 预设售价)
+                    Dim his As DataGrid = UiDriver.Find(Of DataGrid)(d, "DataGrid1")
+                    Assert.Equal(1, CaldavioHost.GridRows(his).Count)
+                    Assert.Equal(8.8D, CDec(his(0, 1)))
+                    Assert.Equal(9.9D, CDec(his(0, 2)))
                     UiDriver.Click(d, "btnExit")
                 End Sub),
             CaldavioHost.Child(Of frmSP_BDJG)(
@@ -347,12 +359,7 @@ Public Class CaldavioTests
                     Assert.Equal(9.9D, CDec(r("预设售价")))
                     ' by category
                     Dim tv As TreeView = UiDriver.Find(Of TreeView)(f, "TreeView1")
-                    Dim node As TreeNode = Nothing
-                    For Each n As TreeNode In tv.Nodes(0).Nodes
-                        If n.Text = "文具办公" Then node = n
-                    Next
-                    Assert.NotNull(node)
-                    tv.SelectedNode = node
+                    tv.SelectedNode = CategoryNode(tv, "文具办公")
                     Assert.Equal("商品类别:文具办公", UiDriver.Find(Of GroupBox)(f, "gbxSplb").Text)
                     Assert.NotNull(GridRow(dg, "操作ID", strCzid))
                     Assert.Null(GridRow(dg, "商品名称", strOther))
@@ -361,7 +368,8 @@ Public Class CaldavioTests
                     tv.SelectedNode = tv.Nodes(0)
                     Assert.NotNull(GridRow(dg, "商品名称", strOther))
                     Assert.NotNull(GridRow(dg, "操作ID", strCzid))
-                    ' delete the item
+                    ' delete the item: its row clicked in its category's list, filled again
+                    tv.SelectedNode = CategoryNode(tv, "文具办公")
                     SelectGridRow(dg, IndexOf(dg, "操作ID", strCzid))
                     UiDriver.Click(f, "btnDel")
                 End Sub),
@@ -400,11 +408,10 @@ Public Class CaldavioTests
                 Sub(m)
                     strCzid = NewGoods("文具办公", strName, strBarcode, 3D)
                     Dim f As frmSP_JHXX = CaldavioHost.Open(Of frmSP_JHXX)(m, "中级流程", "商品进货信息")
-                    UiDriver.TypeText(f, "txtSearch", strName)
-                    UiDriver.Click(f, "btnFind")
+                    ' its category, then its row
+                    UiDriver.Find(Of TreeView)(f, "TreeView1").SelectedNode = CategoryNode(UiDriver.Find(Of TreeView)(f, "TreeView1"), "文具办公")
                     Dim dg As DataGrid = UiDriver.Find(Of DataGrid)(f, "dgSpxx")
-                    Assert.Equal(1, CaldavioHost.GridRows(dg).Count)
-                    SelectGridRow(dg, 0)
+                    SelectGridRow(dg, IndexOf(dg, "操作ID", strCzid))
                     UiDriver.Click(f, "btnJh")
                 End Sub),
             UiDriver.Window(Of frmSetup_spcg)(

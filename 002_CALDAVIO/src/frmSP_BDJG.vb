@@ -48,14 +48,14 @@ Public Class frmSP_BDJG
     Private Sub ExecuteFilter()
         strNode = Me.TreeView1.SelectedNode.Text
         Me.gbxSplb.Text = "商品类别:" & strNode
-        ' The set is cleared before it is passed in, so rows from the previous filter don't
-        ' mix with the new result.
-        dsSpxx1.Clear()
+        ' A new set is passed in, so rows from the previous filter don't mix with the new result
+        ' (a refilled bound set leaves Mono's DataGrid on row 0).
+        dsSpxx1 = New DataSet
         dsSpxx1 = sSpxx.GetQrySpxxLocal(dsSpxx1, If(strNode = "所有类别", "", "所属类别='" & strNode.Replace("'", "''") & "'"))
         dgSpxx.DataSource = dsSpxx1
         dgSpxx.DataMember = "商品信息"
         If strNode = "其它" Then
-            dsSpxx1.Clear()
+            dsSpxx1 = New DataSet
             dsSpxx1 = sSpxx.GetQrySpxxLocal(dsSpxx1, "所属类别=''")
             dgSpxx.DataSource = dsSpxx1
             dgSpxx.DataMember = "商品信息"
@@ -75,7 +75,7 @@ Public Class frmSP_BDJG
             sLast = " (商品简码 like '%" & strSearch.Replace("'", "''") & "%') "
             sLast = sLast & " or (商品名称 like '%" & strSearch.Replace("'", "''") & "%') "
             sLast = sLast & " or (商品条码 = '" & strSearch.Replace("'", "''") & "') "
-            dsSpxx1.Clear()
+            dsSpxx1 = New DataSet
             dsSpxx1 = sSpxx.GetQrySpxxLocal(dsSpxx1, sLast)
 
             dgSpxx.DataSource = dsSpxx1

@@ -74,11 +74,10 @@ Public Class frmSP_JHXX
     ''' </summary>
     Private Sub GetSpxxList(ByVal strWhere As String)
         Try
-            dsSpxx1.Clear()
-            dsSpxx1 = sSpxx.GetQrySpxxLocal(dsSpxx1, strWhere)
+            '每次装进新的数据集再绑定:重装已绑定的数据集后,Mono 的 DataGrid 点别的行仍停在第一行
+            dsSpxx1 = sSpxx.GetQrySpxxLocal(New libSpxx.dsSpxx, strWhere)
             dgSpxx.DataSource = dsSpxx1
             dgSpxx.DataMember = "商品信息"
-            RefreshGrid(dgSpxx)
         Catch ex As Exception
             MsgBox("出错:" & ex.Message)
         End Try

@@ -98,11 +98,12 @@ Public Class frmSetup_spjg
 
     Private Sub ShowSptjHis(ByVal strTmCode As String)
         Try
-            dsSptj1 = sSpxx.GetSptj_His(dsSptj1, strTmCode)
+            ' A new set, bound in one step: Mono's DataGrid shows a refilled bound set, or one bound in
+            ' two steps, without its rows.
+            dsSptj1 = sSpxx.GetSptj_His(New libSpxx.dsSptj, strTmCode)
             ' DataMember must match the table style's MappingName, or its three columns are not
             ' applied.
-            Me.DataGrid1.DataSource = dsSptj1
-            Me.DataGrid1.DataMember = "商品调价"
+            Me.DataGrid1.SetDataBinding(dsSptj1, "商品调价")
 
         Catch ex As Exception
 
