@@ -45,7 +45,7 @@ Partial Public Class Pay
         '
         Me.Label1.Location = New System.Drawing.Point(32, 40)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(128, 23)
+        Me.Label1.Size = New System.Drawing.Size(128, 26)
         Me.Label1.TabIndex = 0
         Me.Label1.Text = "应付金额:"
         '
@@ -55,7 +55,7 @@ Partial Public Class Pay
         Me.lblJe.ForeColor = System.Drawing.Color.Red
         Me.lblJe.Location = New System.Drawing.Point(176, 32)
         Me.lblJe.Name = "lblJe"
-        Me.lblJe.Size = New System.Drawing.Size(192, 32)
+        Me.lblJe.Size = New System.Drawing.Size(192, 42)
         Me.lblJe.TabIndex = 1
         Me.lblJe.Text = "0.0"
         '
@@ -63,7 +63,7 @@ Partial Public Class Pay
         '
         Me.Label2.Location = New System.Drawing.Point(32, 109)
         Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(120, 23)
+        Me.Label2.Size = New System.Drawing.Size(120, 26)
         Me.Label2.TabIndex = 2
         Me.Label2.Text = "付款金额:"
         '
@@ -92,7 +92,7 @@ Partial Public Class Pay
         '
         Me.Label3.Location = New System.Drawing.Point(32, 178)
         Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(120, 23)
+        Me.Label3.Size = New System.Drawing.Size(120, 26)
         Me.Label3.TabIndex = 2
         Me.Label3.Text = "找零金额:"
         '
@@ -100,7 +100,7 @@ Partial Public Class Pay
         '
         Me.Label4.Location = New System.Drawing.Point(32, 247)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(120, 23)
+        Me.Label4.Size = New System.Drawing.Size(120, 26)
         Me.Label4.TabIndex = 2
         Me.Label4.Text = "销售备注:"
         '
