@@ -40,7 +40,7 @@ Public Class Config
         ' dialog, and the new values apply at the next start.
         If System.Windows.Forms.MessageBox.Show("系统参数发生变化，需要重启才能生效，是否现在重启?", "微利网销售系统", MessageBoxButtons.YesNo) = DialogResult.Yes Then
             System.Windows.Forms.Application.Exit()
-            System.Diagnostics.Process.Start("pos.exe")
+            System.Diagnostics.Process.Start("POS.exe")
         Else
             Me.Close()
         End If
