@@ -604,6 +604,9 @@ Public Class PosTests
         Assert.Equal(1, Pos.LocalSpxx().InsertRemoteSpxx(onRemote))
         Dim onLocal As dsSpxx.商品信息Row = SpxxTests.NewGoods(category, 4D)
         Assert.Equal(1, Pos.LocalSpxx().InsertSpxx(onLocal))
+        ' Goods of a category the list does not show: only 全部 fetches them.
+        Dim unlisted As dsSpxx.商品信息Row = SpxxTests.NewGoods(LibDb.Unique("类别"), 7D)
+        Assert.Equal(1, Pos.LocalSpxx().InsertRemoteSpxx(unlisted))
 
         Dim seen As New Dictionary(Of String, Object)
         Dim answers As New List(Of UiDriver.Answer)
@@ -619,6 +622,14 @@ Public Class PosTests
                                                        UiDriver.Click(d, "btnDown")
                                                    End Sub))
         answers.Add(UiDriver.Message("已完成数据下载！商品品种增加1条"))
+        answers.Add(UiDriver.Window(Of frmSP_SPXZ)(Sub(d)
+                                                       seen("maxId") = UiDriver.ExeConfig.Read("SpxxDownloadMaxId")
+                                                       Dim list As CheckedListBox = UiDriver.Find(Of CheckedListBox)(d, "CheckedListBox1")
+                                                       list.SetItemChecked(list.FindStringExact(category), False)
+                                                       list.SetItemChecked(list.FindStringExact("全部"), True)
+                                                       UiDriver.Click(d, "btnDown")
+                                                   End Sub))
+        answers.Add(UiDriver.Message("已完成数据下载！商品品种增加"))
         answers.Add(UiDriver.Window(Of frmSP_SPXZ)(Sub(d) UiDriver.Click(d, "btnUpload")))
         answers.Add(UiDriver.Message("已完成数据上传！上传商品品种增加1条"))
         answers.Add(UiDriver.Window(Of frmSP_SPXZ)(Sub(d) UiDriver.Click(d, "btnExit")))
@@ -628,8 +639,9 @@ Public Class PosTests
         ' The code table was loaded before the POS window opened, so the category is listed.
         Assert.Contains(category, CType(seen("categories"), List(Of String)))
         Assert.Equal(6D, CDec(Pos.Local("select 预设售价 from 商品信息 where 操作ID='" & onRemote.操作ID & "'")(0)(0)))
+        Assert.Equal(7D, CDec(Pos.Local("select 预设售价 from 商品信息 where 操作ID='" & unlisted.操作ID & "'")(0)(0)))
         Assert.Equal(onLocal.商品名称, CStr(PosHost.Remote("select 商品名称 from 商品信息 where 操作ID='" & onLocal.操作ID & "'")(0)(0)))
-        Assert.Equal(onRemote.操作ID, UiDriver.ExeConfig.Read("SpxxDownloadMaxId"))
+        Assert.Equal(onRemote.操作ID, seen("maxId"))
     End Sub
 
     <Fact>

@@ -53,7 +53,9 @@ Public Class frmSP_SPXZ
                         strSplb = strSplb & CType(CheckedListBox1.CheckedItems(iCount), String) & "','"
                     End If
                 Next
-                If strSplb.Length > 0 Then
+                If Me.CheckedListBox1.CheckedItems.Contains("全部") Then
+                    '全部:不按类别筛选
+                ElseIf strSplb.Length > 0 Then
                     strSplb = strSplb.Remove(strSplb.Length - 3, 3)
                     strWhereSql = strWhereSql & " and 所属类别 in ('" & strSplb & "') "
                 Else
