@@ -82,7 +82,7 @@ Public Class ExcelTests
         excel.Workbook.Worksheets(2).Name = "temp"
         Dim baseFile As String = Path.Combine(_folder, "base.xls")
         excel.Workbook.SaveAs(baseFile)
-        Dim appendFile As String = SavedBook("append.xls", "报表01月报", {{"m"}})
+        Dim appendFile As String = SavedBook("append.xls", "报表销售", {{"m"}})
 
         Assert.Equal("", New clsTExcel().AppendSheetFromFile(baseFile, appendFile, 1))
 
@@ -92,8 +92,8 @@ Public Class ExcelTests
         For Each s As Excel.Worksheet In reopened.Workbook.Worksheets
             names.Add(s.Name)
         Next
-        ' The copy goes behind the last sheet; the first four characters of 报表… names go.
-        Assert.Equal({"基础", "Sheet3", "月报"}, names.ToArray())
+        ' The copy goes behind the last sheet; the prefix 报表 of its name goes.
+        Assert.Equal({"基础", "Sheet3", "销售"}, names.ToArray())
     End Sub
 
     <Fact>
@@ -119,10 +119,11 @@ Public Class ExcelTests
         Dim excel As New clsTExcel
         Dim sheets() As Excel.Worksheet = excel.AddSheet(2)
         Assert.Equal(5, excel.Workbook.Worksheets.Count)
-        Assert.Equal("Sheet1 (2)", excel.Workbook.Worksheets(1).Name)
-        ' Every element is the first sheet itself, so only that one goes.
+        Assert.Equal({"Sheet1 (2)", "Sheet1 (3)"}, sheets.Select(Function(s) s.Name).ToArray())
+        ' The copies go; the first sheet stays.
         excel.DeleteSheets(sheets)
-        Assert.Equal(4, excel.Workbook.Worksheets.Count)
+        Assert.Equal(3, excel.Workbook.Worksheets.Count)
+        Assert.Equal("Sheet1", excel.Workbook.Worksheets(1).Name)
     End Sub
 
     <Fact>

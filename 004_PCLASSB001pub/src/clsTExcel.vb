@@ -173,9 +173,9 @@ Public Class clsTExcel
                     CType(sheet1, Excel.Worksheet).Delete()
 
                 End If
-                ' For names starting with 报表, the first four characters of the name are removed.
+                ' For names starting with 报表, that prefix is removed.
                 If CType(sheet1, Excel.Worksheet).Name.StartsWith("报表") Then
-                    CType(sheet1, Excel.Worksheet).Name = CType(sheet1, Excel.Worksheet).Name.Remove(0, 4)
+                    CType(sheet1, Excel.Worksheet).Name = CType(sheet1, Excel.Worksheet).Name.Remove(0, 2)
                 End If
             Next
 
@@ -456,7 +456,7 @@ Public Class clsTExcel
                 ' Copy with the Before argument puts one new sheet in front of sht on each pass,
                 ' adding iNum sheets in all.
                 sht.Copy(sht)
-                shts(i) = sht
+                shts(i) = Workbook.Worksheets(i + 1)
             Next
         End If
         AddSheet = shts
