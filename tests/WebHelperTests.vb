@@ -235,16 +235,19 @@ Public Class WebHelperTests
     End Sub
 
     <Fact>
-    Public Sub UpFileSavesThePostedPicture()
-        RunInWeb(AddressOf UpFileSavesThePostedPictureInWeb)
+    Public Sub UpFileSavesThePostedPictureUnderAGivenOrItsOwnName()
+        RunInWeb(AddressOf UpFileSavesThePostedPictureUnderAGivenOrItsOwnNameInWeb)
     End Sub
 
-    Public Shared Sub UpFileSavesThePostedPictureInWeb()
-        Dim ctx As HttpContext = NewContext(New StringWriter, body:=Upload("shelf.jpg", "JPEGDATA"))
+    Public Shared Sub UpFileSavesThePostedPictureUnderAGivenOrItsOwnNameInWeb()
+        Dim strOwn As String = LibDb.Unique("shelf")
+        Dim ctx As HttpContext = NewContext(New StringWriter, body:=Upload(strOwn & ".jpg", "JPEGDATA"))
         Directory.CreateDirectory(Path.Combine(AppFolder(), "upfiles"))
         Dim strName As String = LibDb.Unique("pic")
         Assert.Equal("/upfiles/" & strName & ".jpg", New clsTUpFile().SaveFile(ctx.Request.Files("f"), strName, False))
         Assert.Equal("JPEGDATA", File.ReadAllText(Path.Combine(AppFolder(), "upfiles", strName & ".jpg")))
+        Assert.Equal("/upfiles/" & strOwn & ".jpg", New clsTUpFile().SaveFile(ctx.Request.Files("f"), False))
+        Assert.Equal("JPEGDATA", File.ReadAllText(Path.Combine(AppFolder(), "upfiles", strOwn & ".jpg")))
     End Sub
 
     <Fact>

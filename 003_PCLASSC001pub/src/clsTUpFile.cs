@@ -127,7 +127,7 @@ namespace PCLASS_C001.pub
 
         public string SaveFile(HttpPostedFile name, bool creatDirectory)
         {
-            string strRemoteFileName = System.IO.Path.GetFileName(name.FileName.Trim());
+            string strRemoteFileName = System.IO.Path.GetFileNameWithoutExtension(name.FileName.Trim());
         
             return SaveFile(name, strRemoteFileName,  creatDirectory);
         }
