@@ -99,6 +99,19 @@ Public Class WebTests
     End Sub
 
     <Fact>
+    Public Sub TheNewsListCutsTheContentOnJet()
+        Using mdb As New FreshMdb()
+            Dim yd As New DCLASS_001.pub.clsTDataYd
+            yd.ConnToAccess(mdb.File, "admin", "")
+            Assert.Equal(1, yd.AppendNews("XW01", "开业", "新店开业", "本店于今日开业，全场商品八折，会员另享积分加倍，欢迎新老顾客光临。", ""))
+            Assert.Equal(1, yd.AppendNews("XW02", "通知", "", "明日盘点。", ""))
+            Dim t As DataTable = yd.GetDsXw().Tables("ldxw")
+            Assert.Equal("本店于今日开业，全场商品八折，会员另享积分加倍，欢...", t.Select("Cz_id='XW01'")(0)("content"))
+            Assert.Equal("明日盘点。...", t.Select("Cz_id='XW02'")(0)("content"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AProblemReportIsAppendedAndUpdatedOnJet()
         Using mdb As New FreshMdb()
             Dim yd As New DCLASS_001.pub.clsTDataYd

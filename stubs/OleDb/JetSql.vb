@@ -1,6 +1,7 @@
 ' Stands in for the Microsoft Jet 4.0 SQL dialect: the statements the code sends to an Access .mdb, translated
 ' for SQLite only where SQLite lacks what Jet has: #date# literals, SELECT TOP n, ALTER TABLE … ALTER COLUMN
-' (accepted and ignored), and date text in the current culture's format where a datetime column meets it.
+' (accepted and ignored), Left(x, n), + joining text, and date text in the current culture's format where a
+' datetime column meets it.
 ' Also the column types Jet would report (JetTypes).
 Imports System.Collections.Generic
 Imports System.Globalization
@@ -199,6 +200,7 @@ Namespace Global.System.Data.OleDb
                 End If
             End If
 
+            LeftAndTextJoins(toks)
             For Each t As JetToken In toks
                 If t.Kind = JetTokenKind.DateValue Then
                     t.Kind = JetTokenKind.Text
@@ -333,6 +335,33 @@ Namespace Global.System.Data.OleDb
                 If c >= 0 AndAlso toks(c).IsWord("not") Then c = PrevWord(toks, c)
                 If c >= 0 AndAlso toks(c).Kind = JetTokenKind.Name AndAlso dateCols.Contains(toks(c).Bare) Then
                     NormalizeDate(toks(k))
+                End If
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Left(x, n), which SQLite reads as the join word, becomes substr(x, 1, n); + next to a 'text' literal joins
+        ''' text as in Jet and becomes ||, as the SQL Server stand-in does it (+ between numbers stays a sum).
+        ''' </summary>
+        Private Shared Sub LeftAndTextJoins(ByVal toks As List(Of JetToken))
+            For k As Integer = 0 To toks.Count - 1
+                Dim p As Integer = PrevWord(toks, k)
+                Dim n As Integer = NextWord(toks, k)
+                If toks(k).IsSymbol("+") AndAlso ((p >= 0 AndAlso toks(p).Kind = JetTokenKind.Text) OrElse
+                                                   (n >= 0 AndAlso toks(n).Kind = JetTokenKind.Text)) Then
+                    toks(k).Text = "||"
+                ElseIf toks(k).IsWord("left") AndAlso n >= 0 AndAlso toks(n).IsSymbol("(") Then
+                    toks(k).Text = "substr"
+                    Dim depth As Integer = 0
+                    For j As Integer = n To toks.Count - 1
+                        If toks(j).IsSymbol("(") Then depth += 1
+                        If toks(j).IsSymbol(")") Then depth -= 1
+                        If depth = 0 Then Exit For
+                        If depth = 1 AndAlso toks(j).IsSymbol(",") Then
+                            toks(j).Text = ",1,"
+                            Exit For
+                        End If
+                    Next
                 End If
             Next
         End Sub
