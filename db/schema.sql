@@ -348,3 +348,15 @@ INSERT INTO Sys_menu (项目名称, CATTITLE1, CATTITLE2, CATTITLE3, RESTITLE) V
     (N'零售', N'商品', N'资料', N'', N'商品调价'),
     (N'零售', N'销售', N'查询', N'', N'销售查询')
 GO
+
+-- 权限表: permission levels, read by 004's clsTOleDbData.GetDsQXB; 权限级别 as 005's clsTUser knows it (员工信息).
+CREATE TABLE 权限表 (
+    权限ID      nvarchar(20)  NOT NULL PRIMARY KEY,
+    权限级别    nvarchar(20)  NULL
+)
+GO
+
+INSERT INTO 权限表 (权限ID, 权限级别) VALUES
+    (N'01', N'系统管理员'),
+    (N'02', N'收银员')
+GO

@@ -70,6 +70,19 @@ Public Class OleDbDataTests
     End Sub
 
     <Fact>
+    Public Sub GetDsQXBReadsThePermissionTableOnAccessAndBothServers()
+        Using mdb As New TempMdb
+            Dim d As New clsTOleDbData
+            d.ConnToAccess(mdb.MdbPath, "admin", "")
+            Dim local As New clsTOleDbData
+            local.ConnToSQLServer("127.0.0.1,14331", "ydsale", "u", "p")
+            For Each q As clsTOleDbData In {d, SqlOleDb(), local}
+                Assert.Equal("系统管理员", q.GetDsQXB("权限ID='01'").Tables("权限表").Rows(0)("权限级别"))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SqlOleDbExecutesAndReadsTheStaffTable()
         Dim d As clsTOleDbData = SqlOleDb()
         Dim strId As String = LibDb.Unique("RY")
