@@ -301,7 +301,7 @@ Public Class CaldavioSalesTests
                     Press("{PGUP}")
                     Assert.Equal("销售状态:待销售状态", Panel(pos, "sbpStatus"))
                     Assert.Equal(0D, Decimal.Parse(Text(pos, "lblJe")))
-                    Assert.Equal(0, Shown(pos, "dgMain").Rows.Count)
+                    Assert.Equal(0, UiDriver.Find(Of DataGrid)(pos, "dgMain").VisibleRowCount)
                     Assert.NotEqual(strHeld, Text(pos, "lblCzid"))
                     Assert.True(File.Exists("dsGdd.xml") AndAlso File.Exists("dsGdsp.xml"), "nothing held")
                     Assert.Equal(0, Rows("select * from POS销售单 where 操作ID='" & strHeld & "'").Count)
@@ -309,6 +309,7 @@ Public Class CaldavioSalesTests
                     ' the next customer
                     Dim strNext As String = Text(pos, "lblCzid")
                     Sell(pos, "99001")
+                    Assert.Equal(1, UiDriver.Find(Of DataGrid)(pos, "dgMain").VisibleRowCount)   ' shown in the grid the hold emptied
                     Press("{F5}")
                     Assert.Equal(1, Rows("select * from POS销售商品 where 销售操作ID='" & strNext & "'").Count)
 
@@ -385,7 +386,7 @@ Public Class CaldavioSalesTests
                         Assert.False(File.Exists("dsGdd.xml"), "an empty sale was held")
                         Sell(pos, "99001")
                         Press("{END}")
-                        Assert.Equal(0, Shown(pos, "dgMain").Rows.Count)
+                        Assert.Equal(0, UiDriver.Find(Of DataGrid)(pos, "dgMain").VisibleRowCount)
                         Assert.Equal(0D, Decimal.Parse(Text(pos, "lblJe")))
                         Assert.Equal("销售状态:待销售状态", Panel(pos, "sbpStatus"))
                         Press("{ESC}")

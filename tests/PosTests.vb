@@ -310,9 +310,12 @@ Public Class PosTests
                 PosHost.InPos(Sub(f)
                                   seen("after") = PosHost.Text(f, "lblJe") & "|" & PosHost.Lines(f).Count & "|" & PosHost.Text(f, "lblCzid")
                                   seen("user") = PosHost.Text(f, "lblUser")
+                                  PosHost.Scan(f, "99001")                 ' the next customer's line, in the grid the sale emptied
+                                  seen("next") = UiDriver.Find(Of DataGrid)(f, "dgMain").VisibleRowCount
                                   PosHost.Press(f, Keys.Escape)
                               End Sub),
-                UiDriver.Message("确定退出POS系统?", DialogResult.Yes))
+                UiDriver.Message("确定退出POS系统?", DialogResult.Yes),
+                UiDriver.Message("所选商品没有保存,是否保存?", DialogResult.No))
 
         Dim czid As String = CStr(seen("czid"))
         ' The lines: 3 × 1.50 and 3.00, then 50% off the second.
@@ -328,6 +331,7 @@ Public Class PosTests
         ' The screen is ready for the next sale.
         Dim after() As String = CStr(seen("after")).Split("|"c)
         Assert.Equal(0D, PosHost.Money(after(0)))
+        Assert.Equal(1, CInt(seen("next")))
         Assert.Equal("0", after(1))
         Assert.NotEqual(czid, after(2))
         ' The test number starts with no sales left (REMAIN 0): this sale moves it up a grade, with 99 to go.

@@ -261,6 +261,8 @@ Public Class PosH
     Sub InitFaceData()
         dSpSum = 0D
         iSpCount = 0
+        '先解除表格的绑定:Mono 的 DataGrid 在所绑的表清空后,新加的行不显示
+        dgMain.SetDataBinding(Nothing, "")
         dsSpxs1.POS销售商品.Rows.Clear()
         dsSpxs1.POS销售单.Rows.Clear()
         lblJe.Text = dSpSum.ToString()

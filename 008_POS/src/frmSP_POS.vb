@@ -506,6 +506,8 @@ Public Class frmSP_POS
             dSpSum = 0
             '2.初始化销售商品个数
             iSpCount = 0
+            '先解除表格的绑定:Mono 的 DataGrid 在所绑的表清空后,新加的行不显示
+            dgMain.SetDataBinding(Nothing, "")
             dsSpxs1.POS销售商品.Rows.Clear() '清空表中数据!
             dsSpxs1.POS销售单.Rows.Clear() '清空表中数据!
             lblJe.Text = dSpSum.ToString
