@@ -25,3 +25,5 @@ export PATH="$PWD/stubs/browser:$PATH"
 export FONTCONFIG_FILE="$PWD/stubs/fonts/fonts.conf"
 cd "$dir"
 mono "$1.exe"
+# POS 的参数配置选"重启"时由新的 POS 进程接着运行:等它也结束,再停替身服务
+while pgrep -f "mono.* $1\.exe\$" > /dev/null; do sleep 1; done

@@ -111,6 +111,11 @@ Public Class frmSP_POS
                 If bSaleState = False Then
                     Dim frmConfig As New Config
                     frmConfig.ShowDialog()
+                    '选了重启:Application.Exit 已关掉本窗口,新的 POS 已启动。Mono 上本窗口外层的 ShowDialog 不再返回,在此记下退出并结束本进程
+                    If Me.IsDisposed Then
+                        sFileLog.LogOper("登陆", gVvUserInfo.VV_ID, "", "用户退出")
+                        End
+                    End If
                 Else
                     MsgBox("当前处理销售状态,不能进行参数配置", 64, "提示")
                 End If
