@@ -409,7 +409,8 @@ Public Class CaldavioTests
                     strCzid = NewGoods("文具办公", strName, strBarcode, 3D)
                     Dim f As frmSP_JHXX = CaldavioHost.Open(Of frmSP_JHXX)(m, "中级流程", "商品进货信息")
                     ' its category, then its row
-                    UiDriver.Find(Of TreeView)(f, "TreeView1").SelectedNode = CategoryNode(UiDriver.Find(Of TreeView)(f, "TreeView1"), "文具办公")
+                    Dim tv As TreeView = UiDriver.Find(Of TreeView)(f, "TreeView1")
+                    tv.SelectedNode = CategoryNode(tv, "文具办公")
                     Dim dg As DataGrid = UiDriver.Find(Of DataGrid)(f, "dgSpxx")
                     SelectGridRow(dg, IndexOf(dg, "操作ID", strCzid))
                     UiDriver.Click(f, "btnJh")
