@@ -251,6 +251,20 @@ Public Class WebHelperTests
     End Sub
 
     <Fact>
+    Public Sub UpFileWithCreatDirectoryMakesTodaysFolderAndReturnsThePathStoredUnder()
+        RunInWeb(AddressOf UpFileWithCreatDirectoryMakesTodaysFolderAndReturnsThePathStoredUnderInWeb)
+    End Sub
+
+    Public Shared Sub UpFileWithCreatDirectoryMakesTodaysFolderAndReturnsThePathStoredUnderInWeb()
+        Dim strDay As String = DateTime.Now.ToString("yyyyMMdd")
+        Dim ctx As HttpContext = NewContext(New StringWriter, body:=Upload("red.jpg", "JPEGDATA"))
+        Dim strName As String = LibDb.Unique("pic")
+        Assert.False(Directory.Exists(Path.Combine(AppFolder(), strDay)))
+        Assert.Equal("/" & strDay & "/" & strName & ".jpg", New clsTUpFile().SaveFile(ctx.Request.Files("f"), strName, True))
+        Assert.Equal("JPEGDATA", File.ReadAllText(Path.Combine(AppFolder(), strDay, strName & ".jpg")))
+    End Sub
+
+    <Fact>
     Public Sub UpFileRefusesOtherTypesWithAMessage()
         RunInWeb(AddressOf UpFileRefusesOtherTypesWithAMessageInWeb)
     End Sub

@@ -64,12 +64,12 @@ namespace PCLASS_C001.pub
 			{
 				string huray = null;
 				string path1 = null;
+				string folder = path;
 
 				//判断是否需要建目录
 				if (creatDirectory)
-                    path1 = HttpContext.Current.Server.MapPath(".") + "\\" +DateTime.Now.ToString("yyyyMMdd") + "\\";
-				else
-                    path1 = HttpContext.Current.Server.MapPath(".") + path;
+                    folder = "\\" +DateTime.Now.ToString("yyyyMMdd") + "\\";
+                path1 = HttpContext.Current.Server.MapPath(".") + folder;
 
 				string fileName=name.FileName.Trim();
 
@@ -101,6 +101,8 @@ namespace PCLASS_C001.pub
 					message("目前本系统支持的格式为:"+fileType);
 					return null;
 				}
+				if (creatDirectory)
+					System.IO.Directory.CreateDirectory(path1);
 				System.IO.DirectoryInfo dir = new System.IO.DirectoryInfo(path1);
 				if(!dir.Exists)
 				{
@@ -114,7 +116,7 @@ namespace PCLASS_C001.pub
 					return null;
 				}
 				name.SaveAs(huray);
-				huray =path+strRemoteFileName+"."+extension;
+				huray =folder+strRemoteFileName+"."+extension;
 				huray=huray.Replace('\\','/');
 				return huray;
 			}
