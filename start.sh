@@ -25,5 +25,11 @@ export PATH="$PWD/stubs/browser:$PATH"
 export FONTCONFIG_FILE="$PWD/stubs/fonts/fonts.conf"
 cd "$dir"
 mono "$1.exe"
-# POS 的参数配置选"重启"时由新的 POS 进程接着运行:等它也结束,再停替身服务
-while pgrep -f "mono.* $1\.exe\$" > /dev/null; do sleep 1; done
+# POS 的参数配置选"重启"时由新的 POS 进程接着运行(同一输出目录):等它也结束,再停替身服务;别的检出、别的用户的程序不等
+ours() {
+    for p in $(pgrep -f "mono.* $1\.exe\$"); do
+        [ "$(readlink "/proc/$p/cwd" 2>/dev/null)" = "$(pwd -P)" ] && return 0
+    done
+    return 1
+}
+while ours "$1"; do sleep 1; done
