@@ -248,6 +248,9 @@ Public Class WebHelperTests
         Assert.Equal("JPEGDATA", File.ReadAllText(Path.Combine(AppFolder(), "upfiles", strName & ".jpg")))
         Assert.Equal("/upfiles/" & strOwn & ".jpg", New clsTUpFile().SaveFile(ctx.Request.Files("f"), False))
         Assert.Equal("JPEGDATA", File.ReadAllText(Path.Combine(AppFolder(), "upfiles", strOwn & ".jpg")))
+        ' A picture whose extension is upper case (as cameras name them) is taken too.
+        ctx = NewContext(New StringWriter, body:=Upload("CAMERA.JPG", "JPEGDATA"))
+        Assert.Equal("/upfiles/" & strName & ".JPG", New clsTUpFile().SaveFile(ctx.Request.Files("f"), strName, False))
     End Sub
 
     <Fact>

@@ -81,6 +81,25 @@ Public Class WebTests
     End Sub
 
     <Fact>
+    Public Sub ComboBoxListsTheNamesOfOneCodeTypeWithTheirCodes()
+        Dim ds As New DCLASS_001.srvCache.dsCsb
+        ds.参数表.Add参数表Row(1D, "01", "计量单位", "01", "个", "")
+        ds.参数表.Add参数表Row(2D, "02", "商品颜色", "01", "白色", "")
+        ds.参数表.Add参数表Row(3D, "01", "计量单位", "02", "瓶", "")
+        Using f As New System.Windows.Forms.Form, cbx As New System.Windows.Forms.ComboBox
+            f.Controls.Add(cbx)
+            f.Show()
+            Call New DCLASS_001.pub.clsTCombo().SetComboBox(ds, cbx, "计量单位")
+            Assert.Equal(2, cbx.Items.Count)
+            Assert.Equal("个", cbx.Text)
+            Assert.Equal("01", cbx.SelectedValue)
+            cbx.SelectedIndex = 1
+            Assert.Equal("瓶", cbx.Text)
+            Assert.Equal("02", cbx.SelectedValue)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ANewsItemIsAppendedListedAndDeletedOnJet()
         Using mdb As New FreshMdb()
             Dim ls As New DCLASS_001.pub.clsTDataLs

@@ -90,7 +90,7 @@ namespace PCLASS_C001.pub
 				}
 				foreach(string s in filetypes)
 				{
-					if (s==extension)
+					if (string.Compare(s,extension,true)==0)
 					{
 						flag=true;
 						break;

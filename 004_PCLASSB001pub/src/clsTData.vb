@@ -44,7 +44,7 @@ Public Class clsTData
 
     Public Sub New()
         '定义数据连接语句
-        cnnWtfk.ConnectionString = "DSN=wtsb;UID=wtsb;Pwd=YOUR_PASSWORD;APP={Microsoft? Visual Studio .NET};WSID=YM"
+        cnnWtfk.ConnectionString = "DSN=wtsb;UID=" & System.Configuration.ConfigurationSettings.AppSettings("WtsbUser") & ";Pwd=" & System.Configuration.ConfigurationSettings.AppSettings("WtsbPassword") & ";APP={Microsoft? Visual Studio .NET};WSID=YM"
         dapWtfk.DeleteCommand = cmdDelete
         dapWtfk.InsertCommand = cmdInsert
         dapWtfk.SelectCommand = cmdSelect

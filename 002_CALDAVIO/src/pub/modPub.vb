@@ -90,7 +90,7 @@ Module modPub
     Public Sub InitSrv()
         Dim sFtpServer As String = ConfigurationSettings.AppSettings("FtpServer")
         Dim sFtpPort As String = ConfigurationSettings.AppSettings("FtpPort")
-        sFtp.Init(IIf(sFtpServer = "", "ftp.example", sFtpServer), "/ixderen/web/down/", "ixderen", "<FTP_PASSWORD>", IIf(sFtpPort = "", 21, sFtpPort))
+        sFtp.Init(IIf(sFtpServer = "", "ftp.example", sFtpServer), "/ixderen/web/down/", ConfigurationSettings.AppSettings("FtpUser"), ConfigurationSettings.AppSettings("FtpPassword"), IIf(sFtpPort = "", 21, sFtpPort))
         ' A bare file name, so the log is written relative to the current directory.
         sFileLog.LogFile = Path.GetFileName(Application.ExecutablePath) & ".log"
     End Sub
@@ -193,8 +193,8 @@ Module modPub
         strServer = "203.0.113.10"
         If ConfigurationSettings.AppSettings("RemoteServer") <> "" Then strServer = ConfigurationSettings.AppSettings("RemoteServer")
         strDatabase = "sq_jalderix"
-        strUid = "sq_jalderix"
-        strPwd = "<REMOTE_DB_PASSWORD>"
+        strUid = ConfigurationSettings.AppSettings("RemoteDbUser")
+        strPwd = ConfigurationSettings.AppSettings("RemoteDbPassword")
         DataRemote.ConnToSQLServer(strServer, strDatabase, strUid, strPwd)
 
         If strSrvType = "远程服务器" Then
@@ -214,8 +214,8 @@ Module modPub
             ' AppSettings returns Nothing when the Server key is absent from the config file.
             strServer = ConfigurationSettings.AppSettings("Server")
             strDatabase = "ydsale"
-            strUid = "ydsale"
-            strPwd = "<LOCAL_DB_PASSWORD>"
+            strUid = ConfigurationSettings.AppSettings("LocalDbUser")
+            strPwd = ConfigurationSettings.AppSettings("LocalDbPassword")
             DataSql.ConnToSQLServer(strServer, strDatabase, strUid, strPwd)
             DataMe = DataSql
 

@@ -8,9 +8,9 @@ Public Class clsTCombo
 	'绑定CombBox数据源
 
     Sub SetComboBox(ByVal dsCsbIn As srvCache.dsCsb, ByVal cbxIn As ComboBox, ByVal TypeName As String)
-        Dim dr() As DataRow
+        Dim dr As DataView
 
-        dr = dsCsbIn.参数表.Select("CS_TypeName='" & Replace(TypeName, "'", "''") & "'")
+        dr = New DataView(dsCsbIn.参数表, "CS_TypeName='" & Replace(TypeName, "'", "''") & "'", "", DataViewRowState.CurrentRows)
         With cbxIn
             .DataSource = dr
             .DisplayMember = "CS_ParaName"

@@ -19,7 +19,7 @@ Public Class clsTData
 
 
     Public Sub New()
-        cnnWtfk.ConnectionString = "DSN=wtsb;UID=wtsb;Pwd=<password>;APP={Microsoft? Visual Studio .NET};WSID=WORKSTATION"
+        cnnWtfk.ConnectionString = "DSN=wtsb;UID=" & System.Configuration.ConfigurationSettings.AppSettings("WtsbUser") & ";Pwd=" & System.Configuration.ConfigurationSettings.AppSettings("WtsbPassword") & ";APP={Microsoft? Visual Studio .NET};WSID=WORKSTATION"
         dapWtfk.DeleteCommand = cmdDelete
         dapWtfk.InsertCommand = cmdInsert
         dapWtfk.SelectCommand = cmdSelect
@@ -122,7 +122,7 @@ Public Class clsTData
             Row = cmdUpdate.ExecuteNonQuery()
             Return Row
         Catch oExp As Exception
-
+            Row = -1
         Finally
             cnnWtfk.Close()
             cmdUpdate.CommandText = ""

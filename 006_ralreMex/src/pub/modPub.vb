@@ -44,14 +44,14 @@ Module modPub
     Public Sub InitSrv()
         Dim sFtpServer As String = System.Configuration.ConfigurationSettings.AppSettings("FtpServer")
         Dim sFtpPort As String = System.Configuration.ConfigurationSettings.AppSettings("FtpPort")
-        sFtp.Init(IIf(sFtpServer = "", "files.example", sFtpServer), "/ftpuser/web/down/", "ftpuser", "<ftp-password>", IIf(sFtpPort = "", 21, sFtpPort))
+        sFtp.Init(IIf(sFtpServer = "", "files.example", sFtpServer), "/ftpuser/web/down/", System.Configuration.ConfigurationSettings.AppSettings("LoginFtpUser"), System.Configuration.ConfigurationSettings.AppSettings("LoginFtpPassword"), IIf(sFtpPort = "", 21, sFtpPort))
     End Sub
     Public Sub InitRemoteDb()
         Dim strSrv As String = "203.0.113.10"
         If System.Configuration.ConfigurationSettings.AppSettings("RemoteServer") <> "" Then strSrv = System.Configuration.ConfigurationSettings.AppSettings("RemoteServer")
         Dim strDb As String = "sq_appdb"
-        Dim strUid As String = "sq_appdb"
-        Dim strPwd As String = "<db-password>"
+        Dim strUid As String = System.Configuration.ConfigurationSettings.AppSettings("LoginDbUser")
+        Dim strPwd As String = System.Configuration.ConfigurationSettings.AppSettings("LoginDbPassword")
         ' The connection is opened first, then DataMe is repointed. The order matters because each
         ' init call below receives DataMe and must get the connected DataRemote, not the
         ' placeholder.
