@@ -38,6 +38,16 @@ Public Class BarCodeTests
     End Sub
 
     <Fact>
+    Public Sub Code39LeavesOutACharacterItHasNoPatternFor()
+        Dim g As Graphics = Nothing
+        Dim bmp As Bitmap = Blank(80, 40, g)
+        Dim b As New clsTBarCode
+        b.SetBarCodePara("a#1", 30, 80, "", 1)
+        b.PrintBarCode(g, "")
+        Assert.Equal("0000" & "1000101110111010" & "1110101000101110" & "1110100010101110" & "1000101110111010" & "0000", Row(bmp, 10, 0, 71))
+    End Sub
+
+    <Fact>
     Public Sub DrawsUpcAWithGuardsAndTheDigitsBelow()
         Dim g As Graphics = Nothing
         Dim bmp As Bitmap = Blank(104, 40, g)
@@ -61,5 +71,7 @@ Public Class BarCodeTests
         Assert.Equal("69212345", b.GetCoCodeFromBarCode("6921234567890"))
         Assert.Equal("", b.GetCoCodeFromBarCode("4901234567894"))
         Assert.Equal("", b.GetCoCodeFromBarCode("690"))
+        Assert.Equal("", b.GetCoCodeFromBarCode("690123"))
+        Assert.Equal("", b.GetCoCodeFromBarCode("6921234"))
     End Sub
 End Class

@@ -235,7 +235,8 @@ Public Class clsTBarCode
 
     ' We need to do this for Barcode patterns to be separate.
     Private Function GetC39Pattern(ByVal letter As String) As String
-        Dim pattern As String
+        ' A character with no Code 39 pattern, e.g. "#", gets an empty one and is not drawn.
+        Dim pattern As String = ""
         ' Upper-casing first lets lowercase letters share the upper-case patterns, e.g. "a"
         ' draws as "A".
         Select Case letter.ToUpper
@@ -293,18 +294,18 @@ Public Class clsTBarCode
     ''' <summary>
     ''' Returns a leading part of strCode chosen by its first three characters, compared as text:
     ''' 690 or 691 gives the first 7 characters, and 692 to 694 gives the first 8. Any other prefix
-    ''' (letters too), or a code shorter than 4 characters, gives an empty string. E.g.
-    ''' "6921234567890" returns "69212345".
+    ''' (letters too), or a code shorter than 4 characters or than the part it asks for, gives an
+    ''' empty string. E.g. "6921234567890" returns "69212345".
     ''' </summary>
     Public Function GetCoCodeFromBarCode(ByVal strCode As String) As String
         If strCode.Length < 4 Then
             Return ""
         End If
         Dim strPrefix As String = strCode.Substring(0, 3)
-        If strPrefix = "690" Or strPrefix = "691" Then
+        If (strPrefix = "690" Or strPrefix = "691") And strCode.Length >= 7 Then
             Return strCode.Substring(0, 7)
         Else
-            If strPrefix = "692" Or strPrefix = "693" Or strPrefix = "694" Then
+            If (strPrefix = "692" Or strPrefix = "693" Or strPrefix = "694") And strCode.Length >= 8 Then
                 Return strCode.Substring(0, 8)
             End If
         End If
