@@ -6,7 +6,7 @@ Imports PCLASS_B001.pub
 ''' The source-comment tools clsTCodeNote and clsTChFileStr on small VB files the test writes (GB2312, as the tools
 ''' read and write them). The path-wide tools that upper-case every file name (GetPathNoteB, InsertPathCodeNote,
 ''' GetPathCodeNote, ReplacePathStr, ReplacePathFName) assume Windows' case-blind file names and find no file on
-''' Linux; AddPathNoteB keeps the names and runs.
+''' Linux; AddPathNoteB keeps the names and runs. Each walks the folder given and every folder below it.
 ''' </summary>
 <Collection("CurrentDirectory")>
 Public Class CodeNoteTests
@@ -61,11 +61,37 @@ Public Class CodeNoteTests
     End Sub
 
     <Fact>
-    Public Sub AddPathNoteBNotesTheFilesOfEachSubfolder()
+    Public Sub AddPathNoteBNotesTheFilesOfTheFolderAndEachSubfolder()
         Dim strFile As String = Written("goods.vb", Source)
+        Dim strRootFile As String = Path.Combine(_folder, "root.vb")
+        File.WriteAllText(strRootFile, Source, Gb)
         Dim ht As Hashtable = New clsTCodeNote().AddPathNoteB(_folder)
-        Assert.Equal(Path.Combine(_folder, "src"), ht(0))
+        Assert.Equal(_folder, ht(0))
+        Assert.Equal(Path.Combine(_folder, "src"), ht(1))
         Assert.Equal(2, New clsTChFileStr().GetFileCodeNote(strFile).Count)
+        Assert.Equal(2, New clsTChFileStr().GetFileCodeNote(strRootFile).Count)
+    End Sub
+
+    <Fact>
+    Public Sub GetNoteBTakesNothingFromTheNoteBefore()
+        Dim strFile As String = Written("two.vb",
+            "''' <summary>" & vbCrLf & "''' 注释类型:函数" & vbCrLf & "''' 参数说明:X" & vbCrLf & "''' </summary>" & vbCrLf &
+            "Public Function F(ByVal X As Integer) As Integer" & vbCrLf & "End Function" & vbCrLf &
+            "''' <summary>" & vbCrLf & "''' 注释类型:类" & vbCrLf & "''' </summary>" & vbCrLf & "Public Class B" & vbCrLf & "End Class" & vbCrLf)
+        Dim c As clsTCodeNote.FunctionNote = CType(New clsTCodeNote().GetNoteB(strFile)(1), clsTCodeNote.FunctionNote)
+        Assert.Equal("Public Class B", c.FuncDef)
+        Assert.Null(c.ParaDesc)
+    End Sub
+
+    <Fact>
+    Public Sub GetFileCodeNoteReadsIndentedNotesUpToTheEndOfTheFile()
+        Dim strFile As String = Written("indent.vb",
+            "Public Class A" & vbCrLf & "    ''' <summary>" & vbCrLf & "    ''' 取价" & vbCrLf & "    ''' </summary>" & vbCrLf &
+            "    Public Function GetPrice() As Decimal" & vbCrLf & "        Return 0" & vbCrLf & "    End Function" & vbCrLf &
+            "End Class" & vbCrLf & "''' <summary>" & vbCrLf & "''' 未完")
+        Dim ht As Hashtable = New clsTChFileStr().GetFileCodeNote(strFile)
+        Assert.Equal(1, ht.Count)
+        Assert.EndsWith("Public Function GetPrice() As Decimal", CStr(ht(0)))
     End Sub
 
     <Fact>
@@ -78,9 +104,9 @@ Public Class CodeNoteTests
     <Fact>
     Public Sub ReplaceFileContentReplacesEveryOccurrence()
         Dim strFile As String = Path.Combine(_folder, "a.vb")
-        File.WriteAllText(strFile, "Dim a = 1" & vbLf & "a = a + 1" & vbLf)
+        File.WriteAllText(strFile, "Dim a = 1 ' 数量" & vbLf & "a = a + 1" & vbLf, Gb)
         Call New clsTChFileStr().ReplaceFileContent(strFile, "a", "库存")
-        Assert.Equal("Dim 库存 = 1" & vbLf & "库存 = 库存 + 1" & vbLf, File.ReadAllText(strFile))
+        Assert.Equal("Dim 库存 = 1 ' 数量" & vbLf & "库存 = 库存 + 1" & vbLf, File.ReadAllText(strFile, Gb))
     End Sub
 
     <Fact>
@@ -88,7 +114,10 @@ Public Class CodeNoteTests
         Dim strFile As String = Path.Combine(_folder, "a.vb")
         File.WriteAllText(strFile, "x = 1 '<old>" & vbLf & "y = 2" & vbLf & "'</old> z = 3")
         Call New clsTChFileStr().ChangeFileContentByBetweenStrs(strFile, "'<old>", "'</old>", "'新")
-        Assert.Equal("x = 1 '新 z = 3", File.ReadAllText(strFile))
+        Assert.Equal("x = 1 '新 z = 3", File.ReadAllText(strFile, Gb))
+        ' Only the end string: nothing to replace.
+        Call New clsTChFileStr().ChangeFileContentByBetweenStrs(strFile, "'<new>", "z", "-")
+        Assert.Equal("x = 1 '新 z = 3", File.ReadAllText(strFile, Gb))
     End Sub
 
     <Fact>
@@ -96,6 +125,6 @@ Public Class CodeNoteTests
         Dim strFile As String = Path.Combine(_folder, "a.vb")
         File.WriteAllText(strFile, "a" & vbLf & "x #region y" & vbLf & "b" & vbLf & "z #end w" & vbLf & "c" & vbLf)
         Call New clsTChFileStr().ChangeFileContent(strFile, "#region", "#end")
-        Assert.Equal("a" & vbLf & "#region y" & vbLf & " w" & vbLf & "c" & vbLf, File.ReadAllText(strFile).Replace(vbCrLf, vbLf))
+        Assert.Equal("a" & vbLf & "x " & vbLf & " w" & vbLf & "c" & vbLf, File.ReadAllText(strFile).Replace(vbCrLf, vbLf))
     End Sub
 End Class

@@ -8,13 +8,15 @@ Public Class clsTChFileStr
 
     End Sub
     '''<summary>
-    '''得到一个路径下所有的子目录
+    '''得到一个路径本身及其下所有的子目录
     ''' </summary>
     Function GetAllDirs(ByVal strPath As String, ByRef hasDirsIn As Hashtable) As Hashtable
         Dim hasDirs As New Hashtable
         If Not IsNothing(hasDirsIn) Then
             hasDirs = hasDirsIn
         End If
+        '路径本身放在第一项,其下的文件也要处理
+        If hasDirs.Count = 0 Then hasDirs.Add(0, strPath)
         Dim strCurDir As String
         Dim strDir() As String
         Try
@@ -44,7 +46,7 @@ Public Class clsTChFileStr
         strNewStr = strNewStr.Replace("?", " ")
         Dim blnNeedReplace = False
         Dim blnReadSuccess = False
-        Dim Str = New StreamReader(strFile)
+        Dim Str = New StreamReader(strFile, System.Text.Encoding.GetEncoding("GB2312"))
         Dim line As String
         Dim ir2, ir4, ic46, ic2start, lc4start, lc4end As Integer
         ic46 = 0
@@ -75,8 +77,8 @@ Public Class clsTChFileStr
             If ir4 > ir2 Then
                 ic46 = 0
                 Str.Close()
-                Str = New StreamReader(strFile)
-                Dim Sw As StreamWriter = File.CreateText(strFile & ".tmp")
+                Str = New StreamReader(strFile, System.Text.Encoding.GetEncoding("GB2312"))
+                Dim Sw As StreamWriter = New StreamWriter(strFile & ".tmp", False, System.Text.Encoding.GetEncoding("GB2312"))
                 Do
                     line = Str.ReadLine()
                     ic46 = ic46 + 1
@@ -85,7 +87,7 @@ Public Class clsTChFileStr
                             Sw.WriteLine(line)
                         End If
                         If ic46 = ir2 Then
-                            Sw.WriteLine(line.Substring(ic2start))
+                            Sw.WriteLine(line.Substring(0, ic2start))
                         End If
                         If ic46 = ir4 Then
                             Sw.WriteLine(line.Substring(lc4end + strNewStr.Length, line.Length - lc4end - strNewStr.Length))
@@ -117,16 +119,16 @@ Public Class clsTChFileStr
         strEndStr = strEndStr.Replace("?", " ")
         Dim blnNeedReplace = False
         Dim blnReadSuccess = False
-        Dim Str = New StreamReader(strFile)
+        Dim Str = New StreamReader(strFile, System.Text.Encoding.GetEncoding("GB2312"))
         Dim i2start, i2end As Integer
         Dim strSource, strOld As String
         strSource = Str.ReadToEnd
         i2start = strSource.IndexOf(strStartStr)
         i2end = strSource.IndexOf(strEndStr)
-        If i2end > i2start Then
+        If i2start >= 0 And i2end > i2start Then
             strOld = strSource.Substring(i2start, i2end - i2start + strEndStr.Length)
             strSource = strSource.Replace(strOld, strNewStr)
-            Dim Sw As StreamWriter = File.CreateText(strFile & ".tmp")
+            Dim Sw As StreamWriter = New StreamWriter(strFile & ".tmp", False, System.Text.Encoding.GetEncoding("GB2312"))
             Sw.Write(strSource)
             Sw.Close()
             Str.Close()
@@ -149,14 +151,14 @@ Public Class clsTChFileStr
     Function ReplaceFileContent(ByVal strFile As String, ByVal strOldStr As String, ByVal strNewStr As String)
         Dim blnNeedReplace = False
         Dim blnReadSuccess = False
-        Dim Str = New StreamReader(strFile)
+        Dim Str = New StreamReader(strFile, System.Text.Encoding.GetEncoding("GB2312"))
         Dim i2start As Integer
         Dim strSource As String
         strSource = Str.ReadToEnd
         i2start = strSource.IndexOf(strOldStr)
         If i2start >= 0 Then
             strSource = strSource.Replace(strOldStr, strNewStr)
-            Dim Sw As StreamWriter = File.CreateText(strFile & ".tmp")
+            Dim Sw As StreamWriter = New StreamWriter(strFile & ".tmp", False, System.Text.Encoding.GetEncoding("GB2312"))
             Sw.Write(strSource)
             Sw.Close()
             Str.Close()
@@ -237,14 +239,14 @@ Public Class clsTChFileStr
                             hasResult.Add(hasResult.Count, strFGP & "->" & strNewFP)
                         End If
                     Case EStrPosType.MidPos
-                        If strFGP.IndexOf(strOldFileStr.ToUpper) >= 0 Then
-                            strNewFP = strFGP.Replace(strOldFileStr.ToUpper, strNewFileStr)
+                        If Path.GetFileName(strFGP).IndexOf(strOldFileStr.ToUpper) >= 0 Then
+                            strNewFP = Path.Combine(Path.GetDirectoryName(strFGP), Path.GetFileName(strFGP).Replace(strOldFileStr.ToUpper, strNewFileStr))
                             File.Move(strFGP, strNewFP)
                             hasResult.Add(hasResult.Count, strFGP & "->" & strNewFP)
                         End If
                     Case EStrPosType.StartPos
-                        If strFGP.StartsWith(strOldFileStr.ToUpper) Then
-                            strNewFP = strFGP.Replace(strOldFileStr.ToUpper, strNewFileStr)
+                        If Path.GetFileName(strFGP).StartsWith(strOldFileStr.ToUpper) Then
+                            strNewFP = Path.Combine(Path.GetDirectoryName(strFGP), Path.GetFileName(strFGP).Replace(strOldFileStr.ToUpper, strNewFileStr))
                             File.Move(strFGP, strNewFP)
                             hasResult.Add(hasResult.Count, strFGP & "->" & strNewFP)
                         End If
@@ -393,12 +395,12 @@ Public Class clsTChFileStr
             If sline.Trim.StartsWith(scodeNoteStartLine) Then
                 sCodeNote = sr.ReadLine()
                 slineCN = sr.ReadLine()
-                While Not IsNothing(slineCN) And slineCN <> scodeNoteEndLine And slineCN.Trim.StartsWith("'''")
+                While Not IsNothing(slineCN) AndAlso slineCN.Trim <> scodeNoteEndLine AndAlso slineCN.Trim.StartsWith("'''")
                     sCodeNote = sCodeNote & vbCrLf & slineCN.Trim
                     slineCN = sr.ReadLine()
                 End While
                 slineCN = sr.ReadLine()
-                If slineCN.Trim.ToUpper.StartsWith("PUBLIC") Then
+                If Not IsNothing(slineCN) AndAlso slineCN.Trim.ToUpper.StartsWith("PUBLIC") Then
                     sCodeNote = sCodeNote & vbCrLf & slineCN.Trim
                     While slineCN.EndsWith("_")
                         slineCN = sr.ReadLine()

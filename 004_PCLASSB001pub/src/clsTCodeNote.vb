@@ -182,6 +182,8 @@ Public Class clsTCodeNote
         '接着处理每个函数的注释
         For i As Integer = 0 To ht.Count - 1
             Dim tmp As String = CStr(ht.Item(i))
+            '每条注释从空的结构开始,不带上一条的内容
+            rt = New FunctionNote
             Dim j As Integer
             Dim str As String
             Dim strArr() As String
@@ -285,7 +287,7 @@ Public Class clsTCodeNote
                 strNote &= "/// </summary>" & Chr(13) & Chr(10)
 
             Case NoteType.NoteSub
-                strFunc = "public Sub "
+                strFunc = "public void "
                 strNote &= "/// <summary>" & Chr(13) & Chr(10)
                 strNote &= "/// 注释类型:子程序" & Chr(13) & Chr(10)
                 strNote &= "/// 功能说明:" & Chr(13) & Chr(10)
@@ -296,7 +298,7 @@ Public Class clsTCodeNote
                 strNote &= "/// </summary>" & Chr(13) & Chr(10)
 
             Case NoteType.NoteClass
-                strFunc = "public Class "
+                strFunc = "public class "
                 strNote &= "/// <summary>" & Chr(13) & Chr(10)
                 strNote &= "/// 注释类型:类" & Chr(13) & Chr(10)
                 strNote &= "/// 功能说明:" & Chr(13) & Chr(10)
