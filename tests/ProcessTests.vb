@@ -70,4 +70,31 @@ Public Class ProcessTests
         Assert.True(newer.WaitForExit(5000))
         Assert.False(older.HasExited)
     End Sub
+
+    <Fact>
+    Public Sub KillExcelSinceATimeSparesExcelsStartedLater()
+        Dim dStart As Date = Date.Now
+        Dim ours As Process = Start("EXCEL")
+        Threading.Thread.Sleep(1500)
+        Dim later As Process = Start("EXCEL")
+        Threading.Thread.Sleep(300)
+        Assert.Equal(1, New clsTProcess().KillExcel(dStart))
+        Assert.True(ours.WaitForExit(5000))
+        Assert.False(later.HasExited)
+    End Sub
+
+    <Fact>
+    Public Sub DisposeExcelEndsOnlyTheExcelStartedWithTheSheet()
+        Dim older As Process = Start("EXCEL")
+        Threading.Thread.Sleep(1500)
+        Dim excel As New clsTExcel With {.dStartTime = Date.Now}
+        Dim ours As Process = Start("EXCEL")
+        Threading.Thread.Sleep(1500)
+        Dim later As Process = Start("EXCEL")
+        Threading.Thread.Sleep(300)
+        Assert.Equal(1, excel.DisposeExcel())
+        Assert.True(ours.WaitForExit(5000))
+        Assert.False(older.HasExited)
+        Assert.False(later.HasExited)
+    End Sub
 End Class

@@ -61,7 +61,7 @@ Public Class clsTExcel
             Else
                 Workbook = ExcelApp.Workbooks.Add
             End If
-            Dim NewSheet As New Excel.Worksheet '创建SHEET对象
+            Dim NewSheet As Excel.Worksheet '创建SHEET对象
             ' Returns the existing first worksheet of that workbook, which is not a newly added
             ' sheet.
             NewSheet = Workbook.Worksheets(1)
@@ -171,7 +171,7 @@ Public Class clsTExcel
                 '===============================================
                 If sheet1.Name.ToUpper = "TEMP" Then
                     CType(sheet1, Excel.Worksheet).Delete()
-
+                    Continue For
                 End If
                 ' For names starting with 报表, that prefix is removed.
                 If CType(sheet1, Excel.Worksheet).Name.StartsWith("报表") Then
@@ -189,7 +189,7 @@ Public Class clsTExcel
         End Try
     End Function
 
-    '关闭单独手工打开的，会误杀
+    '只关闭dStartTime前后一秒内启动的，不误杀单独手工打开的
     Public Function DisposeExcel() As Integer
         ' Collects every process named EXCEL, whether or not this class started it.
         Dim proc() As Process = Process.GetProcessesByName("EXCEL")
@@ -204,7 +204,7 @@ Public Class clsTExcel
                 ' started after it.
                 days = DateDiff(DateInterval.Second, pp.StartTime, dStartTime)
                 ts = pp.StartTime.Subtract(dStartTime)
-                If days < 1 Or ts.Milliseconds < 1000 Then
+                If days < 1 And ts.TotalMilliseconds < 1000 Then
                     pp.Kill()
                     Console.WriteLine("EXCEL进程已关闭:" + pp.Handle.ToString)
                     c += 1
@@ -447,7 +447,7 @@ Public Class clsTExcel
         Dim i As Integer
         ' Holds iNum elements, indexed 0 to iNum-1.
         Dim shts(iNum - 1) As Excel.Worksheet
-        Dim sht As New Excel.Worksheet
+        Dim sht As Excel.Worksheet
         sht = CreateNewSheet()
         ' If CreateNewSheet failed, the returned array holds only Nothing.
         If Not IsNothing(sht) Then

@@ -41,7 +41,7 @@ Public Class clsTProcess
                 iDeltTime = DateDiff(DateInterval.Second, procItem.StartTime, dStartTime)
                 tsDeltTime = procItem.StartTime.Subtract(dStartTime)
                 '只能关闭指定开始时间的进程
-                If iDeltTime < 1 And tsDeltTime.Milliseconds < 1000 Then
+                If iDeltTime < 1 And tsDeltTime.TotalMilliseconds < 1000 Then
                     procItem.Kill()
                     Console.WriteLine("EXCEL进程已关闭:" & procItem.Handle.ToString())
                     iKilled += 1

@@ -9,14 +9,14 @@ Public Class Worksheet
     Private _name As String
     Private ReadOnly _queryTables As QueryTables
 
-    ''' <summary>The workbook that holds the sheet; Nothing for a sheet made with New or one deleted.</summary>
+    ''' <summary>The workbook that holds the sheet; Nothing for a deleted one.</summary>
     Friend Book As Workbook
     ''' <summary>The cells holding a value, by CellKey(row, column).</summary>
     Friend ReadOnly Store As New Dictionary(Of Long, Object)
 
-    ''' <summary>A sheet in no workbook (clsTExcel makes one with New and then replaces it).</summary>
+    ''' <summary>As in Excel, a worksheet cannot be made on its own: New throws what COM gives for a class it cannot create.</summary>
     Public Sub New()
-        Me.New(Nothing, "Sheet1")
+        Throw New System.Runtime.InteropServices.COMException("Retrieving the COM class factory for component with CLSID {00020820-0000-0000-C000-000000000046} failed due to the following error: 80040154 Class not registered.", &H80040154)
     End Sub
 
     Friend Sub New(ByVal book As Workbook, ByVal name As String)
@@ -37,10 +37,11 @@ Public Class Worksheet
 
     ''' <summary>
     ''' The tab name: 1 to 31 characters, none of : \ / ? * [ ], and no other sheet of the workbook
-    ''' may have it (case ignored), else setting it throws.
+    ''' may have it (case ignored), else setting it throws. A deleted sheet's name cannot be read, as in Excel.
     ''' </summary>
     Public Property Name As String
         Get
+            If Book Is Nothing Then Throw New System.Runtime.InteropServices.COMException("Object required", &H800A01A8)
             Return _name
         End Get
         Set(ByVal value As String)
@@ -149,7 +150,7 @@ Public Class Worksheet
     End Sub
 
     Friend Sub CheckInBook()
-        If Book Is Nothing Then Throw New InvalidOperationException("The sheet " & _name & " is in no workbook (deleted, or made with New).")
+        If Book Is Nothing Then Throw New InvalidOperationException("The sheet " & _name & " is in no workbook (deleted).")
         Book.CheckOpen()
     End Sub
 End Class
