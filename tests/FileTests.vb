@@ -4,8 +4,7 @@ Imports PCLASS_B001.pub
 
 ''' <summary>
 ''' clsTXml and clsTBinary: DataSets kept as XML and binary files, XML read by node, an XSL transform. Files go to a
-''' temporary folder; GetDsXml reads the web application's Temp folder (Server.MapPath("/Temp")) of a request built
-''' as in WebHelperTests.
+''' temporary folder.
 ''' </summary>
 Public Class FileTests
     Implements IDisposable
@@ -42,19 +41,12 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub XmlGetDsXmlReadsTheWebApplicationsTempFolder()
-        RunInWeb(AddressOf XmlGetDsXmlInWeb)
-    End Sub
-
-    Public Shared Sub XmlGetDsXmlInWeb()
-        NewContext(New StringWriter)
-        Dim strTemp As String = Path.Combine(AppFolder(), "Temp")
-        Directory.CreateDirectory(strTemp)
-        Dim strName As String = LibDb.Unique("ds") & ".xml"
-        Goods().WriteXml(Path.Combine(strTemp, strName))
+    Public Sub XmlGetDsXmlReadsWhatSaveDsXmlSaved()
         Dim x As New clsTXml
-        Assert.Equal("9900", x.GetDsXml(strName).Tables(0).Rows(0)("商品条码"))
-        Assert.Equal(2, x.GetDataViewXml(strName).Count)
+        x.sXmlPath = _folder
+        Assert.Equal("", x.SaveDsXml(Goods(), "spxx.xml"))
+        Assert.Equal("9900", x.GetDsXml("spxx.xml").Tables(0).Rows(0)("商品条码"))
+        Assert.Equal(2, x.GetDataViewXml("spxx.xml").Count)
         Assert.Null(x.GetDsXml("none.xml"))
     End Sub
 

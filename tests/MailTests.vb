@@ -41,6 +41,13 @@ Public Class MailTests
     End Sub
 
     <Fact>
+    Public Sub SendMailsNamesTheAddressesItCouldNotSendTo()
+        Dim a As String = LibDb.Unique("a") & "@shop.example"
+        Assert.Equal("nobody", New clsTMail().SendMails(a & ";nobody", "boss@shop.example", "通知", "盘点"))
+        Assert.NotNull(Received(a))
+    End Sub
+
+    <Fact>
     Public Sub IsValidEmailTellsAddressesFromOtherText()
         Dim m As New clsTMail
         Assert.True(m.IsValidEmail("boss@shop.net"))
@@ -75,9 +82,11 @@ Public Class MailTests
             m.Subject = "月报"
             m.Body = "见附件"
             Assert.True(m.AddRecipient("boss@shop.example"))
+            Assert.True(m.AddRecipient("clerk@shop.example"))
             m.AddAttachment(strFile, "cid1")
             Dim s As String = m.ToString()
-            Assert.Contains("TO:boss@shop.example<boss@shop.example>" & vbCrLf, s)
+            ' The second address goes on a folded line of the same header.
+            Assert.Contains("TO:boss@shop.example<boss@shop.example>," & vbCrLf & " clerk@shop.example<clerk@shop.example>" & vbCrLf, s)
             Assert.Contains("Subject:=?GB2312?B?" & Base64Me.Encode("月报") & "?=", s)
             Assert.Contains("Content-Type: multipart/related;", s)
             Assert.Contains("Content-ID: <cid1>", s)

@@ -185,7 +185,7 @@ Public Class WebHelperTests
         Dim c As New clsTComm
         c.VisitsAdd(app, 0)
         Dim iBefore As Integer = CInt(app("Vistors"))
-        c.VisitsAdd(app, 3)
+        Assert.Equal(iBefore + 3, c.VisitsAdd(app, 3))
         Assert.Equal(iBefore + 3, CInt(app("Vistors")))
     End Sub
 

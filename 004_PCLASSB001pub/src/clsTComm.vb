@@ -224,6 +224,7 @@ Public Class clsTComm
             appMain.Add("Vistors", xtot)
         End If
         appMain("Vistors") = appMain("Vistors") + iCount
+        VisitsAdd = appMain("Vistors")
         appMain.UnLock()
 
     End Function

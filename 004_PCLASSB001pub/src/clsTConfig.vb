@@ -76,7 +76,8 @@ Public Class clsTConfig
                 Return ""
             End If
         Catch exc As Exception
-            Return ""
+            '已读到的值照样返回(如配置文件只读,保存失败时)
+            Return strvalue & ""
         End Try
 
     End Function

@@ -48,7 +48,7 @@ Public Class clsTMail
         For [iS] = 0 To iTotal - 1
             strAddress = aryMails([iS])
             Try
-                SendMail(strAddress, MailFrom, sSubject, sBody)
+                If strAddress <> "" AndAlso SendMail(strAddress, MailFrom, sSubject, sBody) <> "发送成功" Then strError = strError & strAddress & ","
             Catch ex As IndexOutOfRangeException
                 strError = strError & strAddress & ","
             End Try

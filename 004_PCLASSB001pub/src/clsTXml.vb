@@ -37,7 +37,7 @@ Public Class clsTXml
     Public Function GetDsXml(ByVal sFileName As String) As DataSet
         Dim ds As New DataSet
         Dim Path As String
-        Path = System.Web.HttpContext.Current.Server.MapPath("/Temp") & "\" & sFileName   '获取XML文件的路径
+        Path = sXmlPath & sFileName   '获取XML文件的路径,与保存时同一个文件夹
         If System.IO.File.Exists(Path) Then    '如果文件存在才执行下列代码
             Try
                 ds.ReadXml(Path)      '因为文件存在时,它执行Try部分

@@ -378,7 +378,7 @@ Public Class clsTMailMe
             Dim AttachmentStream As IO.FileStream
             Try
                 'The AttachmentStream can be any ReadableStream. 
-                AttachmentStream = New IO.FileStream(path, IO.FileMode.Open)
+                AttachmentStream = New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
             Catch ex As Exception
                 Return "error no file!"
             End Try
@@ -523,25 +523,25 @@ Public Class clsTMailMe
         If Recipient.Count > 0 Then
             r = r & "TO:"
             For Each temp In Recipient
-                r = r & temp & "<" & temp & ">," & vbCrLf
+                r = r & temp & "<" & temp & ">," & vbCrLf & " "
             Next
-            r = r.Substring(0, r.Length - 3) & vbCrLf
+            r = r.Substring(0, r.Length - 4) & vbCrLf
         End If
 
         If RecipientCC.Count > 0 Then
             r = r & "CC:"
             For Each temp In RecipientCC
-                r = r & temp & "<" & temp & ">," & vbCrLf
+                r = r & temp & "<" & temp & ">," & vbCrLf & " "
             Next
-            r = r.Substring(0, r.Length - 3) & vbCrLf
+            r = r.Substring(0, r.Length - 4) & vbCrLf
         End If
 
         If RecipientBCC.Count > 0 Then
             r = r & "BCC:"
             For Each temp In RecipientBCC
-                r = r & temp & "<" & temp & ">," & vbCrLf
+                r = r & temp & "<" & temp & ">," & vbCrLf & " "
             Next
-            r = r.Substring(0, r.Length - 3) & vbCrLf
+            r = r.Substring(0, r.Length - 4) & vbCrLf
         End If
 
         If Charset = "" Then
