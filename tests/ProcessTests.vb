@@ -60,7 +60,7 @@ Public Class ProcessTests
     <Fact>
     Public Sub KillExcelSinceATimeSparesOlderExcels()
         ' The test "started less than a second before" was Or'ed with TimeSpan.Milliseconds < 1000, always true, so
-        ' every Excel was killed; mended to And.
+        ' every Excel was killed; mended to And, and to TotalMilliseconds (KillExcelSinceATimeSparesExcelsStartedLater).
         Dim older As Process = Start("EXCEL")
         Threading.Thread.Sleep(2500)
         Dim dStart As Date = Date.Now
