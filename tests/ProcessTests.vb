@@ -60,7 +60,7 @@ Public Class ProcessTests
     <Fact>
     Public Sub KillExcelSinceATimeSparesOlderExcels()
         ' The test "started less than a second before" was Or'ed with TimeSpan.Milliseconds < 1000, always true, so
-        ' every Excel was killed; mended to And.
+        ' every Excel was killed; mended to And, and to TotalMilliseconds (KillExcelSinceATimeSparesExcelsStartedLater).
         Dim older As Process = Start("EXCEL")
         Threading.Thread.Sleep(2500)
         Dim dStart As Date = Date.Now
@@ -69,5 +69,32 @@ Public Class ProcessTests
         Assert.Equal(1, New clsTProcess().KillExcel(dStart))
         Assert.True(newer.WaitForExit(5000))
         Assert.False(older.HasExited)
+    End Sub
+
+    <Fact>
+    Public Sub KillExcelSinceATimeSparesExcelsStartedLater()
+        Dim dStart As Date = Date.Now
+        Dim ours As Process = Start("EXCEL")
+        Threading.Thread.Sleep(1500)
+        Dim later As Process = Start("EXCEL")
+        Threading.Thread.Sleep(300)
+        Assert.Equal(1, New clsTProcess().KillExcel(dStart))
+        Assert.True(ours.WaitForExit(5000))
+        Assert.False(later.HasExited)
+    End Sub
+
+    <Fact>
+    Public Sub DisposeExcelEndsOnlyTheExcelStartedWithTheSheet()
+        Dim older As Process = Start("EXCEL")
+        Threading.Thread.Sleep(1500)
+        Dim excel As New clsTExcel With {.dStartTime = Date.Now}
+        Dim ours As Process = Start("EXCEL")
+        Threading.Thread.Sleep(1500)
+        Dim later As Process = Start("EXCEL")
+        Threading.Thread.Sleep(300)
+        Assert.Equal(1, excel.DisposeExcel())
+        Assert.True(ours.WaitForExit(5000))
+        Assert.False(older.HasExited)
+        Assert.False(later.HasExited)
     End Sub
 End Class
