@@ -91,4 +91,69 @@ Public Class FileTests
         Assert.Equal(12, t.Rows(0)("数量"))
         Assert.Equal(New DateTime(2026, 3, 4, 5, 6, 7), t.Rows(0)("操作时间"))
     End Sub
+
+    <Fact>
+    Public Sub BinaryReadsBackDataSetsOnly()
+        Dim b As New clsTBinary
+        Assert.IsType(Of DataTable)(b.Deserialize(b.Serialize(Goods().Tables(0))))
+        Assert.Null(b.Bin2DataSet(b.DataSet2Bin(New ArrayList From {"9900"})))
+    End Sub
+
+    ''' <summary>A table of these column types and rows, written to a fixed-length file with these field lengths and read back.</summary>
+    Private Function BinFile(ByVal types() As Type, ByVal lengths() As Integer, ParamArray rows As Object()()) As DataTable
+        Dim t As DataTable = New DataSet().Tables.Add("t")
+        Dim fields As New Hashtable, fieldLengths As New Hashtable
+        For j As Integer = 0 To types.Length - 1
+            t.Columns.Add("c" & j, types(j))
+            fields(j) = "c" & j
+            fieldLengths(j) = lengths(j)
+        Next
+        For Each r As Object() In rows
+            t.Rows.Add(r)
+        Next
+        Dim b As New clsTBinary
+        b.GetDatasetToBinFile(_folder & "t.bin", t.DataSet, fields, fieldLengths)
+        t.Rows.Clear()
+        Return b.GetBinFileToDataset(_folder & "t.bin", t.DataSet, fields, fieldLengths).Tables(0)
+    End Function
+
+    <Fact>
+    Public Sub BinaryFileFillsAShortStringToItsField()
+        Dim t As DataTable = BinFile({GetType(String), GetType(Integer)}, {4, 4}, New Object() {"99", 5}, New Object() {"9901", 6})
+        Assert.Equal(2, t.Rows.Count)
+        Assert.Equal("99", t.Rows(0)(0))
+        Assert.Equal(6, t.Rows(1)(1))
+    End Sub
+
+    <Fact>
+    Public Sub BinaryFileKeepsChineseText()
+        Assert.Equal("矿泉水", BinFile({GetType(String)}, {9}, New Object() {"矿泉水"}).Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub BinaryFileRewrittenHoldsOnlyTheNewRows()
+        BinFile({GetType(Integer)}, {4}, New Object() {1}, New Object() {2})
+        Assert.Equal(1, BinFile({GetType(Integer)}, {4}, New Object() {3}).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub BinaryFileWritesANullField()
+        Dim t As DataTable = BinFile({GetType(String), GetType(Integer)}, {4, 4}, New Object() {DBNull.Value, 7}, New Object() {"ab", DBNull.Value})
+        Assert.Equal(7, t.Rows(0)(1))
+        Assert.Equal("ab", t.Rows(1)(0))
+    End Sub
+
+    <Fact>
+    Public Sub BinaryFileKeepsDecimals()
+        Dim t As DataTable = BinFile({GetType(Decimal)}, {8}, New Object() {1.5D}, New Object() {123456789012.25D})
+        Assert.Equal(1.5D, t.Rows(0)(0))
+        Assert.Equal(123456789012.25D, t.Rows(1)(0))
+    End Sub
+
+    <Fact>
+    Public Sub BinaryFileReadsADoubleField()
+        Dim t As DataTable = BinFile({GetType(Double), GetType(Integer)}, {8, 4}, New Object() {2.5, 7})
+        Assert.Equal(2.5, t.Rows(0)(0))
+        Assert.Equal(7, t.Rows(0)(1))
+    End Sub
 End Class

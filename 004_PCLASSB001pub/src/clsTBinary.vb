@@ -35,12 +35,26 @@ Public Class clsTBinary
         Try
             Dim strm As New MemoryStream(byteIn)
             Dim serializer As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            serializer.Binder = New DataSetBinder
             Dim objRet As Object = serializer.Deserialize(strm)
             Return objRet
         Catch ex As Exception
             Return Nothing
         End Try
     End Function
+    ''' <summary>
+    ''' 只允许还原数据集、数据表(及其派生类)和它们序列化时所带的版本号
+    ''' </summary>
+    Private Class DataSetBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = Type.GetType(typeName & ", " & assemblyName)
+            If t Is Nothing OrElse Not (GetType(DataSet).IsAssignableFrom(t) OrElse GetType(DataTable).IsAssignableFrom(t) OrElse t Is GetType(Version)) Then
+                Throw New System.Runtime.Serialization.SerializationException(typeName)
+            End If
+            Return t
+        End Function
+    End Class
     Public Function DataSet2Bin(ByVal datasetIn As Object) As Byte()
         Return Serialize(datasetIn)
     End Function
@@ -58,7 +72,7 @@ Public Class clsTBinary
         Dim blc As Boolean()
         ' encoder for strings, may be scurrent encoding or Unicode 
         Dim ec As UTF8Encoding = New UTF8Encoding
-        Dim writer As New FileStream(strFileName, FileMode.OpenOrCreate)
+        Dim writer As New FileStream(strFileName, FileMode.Create)
         Dim dr As DataRow
         For i As Integer = 0 To dsIn.Tables(0).Rows.Count - 1
             dr = dsIn.Tables(0).Rows(i)
@@ -66,16 +80,19 @@ Public Class clsTBinary
                 val = dr.Item(hasFields(j))
                 If val.GetType Is Type.GetType("System.String") Then
                     str = CType(val, String)
-                    Dim s0 As Char() = New Char(CInt(hasFieldsLen(j))) {}
-                    s0 = str.ToCharArray
-                    For len1 = 0 To s0.Length - 1
-                        bytes = System.BitConverter.GetBytes(CType(s0(len1), Char))
-                        writer.Write(bytes, 0, 1)
-                    Next
+                    Dim s0 As Byte() = New Byte(CInt(hasFieldsLen(j)) - 1) {}
+                    bytes = ec.GetBytes(str)
+                    Array.Copy(bytes, s0, Min(bytes.Length, s0.Length))
+                    writer.Write(s0, 0, s0.Length)
                 ElseIf val.GetType() Is Type.GetType("System.DateTime") Then
                     d = val
                     bytes = System.BitConverter.GetBytes(CType(d.ToOADate(), [Double]))
                     writer.Write(bytes, 0, bytes.Length)
+                ElseIf val.GetType() Is Type.GetType("System.Decimal") Then
+                    bytes = System.BitConverter.GetBytes(CType(val, [Double]))
+                    writer.Write(bytes, 0, bytes.Length)
+                ElseIf val Is DBNull.Value Then
+                    writer.Write(New Byte(CInt(hasFieldsLen(j)) - 1) {}, 0, hasFieldsLen(j))
                 Else
                     b2 = System.BitConverter.GetBytes(val)
                     writer.Write(b2, 0, hasFieldsLen(j))
@@ -104,19 +121,15 @@ Public Class clsTBinary
             For j As Integer = 0 To hasFields.Count - 1
                 dc = dsIn.Tables(0).Columns.Item(hasFields(j))
                 If dc.DataType.Name = "String" Then
-                    Dim cs(hasFieldsLen(j) - 1) As Char
-                    For s = 0 To CType(hasFieldsLen(j) - 1, Integer)
-                        b2 = New Byte(1) {}
-                        len = reader.Read(b2, 0, 1)
-                        cs(s) = System.BitConverter.ToChar(b2, 0)
-                    Next
-                    val = String.Concat(New String() {New String(cs)})
+                    Dim cs(hasFieldsLen(j) - 1) As Byte
+                    len = reader.Read(cs, 0, cs.Length)
+                    val = ec.GetString(cs).TrimEnd(ChrW(0))
                 ElseIf dc.DataType.Name = "DateTime" Then
                     len = reader.Read(bytes, 0, hasFieldsLen(j))
                     val = DateTime.FromOADate(System.BitConverter.ToDouble(bytes, 0))
                 ElseIf dc.DataType.Name = "Decimal" Then
                     len = reader.Read(bytes, 0, hasFieldsLen(j))
-                    val = BitConverter.ToInt32(bytes, 0)
+                    val = CType(BitConverter.ToDouble(bytes, 0), Decimal)
                 ElseIf dc.DataType.Name = "Int16" Then
                     len = reader.Read(bytes, 0, hasFieldsLen(j))
                     val = BitConverter.ToInt16(bytes, 0)
@@ -129,7 +142,15 @@ Public Class clsTBinary
                 ElseIf dc.DataType.Name = "Boolean" Then
                     len = reader.Read(bytes, 0, hasFieldsLen(j))
                     val = BitConverter.ToBoolean(bytes, 0)
+                ElseIf dc.DataType.Name = "Double" Then
+                    len = reader.Read(bytes, 0, hasFieldsLen(j))
+                    val = BitConverter.ToDouble(bytes, 0)
+                ElseIf dc.DataType.Name = "Single" Then
+                    len = reader.Read(bytes, 0, hasFieldsLen(j))
+                    val = BitConverter.ToSingle(bytes, 0)
                 Else
+                    len = reader.Read(bytes, 0, hasFieldsLen(j))
+                    val = DBNull.Value
                 End If
                 dr.Item(hasFields(j)) = val
             Next
