@@ -40,6 +40,26 @@ Public Class DataExtraTests
     End Sub
 
     <Fact>
+    Public Sub SqlGetTopNDsAndGetDsLeaveTheAdaptersQuery()
+        Dim s As clsTSql = Sql()
+        Dim dap As New SqlDataAdapter("select 商品条码 from 商品信息", New SqlConnection)
+        For i As Integer = 1 To 2
+            Assert.Equal(3, s.GetTopNDs(dap.SelectCommand.Connection, dap, New DataSet, 3, "所属类别='文具办公'").Tables(0).Rows.Count)
+        Next
+        Assert.Null(s.GetDs(dap.SelectCommand.Connection, dap, New DataSet, "没有的列=1"))
+        Assert.Equal("select 商品条码 from 商品信息", dap.SelectCommand.CommandText)
+    End Sub
+
+    <Fact>
+    Public Sub TopNKeepsTheQuerysText()
+        Dim strSql As String = "select 'ml' as 单位, 商品名称 from 商品信息 where 商品条码='99001'"
+        Assert.Equal("ml", Sql().GetTopNDataSet(strSql, "商品信息", 5).Tables(0).Rows(0)("单位"))
+        Using f As New TempMdb
+            Assert.Equal("ml", f.Mdb().GetTopNDataSet(strSql, "商品信息", 5).Tables(0).Rows(0)("单位"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SqlGetKeyValuesGivesTheColumnAsStrings()
         Dim a As Array = Sql().GetKeyValues("参数表 where CS_TypeName='商品类别'", "CS_ParaName")
         Assert.Contains("食品饮料", a.Cast(Of String))
@@ -81,9 +101,12 @@ Public Class DataExtraTests
     End Sub
 
     <Fact>
-    Public Sub SqlInAAndInBGivesTheKeysOfBThatAHas()
-        Dim ds As DataSet = New clsTSql().InA_AndInB(Keyed("1", "2", "3"), Keyed("2", "4", "3"))
+    Public Sub SqlInAAndInBGivesTheRowsOfAThatBHas()
+        Dim dsB As DataSet = Keyed("2", "4", "3")
+        dsB.Tables(0).Rows(0)(1) = "B的名称"
+        Dim ds As DataSet = New clsTSql().InA_AndInB(Keyed("1", "2", "3"), dsB)
         Assert.Equal({"2", "3"}, ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+        Assert.Equal("品2", ds.Tables(0).Rows(0)(1))
     End Sub
 
     <Fact>
@@ -108,6 +131,21 @@ Public Class DataExtraTests
             ds.Tables(0).Rows(0)("商品名称") = "纯净水"
             Assert.Same(ds, m.UpdateDs(cnn, dap, ds))
             Assert.Equal("纯净水", m.GetDataSet("select 商品名称 from 商品信息 where 商品条码='99001'", "t").Tables(0).Rows(0)(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MdbGetTopNDsAndGetDsLeaveTheAdaptersQuery()
+        Using f As New TempMdb
+            Dim m As clsTMdb = f.Mdb()
+            Dim other As New clsTMdb
+            Dim cnn = other.cnnData, dap = other.dapData
+            dap.SelectCommand.CommandText = "select 商品条码 from 商品信息"
+            For i As Integer = 1 To 2
+                Assert.Equal(2, m.GetTopNDs(cnn, dap, New DataSet, 2, "所属类别='食品饮料'").Tables(0).Rows.Count)
+            Next
+            Assert.Null(m.GetDs(cnn, dap, New DataSet, "没有的列=1"))
+            Assert.Equal(1, m.GetDs(cnn, dap, New DataSet, "商品条码='99001'").Tables(0).Rows.Count)
         End Using
     End Sub
 

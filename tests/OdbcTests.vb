@@ -36,10 +36,33 @@ Public Class OdbcTests
         Dim d As New clsTData
         Dim strId As String = LibDb.Unique("RY")
         d.UpdateTable("insert into 员工信息 (员工ID, 姓名, 权限级别) values ('" & strId & "', '张三', '1')")
+        ' The operators first: GetRYXXDataView fills the same table name, 操作员.
+        Assert.NotNull(d.GetCZYDataView(""))
         Dim v As DataView = d.GetRYXXDataView("员工ID='" & strId & "'", "员工ID, 姓名")
         Assert.Equal(1, v.Count)
         Assert.Equal(2, v.Table.Columns.Count)
         Assert.Equal("张三", v(0)("姓名"))
+    End Sub
+
+    <Fact>
+    Public Sub DataGetDataViewOfAnotherSourceLeavesTheDsn()
+        Dim d As New clsTData
+        Dim strType As String = LibDb.Unique("性别")
+        d.UpdateTable("insert into 代码表 (类型, 代码, 名称) values ('" & strType & "', '1', '男')")
+        ' The local server stand-in, through the same driver.
+        Dim strLocal As String = "Driver=FreeTDS;Server=127.0.0.1;Port=14331;TDS_Version=7.4;Database=ydsale;UID=u;PWD=p"
+        Assert.NotNull(d.GetDataView(strLocal, "select * from 参数表", "参数表"))
+        Assert.Equal("男", d.GetDMBDataView(strType)(0)("名称"))
+    End Sub
+
+    <Fact>
+    Public Sub OdbcGetDsAfterAFailedFilterReadsAgain()
+        Dim o As New clsTOdbc
+        o.cnnData.ConnectionString = Dsn
+        Dim cnn As New OdbcConnection
+        Dim dap As New OdbcDataAdapter("select CS_ParaName from 参数表", cnn)
+        Assert.Null(o.GetDs(cnn, dap, New DataSet, "没有的列=1"))
+        Assert.True(o.GetDs(cnn, dap, New DataSet, "CS_TypeName='商品类别'").Tables(0).Rows.Count >= 3)
     End Sub
 
     <Fact>

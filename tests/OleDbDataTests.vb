@@ -23,6 +23,7 @@ Public Class OleDbDataTests
             Assert.True(ds.Tables("参数表").Rows.Count > 0)
             Dim v As DataView = d.GetDataView("select * from 参数表 where CS_TypeName='商品类别'", "参数表")
             Assert.Contains("食品饮料", v.Cast(Of DataRowView).Select(Function(r) CStr(r("CS_ParaName"))))
+            Assert.Equal(1, d.GetDataView("select CS_Memo from 参数表", "参数表").Table.Columns.Count)
         End Using
     End Sub
 
@@ -66,6 +67,20 @@ Public Class OleDbDataTests
             Dim bytes As Byte() = d.GetBinaryDs(other.cnnData, other.dapData, New DataSet, "商品条码='99001'")
             Dim ds As DataSet = CType(New clsTBinary().Bin2DataSet(bytes), DataSet)
             Assert.Equal("矿泉水", ds.Tables(0).Rows(0)("商品名称"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AccessGetDsAndGetBinaryDsAfterAFailedFilterReadAgain()
+        Using mdb As New TempMdb
+            Dim d As New clsTOleDbData
+            d.ConnToAccess(mdb.MdbPath, "admin", "")
+            Dim other As New clsTOleDbData
+            other.dapData.SelectCommand.CommandText = "select * from 商品信息"
+            Assert.Null(d.GetDs(other.cnnData, other.dapData, New DataSet, "没有的列=1"))
+            Assert.Equal(1, d.GetDs(other.cnnData, other.dapData, New DataSet, "商品条码='99001'").Tables(0).Rows.Count)
+            Assert.Null(d.GetBinaryDs(other.cnnData, other.dapData, New DataSet, "没有的列=1"))
+            Assert.NotNull(d.GetBinaryDs(other.cnnData, other.dapData, New DataSet, "商品条码='99001'"))
         End Using
     End Sub
 

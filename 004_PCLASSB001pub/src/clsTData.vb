@@ -75,7 +75,7 @@ Public Class clsTData
                                 ByVal strTable As String) As DataView
         Dim rvReturn As New DataView
         dapWtfk.SelectCommand.CommandText = strSQL
-        dsTemp.Clear()
+        dsTemp.Reset()
         Try
             cnnWtfk.Open()
             dapWtfk.Fill(dsTemp, strTable)
@@ -106,9 +106,10 @@ Public Class clsTData
                                 ByVal strSQL As String, _
                                 ByVal strTable As String) As DataView
         Dim rvReturn As New DataView
+        Dim strOldConn As String = cnnWtfk.ConnectionString
         cnnWtfk.ConnectionString = strConn
         dapWtfk.SelectCommand.CommandText = strSQL
-        dsTemp.Clear()
+        dsTemp.Reset()
         Try
             cnnWtfk.Open()
             dapWtfk.Fill(dsTemp, strTable)
@@ -117,6 +118,8 @@ Public Class clsTData
             rvReturn = Nothing
         Finally
             cnnWtfk.Close()
+            '恢复原来的连接语句,其它函数仍用原来的数据库
+            cnnWtfk.ConnectionString = strOldConn
         End Try
         Return rvReturn
     End Function

@@ -62,7 +62,7 @@ Public Class clsTMdb
     End Function
 
     Public Function GetTopNDataSet(ByVal strSQL As String, ByVal strTable As String, ByVal TopN As Integer) As DataSet
-        If TopN > 0 Then strSQL = strSQL.ToUpper.Replace("SELECT", "SELECT TOP " & TopN.ToString)
+        If TopN > 0 Then strSQL = New System.Text.RegularExpressions.Regex("SELECT", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Replace(strSQL, "$0 TOP " & TopN.ToString, 1)
         Return GetDataSet(strSQL, strTable)
     End Function
 
@@ -105,13 +105,13 @@ Public Class clsTMdb
             cnnIn.Open()
 
             dapIn.Fill(dsIn)
-            dapIn.SelectCommand.CommandText = strSQL
             Return dsIn
 
         Catch e As Exception
             Return Nothing
         Finally
             cnnIn.Close()
+            dapIn.SelectCommand.CommandText = strSQL
 
         End Try
 
@@ -126,8 +126,9 @@ Public Class clsTMdb
         End If
 
         strSQL = dapIn.SelectCommand.CommandText
+        Dim strSaveSQL As String = strSQL
         If TopN > 0 Then '如果topN大于0则取前TopN条记录
-            strSQL = strSQL.ToUpper.Replace("SELECT", "SELECT TOP " & TopN.ToString)
+            strSQL = New System.Text.RegularExpressions.Regex("SELECT", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Replace(strSQL, "$0 TOP " & TopN.ToString, 1)
         End If
         If Not strWhere = "" Then
             strSQL = strSQL & " where " & strWhere
@@ -138,13 +139,13 @@ Public Class clsTMdb
             cnnIn.Open()
 
             dapIn.Fill(dsIn)
-            dapIn.SelectCommand.CommandText = strSQL
             Return dsIn
 
         Catch e As Exception
             Return Nothing
         Finally
             cnnIn.Close()
+            dapIn.SelectCommand.CommandText = strSaveSQL
 
         End Try
 

@@ -104,13 +104,13 @@ Public Class clsTOdbc
             cnnIn.Open()
 
             dapIn.Fill(dsIn)
-            dapIn.SelectCommand.CommandText = strSQL
             Return dsIn
 
         Catch e As Exception
             Return Nothing
         Finally
             cnnIn.Close()
+            dapIn.SelectCommand.CommandText = strSQL
 
         End Try
 

@@ -67,7 +67,7 @@ Public Class clsTOleDbData
         End If
 
         dapData.SelectCommand.CommandText = strSQL
-        dsTemp.Clear()
+        dsTemp.Reset()
         Try
             cnnData.Open()
             dapData.Fill(dsTemp, strTable)
@@ -297,12 +297,12 @@ Public Class clsTOleDbData
         Try
             cnnIn.Open()
             dapIn.Fill(dsIn)
-            dapIn.SelectCommand.CommandText = strSelTbl '恢复原来的命令语句，已备后继调用
             GetDs = dsIn
         Catch ex As Exception
             GetDs = Nothing
         Finally
             cnnIn.Close()
+            dapIn.SelectCommand.CommandText = strSelTbl '恢复原来的命令语句，已备后继调用
         End Try
 
     End Function
@@ -325,7 +325,6 @@ Public Class clsTOleDbData
             Dim msData As System.IO.MemoryStream
             cnnIn.Open()
             dapIn.Fill(dsIn)
-            dapIn.SelectCommand.CommandText = strSelTbl '恢复原来的命令语句，已备后继调用
 
             msData = New MemoryStream()
             binF = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
@@ -336,6 +335,7 @@ Public Class clsTOleDbData
             GetBinaryDs = Nothing
         Finally
             cnnIn.Close()
+            dapIn.SelectCommand.CommandText = strSelTbl '恢复原来的命令语句，已备后继调用
         End Try
 
     End Function

@@ -47,7 +47,7 @@ Public Class clsTSql
     Public Function GetTopNDataSet(ByVal strSQL As String, ByVal strTable As String, ByVal TopN As Integer) As DataSet
         Dim ds As New DataSet
         If cnnData.ConnectionString = "" Then Exit Function
-        If TopN > 0 Then strSQL = strSQL.ToUpper.Replace("SELECT", "SELECT TOP " & TopN.ToString)
+        If TopN > 0 Then strSQL = New System.Text.RegularExpressions.Regex("SELECT", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Replace(strSQL, "$0 TOP " & TopN.ToString, 1)
         dapData.SelectCommand.CommandText = strSQL
         ds.Clear()
         Try
@@ -89,13 +89,13 @@ Public Class clsTSql
         Try
             cnnIn.Open()
             dapIn.Fill(dsIn)
-            dapIn.SelectCommand.CommandText = strSaveSQL
             Return dsIn
             '转换成DataSet
         Catch ex As Exception
             Return Nothing
         Finally
             cnnIn.Close()
+            dapIn.SelectCommand.CommandText = strSaveSQL
         End Try
     End Function
     '按指定的Topnn个数,从数据库中读取一个DataSet
@@ -103,21 +103,22 @@ Public Class clsTSql
         If cnnData.ConnectionString <> "" Then cnnIn.ConnectionString = cnnData.ConnectionString
         Dim strSaveSQL As String
         strSaveSQL = dapIn.SelectCommand.CommandText
-        If TopN > 0 Then strSaveSQL = strSaveSQL.ToUpper.Replace("SELECT", "SELECT TOP " & TopN.ToString)
+        Dim strSQL As String = strSaveSQL
+        If TopN > 0 Then strSQL = New System.Text.RegularExpressions.Regex("SELECT", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Replace(strSQL, "$0 TOP " & TopN.ToString, 1)
         If strWhere <> "" Then
-            strSaveSQL = strSaveSQL & " where " & strWhere
+            strSQL = strSQL & " where " & strWhere
         End If
         Try
-            dapIn.SelectCommand.CommandText = strSaveSQL
+            dapIn.SelectCommand.CommandText = strSQL
             cnnIn.Open()
             dapIn.Fill(dsIn)
-            dapIn.SelectCommand.CommandText = strSaveSQL
             Return dsIn
             '转换成DataSet
         Catch ex As Exception
             Return Nothing
         Finally
             cnnIn.Close()
+            dapIn.SelectCommand.CommandText = strSaveSQL
         End Try
     End Function
     '更新数据到数据库
@@ -340,12 +341,13 @@ Public Class clsTSql
     '返回大DS中存在小DS中的行,源于from Big DS 与 小DS 主键相等取回大DS存在的行
     Function InA_AndInB(ByVal dsA As DataSet, ByVal dsB As DataSet) As DataSet
         Dim dsC As New DataSet
-        dsC = dsB.Copy
+        dsC = dsA.Copy
         dsC.Tables(0).Rows.Clear()
         Dim iFor As Integer
         Dim irows As Integer = dsB.Tables(0).Rows.Count
         For iFor = 0 To irows - 1
-            If Not IsNothing(dsA.Tables(0).Rows.Find(dsB.Tables(0).Rows(iFor).Item(0))) Then dsC.Tables(0).Rows.Add(dsB.Tables(0).Rows(iFor).Item(0))
+            Dim rowA As DataRow = dsA.Tables(0).Rows.Find(dsB.Tables(0).Rows(iFor).Item(0))
+            If Not IsNothing(rowA) Then dsC.Tables(0).Rows.Add(rowA.ItemArray)
         Next
         Return dsC
     End Function
