@@ -71,9 +71,10 @@ Public Class WebTests
 
     <Fact>
     Public Sub DataReadsOperatorsEmployeesAndCodesOverOdbc()
-        ' One clsTData a read: each instance fills one DataSet, and its employee read goes into a table named 操作员.
-        Assert.Equal("admin", New DCLASS_001.pub.clsTData().GetCZYDataView("CZ_ID='A001'")(0)("CZ_Password"))
-        Dim v As DataView = New DCLASS_001.pub.clsTData().GetRYXXDataView("权限级别='系统管理员'", "员工ID,姓名")
+        ' One clsTData for both reads: its employee read goes into the same table name, 操作员, and shows only its own fields.
+        Dim d As New DCLASS_001.pub.clsTData
+        Assert.Equal("admin", d.GetCZYDataView("CZ_ID='A001'")(0)("CZ_Password"))
+        Dim v As DataView = d.GetRYXXDataView("权限级别='系统管理员'", "员工ID,姓名")
         Assert.Equal({"员工ID", "姓名"}, v.Table.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray())
         Assert.Contains("王管理", v.Cast(Of DataRowView).Select(Function(r) CStr(r("姓名"))))
         Assert.Equal({"个", "瓶", "盒", "千克"}, New DCLASS_001.pub.clsTData().GetCSBDataView("计量单位").Cast(Of DataRowView).Select(Function(r) CStr(r("CS_ParaName"))).ToArray())

@@ -37,7 +37,7 @@ Public Class clsTData
         Dim dv As DataView
         dv = New DataView
         dapWtfk.SelectCommand.CommandText = strSQL
-        Me.dsTemp.Clear()
+        Me.dsTemp.Reset()
         Try
             cnnWtfk.Open()
             dapWtfk.Fill(dsTemp, strTable)
@@ -55,9 +55,10 @@ Public Class clsTData
     Public Function GetDataView(ByVal strConn As String, ByVal strSQL As String, ByVal strTable As String) As DataView
         Dim dv As DataView
         dv = New DataView
+        Dim strOldConn As String = cnnWtfk.ConnectionString
         cnnWtfk.ConnectionString = strConn
         dapWtfk.SelectCommand.CommandText = strSQL
-        Me.dsTemp.Clear()
+        Me.dsTemp.Reset()
         Try
             cnnWtfk.Open()
             dapWtfk.Fill(dsTemp, strTable)
@@ -67,6 +68,8 @@ Public Class clsTData
             dv = Nothing
         Finally
             cnnWtfk.Close()
+            '恢复原来的连接语句,其它函数仍用原来的数据库
+            cnnWtfk.ConnectionString = strOldConn
         End Try
         Return dv
     End Function
