@@ -89,6 +89,9 @@ Public Class CsbTests
         Assert.Single(rows)
         Assert.Equal("02", rows(0)("CS_ParaCode"))
         Assert.Equal(0, c.DeleteCsb(strType, "01"))
+        ' By its CS_ID alone.
+        Assert.Equal(1, c.DeleteCsb(CDec(rows(0)("CS_ID")).ToString()))
+        Assert.Empty(Listed(c, strType))
     End Sub
 
     <Fact>

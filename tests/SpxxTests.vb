@@ -106,11 +106,25 @@ Public Class SpxxTests
         Assert.Equal(0, sp.GetLocalSpxxFindByBarCode(New dsSpxx, goods.商品条码).商品信息.Rows.Count)
         Assert.Equal(0, sp.DelSpxx(goods.操作ID))
     End Sub
+
+    <Fact>
+    Public Sub AUserWithoutNameOrGroupLogsIn()
+        ' clsTUsers: a USERS row with only its ID and password.
+        Dim u As New clsTUsers
+        u.init(EnumDbType.SqlServer, LibDb.Remote())
+        Dim strId As String = LibDb.Unique("U")
+        Assert.Equal(1, LibDb.Remote().ExecuteSQL("insert into USERS (USER_ID, USER_PWD) values ('" & strId & "', 'pw1')"))
+        Dim stru As New clsTUsers.struUser
+        Assert.False(u.CheckPass(stru, strId, "pw2"))
+        Assert.True(u.CheckPass(stru, strId, "pw1"))
+        Assert.Equal(strId, stru.strID)
+        Assert.Equal("", stru.strName)
+    End Sub
 End Class
 
 ''' <summary>
 ''' clsTSpxx's stock (库存信息), purchases (商品采购) and sales (POS销售单/POS销售商品): on the remote server
-''' stand-in, and GetQryKcxx, which reads only in the Access mode, on a fresh ydsale.mdb.
+''' stand-in, and GetQryKcxx also on a fresh ydsale.mdb.
 ''' A purchase is filled as frmSetup_spcg fills it, a sale as 008's frmSP_POS (AddXsxx, AddNewRow, the
 ''' change dialog's discount, SaveXsxx) fills it.
 ''' </summary>
@@ -227,6 +241,59 @@ Public Class SpxxStockTests
         Assert.Equal(4D, CDec(tLines.Compute("sum(销售数量)", "")))
         Assert.Equal(13.6D, CDec(tLines.Compute("sum(销售总金额)", "")))
         Assert.Equal(3.2D, CDec(tLines.Select("销售数量=3")(0)("折后金额")))
+    End Sub
+
+    <Fact>
+    Public Sub TheLastPriceAndTheStockQueryFollowTheLatestPurchase()
+        Dim sp As clsTSpxx = SpxxTests.Spxx()
+        Dim goods As dsSpxx.商品信息Row = SpxxTests.NewGoods(LibDb.Unique("类别"), 4D)
+        Assert.Equal(1, sp.InsertSpxx(goods))
+        ' Two purchases whose older record was not retired (DelSpcg): the newer one's price is the last.
+        For Each dPrice As Decimal In {2.5D, 2.8D}
+            Dim dr As dsSpcg.商品采购Row = New dsSpcg().商品采购.NewRow
+            dr.操作ID = LibDb.NewCzid()
+            dr.门市编号 = 10009D
+            dr.参考进价 = dPrice
+            dr.上次进价 = 0D
+            dr.商品条码 = goods.操作ID
+            dr.数量 = 5
+            dr.操作员 = 10009D
+            dr.操作时间 = Now.ToString
+            Assert.Equal(1, sp.InsertSpcg(dr))
+        Next
+        Assert.Equal(2.8D, sp.GetSpcg_LastPrice(goods.操作ID))
+        ' frmCX_KCXX on the server: the current stock.
+        Dim t As DataTable = sp.GetQryKcxx(New DataSet, " and (a.删除标志=0) and (b.操作ID='" & goods.操作ID & "')").Tables("库存信息")
+        Assert.Equal(10, CInt(t.Rows(0)("库存数量")))
+    End Sub
+
+    ''' <summary>A connection whose queries fail (clsTSql.GetDataSet gives Nothing then) while its writes go through.</summary>
+    Public Class ReadsFail
+        Public Db As clsTSql = LibDb.Remote()
+        Public Function GetDataSet(ByVal strSql As String, ByVal strTable As String) As DataSet
+            Return Nothing
+        End Function
+        Public Function ExecuteSQL(ByVal strSql As String) As Integer
+            Return Db.ExecuteSQL(strSql)
+        End Function
+        Public Function InsertData(ByVal row As Object) As Integer
+            Return Db.InsertData(row)
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub AStockChangeWhoseStockCannotBeReadKeepsTheStock()
+        Dim sp As clsTSpxx = SpxxTests.Spxx()
+        Dim goods As dsSpxx.商品信息Row = SpxxTests.NewGoods(LibDb.Unique("类别"), 4D)
+        Assert.Equal(1, sp.InsertSpxx(goods))
+        Assert.Equal(1, Purchase(sp, goods, 10, 2.5D))
+        Dim spFail As New clsTSpxx
+        spFail.init(EnumDbType.SqlServer, New ReadsFail, LibDb.Remote())
+        Try
+            spFail.AddKcsl(2, "10009", goods.操作ID, -3D, 4D)
+        Catch ex As Exception
+        End Try
+        Assert.Equal(10, sp.GetCurKcsl("10009", goods.操作ID))
     End Sub
 
     <Fact>

@@ -97,7 +97,7 @@ Public Class clsTCsb
 	End Function
 	Function DeleteCsb(ByVal strCZID As String) As Integer
 		Dim strSql As String
-		strSql = "delete from  参数表 where CZ_ID='" & Replace(strCZID, "'", "''") & "'"
+		strSql = "delete from  参数表 where CS_ID='" & Replace(strCZID, "'", "''") & "'"
 		Return DataMe.ExecuteSQL(strSql)
 	End Function
 	Function DeleteCsb(ByVal strTypeCode As String, ByVal strParaCode As String) As Integer

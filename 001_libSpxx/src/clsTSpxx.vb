@@ -228,7 +228,7 @@ Public Class clsTSpxx
         Return dsSpcgIn
     End Function
     Public Function GetSpcg_LastPrice(ByVal strTmCode As String) As Decimal
-        Dim strSql As String = "select * from 商品采购 where  商品条码='" & Replace(strTmCode, "'", "''") & "' and 删除标志=0"
+        Dim strSql As String = "select * from 商品采购 where  商品条码='" & Replace(strTmCode, "'", "''") & "' and 删除标志=0 order by 操作ID desc"
         dsSpcg1.Clear()
         dsSpcg1.Merge(DataMe.GetDataSet(strSql, dsSpcg1.Tables(0).TableName))
         If dsSpcg1.商品采购.Rows.Count > 0 Then
@@ -342,9 +342,7 @@ Public Class clsTSpxx
         End If
         dsKcxxIn.Clear()
         Try
-            If DbType = pub.EnumDbType.Access Then
-                dsKcxxIn = DataMe.GetDataSet(strSql, "库存信息")
-            End If
+            dsKcxxIn = DataMe.GetDataSet(strSql, "库存信息")
             Return dsKcxxIn
         Catch ex As Exception
             Return dsKcxxIn
@@ -365,7 +363,7 @@ Public Class clsTSpxx
                 Return 0
             End If
         Catch ex As Exception
-            Return 0
+            Throw
         End Try
     End Function
     'iCause 库存信息变动原因

@@ -133,9 +133,9 @@ Public Class clsTUsers
                 user = ds.USERS(0)
                 With struUserIn
                 .strID = user.USER_ID
-                .strName = user.USER_NAME
-                .strDesc = user.USER_DESC
-                .strGroup = user.GROUP_NAME
+                .strName = If(user.IsUSER_NAMENull, "", user.USER_NAME)
+                .strDesc = If(user.IsUSER_DESCNull, "", user.USER_DESC)
+                .strGroup = If(user.IsGROUP_NAMENull, "", user.GROUP_NAME)
                 .strPwd = user.USER_PWD
                 If user.IsIS_ENABLENull Then
                     .bEnable = True
