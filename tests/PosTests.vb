@@ -612,9 +612,17 @@ Public Class PosTests
         Dim unlisted As dsSpxx.商品信息Row = SpxxTests.NewGoods(LibDb.Unique("类别"), 7D)
         Assert.Equal(1, Pos.LocalSpxx().InsertRemoteSpxx(unlisted))
 
+        ' The upload credits the member at the till once per goods uploaded (sp_add_grade: REMAIN 100 → 99).
+        Dim strMember As String = LibDb.Unique("会员")
+        Assert.Equal(1, LibDb.Remote().ExecuteSQL("insert into VVUSERS (VV_NAME, GRADE, REMAIN) values ('" & strMember & "', 0, 100)"))
+        Dim member As Decimal = CDec(PosHost.Remote("select VV_ID from VVUSERS where VV_NAME='" & strMember & "'")(0)(0))
+
         Dim seen As New Dictionary(Of String, Object)
         Dim answers As New List(Of UiDriver.Answer)
-        answers.Add(PosHost.InPos(Sub(f) PosHost.Press(f, Keys.F11)))
+        answers.Add(PosHost.InPos(Sub(f)
+                                      PosHost.PubValue(Of libReg.dsVVUser.VVUSERSRow)("gVvUserInfo").VV_ID = member
+                                      PosHost.Press(f, Keys.F11)
+                                  End Sub))
         answers.Add(UiDriver.Window(Of frmSP_SPXZ)(Sub(d)
                                                        Dim list As CheckedListBox = UiDriver.Find(Of CheckedListBox)(d, "CheckedListBox1")
                                                        Dim items As New List(Of String)
@@ -646,6 +654,7 @@ Public Class PosTests
         Assert.Equal(7D, CDec(Pos.Local("select 预设售价 from 商品信息 where 操作ID='" & unlisted.操作ID & "'")(0)(0)))
         Assert.Equal(onLocal.商品名称, CStr(PosHost.Remote("select 商品名称 from 商品信息 where 操作ID='" & onLocal.操作ID & "'")(0)(0)))
         Assert.Equal(onRemote.操作ID, seen("maxId"))
+        Assert.Equal(99, CInt(PosHost.Remote("select REMAIN from VVUSERS where VV_ID=" & member)(0)(0)))
     End Sub
 
     <Fact>
@@ -730,6 +739,28 @@ Public Class PosTests
         Assert.Equal(1, Pos.Local("select * from POS销售单 where 操作ID='" & seen("czid") & "'").Count)
         Assert.Equal(1, Pos.Local("select * from POS销售商品 where 销售操作ID='" & seen("czid") & "'").Count)
         Assert.Contains("流水号:" & seen("czid"), Pos.Lpt1Text())
+    End Sub
+
+    <Fact>
+    Public Sub ASaleThatCannotBeStoredIsShownAndStaysOpen()
+        ' ydsale.mdb without its receipt table: the sale's insert fails.
+        Pos.Db.Mdb().ExecuteSQL("drop table POS销售单")
+        Dim seen As New Dictionary(Of String, String)
+        Dim answers As New List(Of UiDriver.Answer)
+        answers.Add(PosHost.InPos(Sub(f)
+                                      PosHost.Scan(f, "99002")
+                                      PosHost.Press(f, Keys.F5)
+                                  End Sub))
+        answers.Add(UiDriver.Window(Of frmSP_POS_Pay)(Sub(d) PosHost.Press(d, Keys.F5)))
+        answers.Add(UiDriver.Message("销售单没有保存"))
+        answers.Add(PosHost.InPos(Sub(f)
+                                      seen("still") = Names(f)
+                                      PosHost.Press(f, Keys.Escape)
+                                  End Sub))
+        answers.Add(UiDriver.Message("确定退出POS系统?", DialogResult.Yes))
+        answers.Add(UiDriver.Message("所选商品没有保存,是否保存?", DialogResult.No))
+        Pos.Run(answers.ToArray())
+        Assert.Equal("纯牛奶", seen("still"))
     End Sub
 
     ''' <summary>A number without trailing zeros: 4.00 as "4", 1.50 as "1.5".</summary>

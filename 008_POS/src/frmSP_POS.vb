@@ -445,7 +445,7 @@ Public Class frmSP_POS
                 rowSpxs_t.操作时间 = Now.ToString
                 rowSpxs_t.销售日期 = Now.ToString '写入销售日期
                 rowSpxs_t.实付金额 = Decimal.Parse(frmPay.lblJe.Text, System.Globalization.NumberStyles.Currency)
-                sSpxx.InsertSpxs(dsSpxs1)
+                If sSpxx.InsertSpxs(dsSpxs1) <= 0 Then Throw New Exception("销售单没有保存")
                 If frmPay.cbxPrint.Checked Then
                     strprntstr = GetPrintStr(dsSpxs1)
                     sPrint.PrintString(strprntstr)
@@ -456,6 +456,10 @@ Public Class frmSP_POS
                 InitFaceData()   '初始化界面
 
             Catch ex As Exception
+                '销售单没有保存:仍为销售状态,收银员可重新付款
+                sbpStatus.Text = "销售状态:销售状态"
+                bSaleState = True
+                MsgBox("出错了:" & ex.Message, 16, "提示")
                 sFileLog.LogErr(Me.Name, gVvUserInfo.VV_ID, "", "SaveXsxx出错:" & ex.Message)
             End Try
 

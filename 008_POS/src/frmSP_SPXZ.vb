@@ -170,7 +170,7 @@ Public Class frmSP_SPXZ
                     MessageBox.Show("已完成数据上传！上传商品品种增加" & iCount.ToString & "条", "示例商城零售平台", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     pub.modPub.sConfig.SetConfigValue("SpxxUploadMaxId", (drSpxx.操作ID))
                     If pub.modPub.sVvUser.GetDbState > 0 Then
-                        While iCount >= 0
+                        While iCount > 0
                             pub.modPub.sVvUser.AddGrade(pub.modPub.gVvUserInfo.VV_ID)
                             iCount -= 1
                         End While

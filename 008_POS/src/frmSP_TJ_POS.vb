@@ -80,7 +80,7 @@ Public Class frmSP_TJ_POS
                 dgSpxs_d.DataMember = "POS销售商品"
             End If
         Catch ex As Exception
-
+            MsgBox("出错:" & ex.Message)
         End Try
     End Sub
 

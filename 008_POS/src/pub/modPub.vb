@@ -83,8 +83,8 @@ Module modPub
         Dim sFtpServer As String = "ftp.example"
         If ConfigurationSettings.AppSettings("FtpServer") <> "" Then sFtpServer = ConfigurationSettings.AppSettings("FtpServer")
         Dim sFtpPath As String = "/shop/web/down/"
-        Dim sUser As String = "ftpuser"
-        Dim sPass As String = "<PASSWORD>"
+        Dim sUser As String = ConfigurationSettings.AppSettings("FtpUser")
+        Dim sPass As String = ConfigurationSettings.AppSettings("FtpPassword")
         sFtp.Init(sFtpServer, sFtpPath, sUser, sPass, IIf(ConfigurationSettings.AppSettings("FtpPort") <> "", ConfigurationSettings.AppSettings("FtpPort"), 21))
         ' The log name follows the executable name the same way, for example pos.exe gives
         ' pos.exe.log.
@@ -149,8 +149,8 @@ Module modPub
         Dim strDbSrv As String = "203.0.113.10"
         If ConfigurationSettings.AppSettings("RemoteServer") <> "" Then strDbSrv = ConfigurationSettings.AppSettings("RemoteServer")
         Dim strDbName As String = "sq_shop"
-        Dim Serial As String = "sq_shop"
-        Dim password As String = "<PASSWORD>"
+        Dim Serial As String = ConfigurationSettings.AppSettings("RemoteDbUser")
+        Dim password As String = ConfigurationSettings.AppSettings("RemoteDbPassword")
         ' The remote connection is opened for every server type, because all three branches hand
         ' DataRemote to at least one module.
         DataRemote.ConnToSQLServer(strDbSrv, strDbName, Serial, password)
@@ -169,8 +169,8 @@ Module modPub
             DbType = PCLASS_B001.pub.EnumDbType.LocalSqlServer
             strDbSrv = ConfigurationSettings.AppSettings("Server")
             strDbName = "ydsale"
-            Serial = "ydsale"
-            password = "<LOCAL_DB_PASSWORD>"
+            Serial = ConfigurationSettings.AppSettings("LocalDbUser")
+            password = ConfigurationSettings.AppSettings("LocalDbPassword")
             DataSql.ConnToSQLServer(strDbSrv, strDbName, Serial, password)
             DataMe = DataSql
             ' Only sSpxx is told it runs on a local server; the other modules get the SqlServer
