@@ -670,4 +670,64 @@ Public Class CaldavioSalesTests
             UiDriver.Message("所选商品没有保存,是否保存?", DialogResult.No),
             CaldavioHost.CloseMain())
     End Sub
+
+    ''' <summary>
+    ''' Access mode, a member at the till (sp_add_grade credits a sale by using up one of REMAIN 100): one sale paid, a
+    ''' second left open; closing, Cancel in the save question keeps PosH, and so does 保存 with Pay cancelled, the sale
+    ''' still there; closing without saving then credits the one sale once.
+    ''' </summary>
+    <Fact>
+    Public Sub ClosingPosHKeepsAnUnsavedSaleAndCreditsEachSaleOnce()
+        Dim strVvId As String = NewMember("")
+        CaldavioHost.RunAs(CaldavioHost.Access, strVvId,
+            CaldavioHost.InWindow(Of frmMain)(
+                Sub(m)
+                    Dim pos As PosH = OpenPos(m)
+                    Sell(pos, "99001")
+                    Press("{F5}")
+                    UiDriver.FocusOn(UiDriver.Find(Of TextBox)(pos, "txtSpbm"))
+                    Sell(pos, "99002")
+                    Press("{ESC}")
+                    Press("{ESC}")
+                    Assert.False(pos.IsDisposed, "PosH closed with its sale unsaved")
+                    Assert.Equal(1, Shown(pos, "dgMain").Rows.Count)
+                    Press("{ESC}")
+                End Sub),
+            PayWith("2", 1.5D, 0.5D),
+            ClosePos(),
+            UiDriver.Message("所选商品没有保存,是否保存?", DialogResult.Cancel),
+            ClosePos(),
+            UiDriver.Message("所选商品没有保存,是否保存?", DialogResult.Yes),
+            UiDriver.Window(Of Pay)(Sub(p) UiDriver.Click(p, "btnCancel")),
+            ClosePos(),
+            UiDriver.Message("所选商品没有保存,是否保存?", DialogResult.No),
+            CaldavioHost.CloseMain())
+        Assert.Equal(99, MemberRow(strVvId).REMAIN)
+    End Sub
+
+    ''' <summary>
+    ''' Access mode, a member: 上传 in 商品下载上传 sends two goods of a day of their own from ydsale.mdb to the remote
+    ''' server and credits the member once for each (REMAIN 100 to 98).
+    ''' </summary>
+    <Fact>
+    Public Sub UploadCreditsEachGoodsSentOnce()
+        ShippedSettings("002_CALDAVIO")
+        Dim strVvId As String = NewMember("")
+        Dim dUp As Date = New Date(2001, 1, 1).AddDays(New Random().Next(0, 7000))
+        CaldavioHost.RunAs(CaldavioHost.Access, strVvId,
+            CaldavioHost.InWindow(Of frmMain)(
+                Sub(m)
+                    For i As Integer = 1 To 2
+                        Dim g As libSpxx.dsSpxx.商品信息Row = Goods("311" & dUp.ToString("yyMMdd") & LibDb.Digits(9), "日用百货")
+                        Assert.Equal(1, CaldavioHost.PubValue(Of libSpxx.clsTSpxx)("sSpxx").InsertSpxx(g))
+                    Next
+                    Dim x As frmSP_SPXZ = CaldavioHost.Open(Of frmSP_SPXZ)(m, "初级流程", "第一步:商品下载上传")
+                    UiDriver.Find(Of DateTimePicker)(x, "dtStartDate").Value = dUp
+                    UiDriver.Find(Of DateTimePicker)(x, "dtEndDate").Value = dUp
+                    UiDriver.Click(x, "btnUpload")
+                End Sub),
+            UiDriver.Message("已完成数据上传！上传商品品种增加2条"),
+            CaldavioHost.CloseMain())
+        Assert.Equal(98, MemberRow(strVvId).REMAIN)
+    End Sub
 End Class

@@ -137,11 +137,12 @@ Public Class PosH
                 result = MessageBox.Show("所选商品没有保存,是否保存?", "中国微利网销售系统", MessageBoxButtons.YesNoCancel)
                 If result = DialogResult.Yes Then
                     SaveXsxx()
+                    e.Cancel = bSaleState   '付款取消或金额超限时没有保存,不退出
                 ElseIf result = DialogResult.Cancel Then
                     e.Cancel = True
                 End If
             End If
-            UpdateUserGrade()
+            If Not e.Cancel Then UpdateUserGrade()
         Else
             e.Cancel = True
         End If
@@ -321,7 +322,7 @@ Public Class PosH
     End Sub
     Private Sub UpdateUserGrade()
         If sVvUser.GetDbState > 0 Then
-            For i As Integer = iSalesCount To 0 Step -1
+            For i As Integer = iSalesCount To 1 Step -1
                 sVvUser.AddGrade(CStr(gVvUserInfo.VV_ID))
             Next
         End If

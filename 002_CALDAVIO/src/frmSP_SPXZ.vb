@@ -173,7 +173,7 @@ Public Class frmSP_SPXZ
                     sConfig.SetConfigValue("SpxxUploadMaxId", dr.操作ID)
                     '更新积分
                     If sVvUser.GetDbState > 0 Then
-                        For iCount = iAddCount To 0 Step -1
+                        For iCount = iAddCount To 1 Step -1
                             sVvUser.AddGrade(gVvUserInfo.VV_ID)
                         Next
                     End If
