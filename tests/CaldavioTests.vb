@@ -447,4 +447,78 @@ Public Class CaldavioTests
         Assert.Equal(12, CInt(shown(1)("数量")))
         Assert.Equal(2.4D, CDec(shown(1)("参考进价")))
     End Sub
+
+    ''' <summary>
+    ''' frmSP_SPXX editing a stored item on the local server, as frmSP_BDJG's 修改 opens it (growSpxx, the grid's row):
+    ''' its price mistyped as 3..5 is refused and the item stays stored as it was; 3.5 then saves it under its 操作ID.
+    ''' </summary>
+    <Fact>
+    Public Sub GoodsEditedWithAMistypedPriceStaysStored()
+        Dim strName As String = LibDb.Unique("橡皮")
+        Dim strCzid As String = Nothing
+        CaldavioHost.Run(CaldavioHost.Local,
+            CaldavioHost.InWindow(Of frmMain)(
+                Sub(m)
+                    strCzid = NewGoods("文具办公", strName, "69" & LibDb.Digits(11), 1D)
+                    Dim f As New frmSP_SPXX
+                    f.growSpxx = CaldavioHost.PubValue(Of libSpxx.clsTSpxx)("sSpxx").GetQrySpxxLocal(New DataSet, "操作ID='" & strCzid & "'").Tables(0).Rows(0)
+                    Assert.Equal(DialogResult.OK, f.ShowDialog())
+                    Dim r As DataRowCollection = Rows("select 商品名称, 预设售价 from 商品信息 where 操作ID='" & strCzid & "'")
+                    Assert.Equal(strName, r(0)(0))
+                    Assert.Equal(3.5D, CDec(r(0)(1)))
+                    m.Close()
+                End Sub),
+            UiDriver.Window(Of frmSP_SPXX)(
+                Sub(d)
+                    UiDriver.TypeText(d, "txtCksj", "3..5")
+                    UiDriver.Click(d, "btnSave")
+                End Sub),
+            UiDriver.Message("数字格式有误，请检查"),
+            UiDriver.Window(Of frmSP_SPXX)(
+                Sub(d)
+                    Assert.Equal(1D, CDec(Rows("select 预设售价 from 商品信息 where 操作ID='" & strCzid & "'")(0)(0)))
+                    UiDriver.TypeText(d, "txtCksj", "3.5")
+                    UiDriver.Click(d, "btnSave")
+                End Sub))
+    End Sub
+
+    ''' <summary>
+    ''' frmSetup_spcg on the local server for an item stored without a barcode (no last price, 参考进价 left empty):
+    ''' saving with 参考进价 empty, then with 数量 empty, is refused with a message, and nothing is stored.
+    ''' </summary>
+    <Fact>
+    Public Sub PurchaseWithAnEmptyPriceOrQuantityIsRefused()
+        Dim strCzid As String = Nothing
+        CaldavioHost.Run(CaldavioHost.Local,
+            CaldavioHost.InWindow(Of frmMain)(
+                Sub(m)
+                    strCzid = NewGoods("文具办公", LibDb.Unique("图钉"), "69" & LibDb.Digits(11), 1D)
+                    CaldavioHost.Db.ExecuteSQL("update 商品信息 set 商品条码=null where 操作ID='" & strCzid & "'")
+                    Dim f As frmSP_JHXX = CaldavioHost.Open(Of frmSP_JHXX)(m, "中级流程", "商品进货信息")
+                    Dim tv As TreeView = UiDriver.Find(Of TreeView)(f, "TreeView1")
+                    tv.SelectedNode = CategoryNode(tv, "文具办公")
+                    Dim dg As DataGrid = UiDriver.Find(Of DataGrid)(f, "dgSpxx")
+                    SelectGridRow(dg, IndexOf(dg, "操作ID", strCzid))
+                    UiDriver.Click(f, "btnJh")
+                End Sub),
+            UiDriver.Window(Of frmSetup_spcg)(
+                Sub(d)
+                    Assert.Equal("", UiDriver.Find(Of TextBox)(d, "txtCkjj").Text)
+                    UiDriver.Click(d, "btnSave")
+                End Sub),
+            UiDriver.Message("数字格式有误，请检查"),
+            UiDriver.Window(Of frmSetup_spcg)(
+                Sub(d)
+                    UiDriver.TypeText(d, "txtCkjj", "2.40")
+                    UiDriver.TypeText(d, "txtSl", "")
+                    UiDriver.Click(d, "btnSave")
+                End Sub),
+            UiDriver.Message("数字格式有误，请检查"),
+            UiDriver.Window(Of frmSetup_spcg)(Sub(d) UiDriver.Click(d, "btnExit")),
+            CaldavioHost.Child(Of frmSP_JHXX)(
+                Sub(f)
+                    Assert.Equal(0, Rows("select * from 商品采购 where 商品条码='" & strCzid & "'").Count)
+                    CaldavioHost.MainOf(f).Close()
+                End Sub))
+    End Sub
 End Class

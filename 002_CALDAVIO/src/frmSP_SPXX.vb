@@ -87,6 +87,10 @@ Public Class frmSP_SPXX
             MsgBox("商品类型,商品名称,商品条码不能为空", 0, "提示")
             Exit Sub
         End If
+        If txtCksj.Text.Trim.Length > 0 And Not IsNumeric(txtCksj.Text) Then
+            MsgBox("数字格式有误，请检查", 0, "提示")
+            Exit Sub
+        End If
         Dim rowSpxx As libSpxx.dsSpxx.商品信息Row = DsSpxx.商品信息.NewRow
         ' An edited product keeps its ID. The old record is deleted before the insert below, so
         ' the save replaces it instead of adding a second row with the same ID.
@@ -121,8 +125,8 @@ Public Class frmSP_SPXX
         ' The values for the list row are taken from the row before it is inserted.
         Dim strTmp() As String = {rowSpxx.商品条码, rowSpxx.商品名称, rowSpxx.商品简码}
 
-        ' A return value greater than 0 counts as success. On failure the form keeps its contents
-        ' and mode, so the user can retry.
+        ' A return value greater than 0 counts as success. On failure an edited product's old record
+        ' is put back, and the form keeps its contents and mode, so the user can retry.
         If pub.modPub.sSpxx.InsertSpxx(rowSpxx) > 0 Then
             sListView.AddListViewValue(ListView1, strTmp)
             btnSave.Enabled = False
@@ -140,6 +144,7 @@ Public Class frmSP_SPXX
             ' OK to the caller.
             Me.DialogResult = DialogResult.OK
         Else
+            If Not IsNothing(growSpxx) Then pub.modPub.DataMe.InsertData(growSpxx)
             MsgBox("很抱歉,保存失败", 0, "提示")
         End If
     End Sub

@@ -114,6 +114,10 @@ Partial Public Class frmSetup_spcg
 	Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
 		Dim drSpcg As dsSpcg.商品采购Row
 		Dim drQrySpcg As dsQrySpcg.商品采购Row
+        If Not IsNumeric(Me.txtCkjj.Text) Or Not IsNumeric(Me.txtSl.Text) Then
+            MsgBox("数字格式有误，请检查", , "提示")
+            Exit Sub
+        End If
         ' Two rows are filled in step. drSpcg is persisted, and drQrySpcg copies its values plus
         ' name and code for the caller's list.
         drSpcg = Me.gdsSpcg.商品采购.NewRow
