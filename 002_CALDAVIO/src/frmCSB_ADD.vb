@@ -33,7 +33,7 @@ Public Class frmCSB_ADD
         dr = ds.参数表.NewRow
         dr.CS_TypeCode = lblTypeCode.Text
         dr.CS_TypeName = lblTypeName.Text
-        dr.CS_ParaCode = txtParaCode.Text
+        dr.CS_ParaCode = txtParaCode.Text.Trim
         dr.CS_ParaName = txtParaName.Text
         dr.CS_Memo = txtMemo.Text
 

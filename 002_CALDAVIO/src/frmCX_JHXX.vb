@@ -40,11 +40,11 @@ Public Class frmCX_JHXX
         Dim retSql As String
         '构造查询条件
         If DbType = PCLASS_B001.pub.EnumDbType.DbType_LocalMdb Then
-            ' Appending 23:59 to the end date pulls in records from that whole day up to 23:59,
+            ' Appending 23:59:59 to the end date pulls in records from that whole day,
             ' and the local Mdb branch wraps dates in # instead of quotes.
-            retSql = " and (a.操作时间 between #" & dtpStart.Text & "# and #" & dtpEnd.Text & " 23:59#)"
+            retSql = " and (a.操作时间 between #" & dtpStart.Text & "# and #" & dtpEnd.Text & " 23:59:59#)"
         Else
-            retSql = " and (a.操作时间 between '" & dtpStart.Text & "' and '" & dtpEnd.Text & " 23:59')"
+            retSql = " and (a.操作时间 between '" & dtpStart.Text & "' and '" & dtpEnd.Text & " 23:59:59')"
         End If
         If txtSearch.Text.Trim.Length > 0 Then
             ' Doubling single quotes keeps the input a literal, and matches are exact, not

@@ -282,8 +282,8 @@ Public Class frmSP_BDJG
                             nopqr = True
                         ElseIf dr = DialogResult.Cancel Then
                             ' Cancel stops at once: the remaining selected rows are kept, and the
-                            ' refresh below is skipped even if earlier rows were already deleted.
-                            Exit Sub
+                            ' list is still requeried below if earlier rows were already deleted.
+                            Exit For
                         End If
                     Else
                         sSpxx.DelSpxx(drt("操作ID"))
@@ -299,7 +299,7 @@ Public Class frmSP_BDJG
                 btnFind_Click(sender, e)
             End If
         Catch ex As Exception
-
+            MsgBox("出错:" & ex.Message)
         End Try
     End Sub
 

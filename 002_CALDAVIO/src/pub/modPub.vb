@@ -169,11 +169,13 @@ Module modPub
             Try
                 frmMainIn.Menu = frmMainIn.mnuAdmin
                 ' This call blocks until the main window closes; only then is the login dialog
-                ' closed. An exception from either call is swallowed, and True is still returned.
+                ' closed. An exception from either call is shown, and False is returned.
                 frmMainIn.ShowDialog()
                 '关闭登陆窗口
                 login1.Close()
             Catch ex As Exception '捕获异常
+                MsgBox("出错:" & ex.Message)
+                Return False
             End Try
             Return True
         ElseIf dropResult = DialogResult.Cancel Then
