@@ -208,7 +208,8 @@ Public Class CaldavioSalesTests
 
     ''' <summary>
     ''' Access mode: PosH (初级流程 › 第三步:商品POS端) sells 1 矿泉水 (1.50) and 2 纯牛奶 (3.00), and a 毛巾 taken off
-    ''' again with Delete; F5 opens Pay with 7.50 due; F5 there before anything is paid does not close it (GAPS 9(b)15);
+    ''' again with Delete; F5 opens Pay with 7.50 due; F5 there before anything is paid, or with the amount box emptied,
+    ''' does not close it (GAPS 9(b)15);
     ''' 10 paid gives 2.50 change and F5 saves the sale; 销售查询统计 (第四步) then shows both goods with their quantities
     ''' and amounts, a 合计 row of 3 and 7.50, the same totals in its status bar and on the 销售明细 page, and a search by
     ''' name narrows it to 纯牛奶.
@@ -274,6 +275,9 @@ Public Class CaldavioSalesTests
             UiDriver.Window(Of Pay)(
                 Sub(p)
                     ' F5 with nothing typed: nothing is paid yet, so Pay stays (else the next answer finds no Pay)
+                    Press("{F5}")
+                    ' nor with the amount box emptied
+                    UiDriver.TypeText(p, "txtPay", "")
                     Press("{F5}")
                 End Sub),
             PayWith("10", 7.5D, 2.5D),

@@ -91,8 +91,8 @@ Partial Public Class Pay
 
     ''' <summary>
     ''' Silently vetoes an OK close on the same range test, the change taken as paid minus due (txtRet
-    ''' follows only typed payments, so F5 with nothing typed would pass with nothing paid); Cancel
-    ''' closes, and a parse failure lets the form close.
+    ''' follows only typed payments, so F5 with nothing typed would pass with nothing paid), and an OK
+    ''' close whose payment does not parse (an emptied box); Cancel closes.
     ''' </summary>
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
         Try
@@ -102,6 +102,7 @@ Partial Public Class Pay
                 e.Cancel = True
             End If
         Catch ex As Exception
+            If Me.DialogResult = DialogResult.OK Then e.Cancel = True
         End Try
     End Sub
 
