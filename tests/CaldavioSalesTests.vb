@@ -709,6 +709,27 @@ Public Class CaldavioSalesTests
         Assert.Equal(99, MemberRow(strVvId).REMAIN)
     End Sub
 
+    ''' <summary>Access mode, ydsale.mdb without its receipt table: PosH's paid sale is not stored, says so and stays open.</summary>
+    <Fact>
+    Public Sub ASaleThatCannotBeStoredStaysOpenInPosH()
+        CaldavioHost.Run(CaldavioHost.Access,
+            CaldavioHost.InWindow(Of frmMain)(
+                Sub(m)
+                    CaldavioHost.Db.ExecuteSQL("drop table POS销售单")
+                    Dim pos As PosH = OpenPos(m)
+                    Sell(pos, "99001")
+                    Press("{F5}")
+                    Assert.Equal("销售状态:销售状态", Panel(pos, "sbpStatus"))
+                    Assert.Equal(1, Shown(pos, "dgMain").Rows.Count)
+                    Press("{ESC}")
+                End Sub),
+            PayWith("2", 1.5D, 0.5D),
+            UiDriver.Message("销售单没有保存"),
+            ClosePos(),
+            UiDriver.Message("所选商品没有保存,是否保存?", DialogResult.No),
+            CaldavioHost.CloseMain())
+    End Sub
+
     ''' <summary>
     ''' Access mode, a member: 上传 in 商品下载上传 sends two goods of a day of their own from ydsale.mdb to the remote
     ''' server and credits the member once for each (REMAIN 100 to 98).

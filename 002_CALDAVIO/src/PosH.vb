@@ -243,7 +243,13 @@ Public Class PosH
             rowSpxs_t.操作时间 = Now.ToString
             rowSpxs_t.销售日期 = Now.ToString
             rowSpxs_t.实付金额 = CDec(Decimal.Parse(frmPay.lblJe.Text, Globalization.NumberStyles.Currency))
-            sSpxx.InsertSpxs(dsSpxs1)
+            If sSpxx.InsertSpxs(dsSpxs1) <= 0 Then
+                '销售单没有保存:仍为销售状态,可重新付款
+                sbpStatus.Text = "销售状态:销售状态"
+                bSaleState = True
+                MsgBox("出错了:销售单没有保存", 16, "提示")
+                Exit Sub
+            End If
             frmPay.Dispose()
             iSalesCount = iSalesCount + 1
             InitFaceData()

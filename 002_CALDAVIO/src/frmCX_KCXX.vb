@@ -3,7 +3,6 @@ Imports CALDAVIO.pub.modPub
 ''' <summary>
 ''' 库存查询:按日期范围(库存变动的操作时间)和条码|名称查询库存信息(sSpxx.GetQryKcxx),
 ''' 表尾加一行"合计：",状态栏显示记录数、变动数量合计,只显示当前库存时再显示库存数量合计。
-''' GetQryKcxx 只在 Access 数据库下取数,其它数据库下返回的数据集没有 库存信息 表,表格即为空。
 ''' </summary>
 Public Class frmCX_KCXX
     Inherits System.Windows.Forms.Form
