@@ -9,7 +9,7 @@ export ODBCSYSINI="$PWD/stubs/odbc" ODBCINI="$PWD/stubs/odbc/odbc.ini"
 # 全部项目
 PROJECTS=(
     stubs/SqlServer/SqlServer.vbproj
-    001_libSpxx/src/libSpxx.vbproj
+    libSpxx/src/libSpxx.vbproj
     007_libCity/src/libCity.vbproj
     009_libReg/src/libReg.vbproj
     010_libLog/src/libLog.vbproj
