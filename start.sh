@@ -7,7 +7,7 @@ export MONO_IOMAP=all
 # ODBC 数据源 wtsb(unixODBC + FreeTDS,指向 SQL Server 替身)
 export ODBCSYSINI="$PWD/stubs/odbc" ODBCINI="$PWD/stubs/odbc/odbc.ini"
 case "${1:-}" in
-    CALDAVIO) dir=002_CALDAVIO/src/bin/Debug ;;
+    CALDAVIO) dir=CALDAVIO/src/bin/Debug ;;
     POS) dir=008_POS/src/bin/Debug ;;
     *) echo "usage: $0 CALDAVIO|POS" >&2; exit 2 ;;
 esac

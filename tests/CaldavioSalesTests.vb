@@ -488,7 +488,7 @@ Public Class CaldavioSalesTests
     ''' </summary>
     <Fact>
     Public Sub DownloadUploadAndCleaningInSpxz()
-        ShippedSettings("002_CALDAVIO")
+        ShippedSettings("CALDAVIO")
         Dim rnd As New Random()
         Dim dDown As Date = New Date(2001, 1, 1).AddDays(rnd.Next(0, 7000))
         Dim dUp As Date = dDown.AddDays(2)
@@ -736,7 +736,7 @@ Public Class CaldavioSalesTests
     ''' </summary>
     <Fact>
     Public Sub UploadCreditsEachGoodsSentOnce()
-        ShippedSettings("002_CALDAVIO")
+        ShippedSettings("CALDAVIO")
         Dim strVvId As String = NewMember("")
         Dim dUp As Date = New Date(2001, 1, 1).AddDays(New Random().Next(0, 7000))
         CaldavioHost.RunAs(CaldavioHost.Access, strVvId,

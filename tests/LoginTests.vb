@@ -222,7 +222,7 @@ Public Class LoginTests
     End Sub
 
     <Theory>
-    <InlineData("002_CALDAVIO")>
+    <InlineData("CALDAVIO")>
     <InlineData("008_POS")>
     Public Sub EachProgramsShippedSettingsOpenTheDialogQuietly(ByVal program As String)
         ShippedSettings(program)
