@@ -1,5 +1,5 @@
 /*
- * Stand-in for advapi32.dll's GetUserNameA, which 004_PCLASSB001pub/src/clsTSafe.vb (GetUser) calls through
+ * Stand-in for advapi32.dll's GetUserNameA, which PCLASSB001pub/src/clsTSafe.vb (GetUser) calls through
  *     Declare Function GetUserName Lib "advapi32.dll" Alias "GetUserNameA"
  *         (ByVal lpBuffer As String, ByRef nSize As Integer) As Integer
  * Built as libadvapi32.so beside the program (the name Mono probes for "advapi32.dll").

@@ -1,6 +1,6 @@
 /*
  * Stand-in for DES64.dll, the native DES/Base64 library that
- * 004_PCLASSB001pub/src/clsTSafe.vb (EnCrypt) calls through
+ * PCLASSB001pub/src/clsTSafe.vb (EnCrypt) calls through
  *     Declare Function b64_size Lib "DES64.dll" (ByVal size As Integer, ByVal flag As Integer) As Integer
  *     Declare Function b64_des  Lib "DES64.dll" (ByVal sIn As String, ByVal sOut As String,
  *                                                ByVal sKey As String, ByVal iSize As Integer, ByVal iFlag As Integer) As Integer

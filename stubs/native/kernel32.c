@@ -1,6 +1,6 @@
 /*
  * Stand-in for kernel32.dll's CreateFileA on the parallel port "LPT1", the receipt printer and cash
- * drawer that 004_PCLASSB001pub/src/clsTPosPrint.vb (PrintString, OpenMoneyBox) opens through
+ * drawer that PCLASSB001pub/src/clsTPosPrint.vb (PrintString, OpenMoneyBox) opens through
  *     Declare Function CreateFile Lib "kernel32" Alias "CreateFileA" (ByVal lpFileName As String, ...) As IntPtr
  * and then wraps in New FileStream(handle, FileAccess.ReadWrite).
  * Built as libkernel32.so beside the program (the name Mono probes for "kernel32").
