@@ -14,7 +14,7 @@ PROJECTS=(
     009_libReg/src/libReg.vbproj
     010_libLog/src/libLog.vbproj
     011_libTmxx/src/libTmxx.vbproj
-    005_DCLASS001/src/DCLASS001.vbproj
+    DCLASS001/src/DCLASS001.vbproj
     006_ralreMex/src/ralreMex.vbproj
     008_POS/src/POS.vbproj
     CALDAVIO/src/CALDAVIO.vbproj

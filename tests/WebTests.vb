@@ -8,7 +8,7 @@ Imports System.Text.RegularExpressions
 Imports System.Xml
 
 ''' <summary>
-''' 005_DCLASS001's web jobs. The page jobs run through the example site (examples/DCLASS001Web) on xsp4, asked as a
+''' DCLASS001's web jobs. The page jobs run through the example site (examples/DCLASS001Web) on xsp4, asked as a
 ''' browser asks, with a cookie per visitor: clsTUser over S_SESS and S_YD, clsTLog over S_LOG, clsTCache and clsTList
 ''' over S_DB — the stand-ins of stubs/WebServices that the test run starts on 127.0.0.1:8090 (stubs/services.sh), on
 ''' the SQL Server stand-in. The data classes run in this process: clsTData over the ODBC DSN wtsb (stubs/odbc),

@@ -1,5 +1,5 @@
 #!/bin/bash
-# Runs the example site of 005_DCLASS001 on xsp4 (Debian's mono-xsp4, made to start on Mono 6.8 by stubs/xsp4),
+# Runs the example site of DCLASS001 on xsp4 (Debian's mono-xsp4, made to start on Mono 6.8 by stubs/xsp4),
 # on 127.0.0.1, port $1 (8091 if none): http://127.0.0.1:8091/Default.aspx
 # It needs ./build.sh build (which fills bin/ with the pages' classes, DCLASS001.dll and what it needs; built here if
 # missing) and the services of stubs/services.sh: S_SESS, S_YD, S_DB, S_LOG on 127.0.0.1:8090 and the SQL Server stand-in.

@@ -1,4 +1,4 @@
-' Stands in for the servers behind the SOAP web services of 005_DCLASS001: what the four services share,
+' Stands in for the servers behind the SOAP web services of DCLASS001: what the four services share,
 ' the SQL Server they read (the SQL Server stand-in, address from web.config) and the log file of S_LOG.
 Imports System.Configuration
 Imports System.Data.SqlClient

@@ -1,4 +1,4 @@
-' Stands in for the cache web service S_DB of 005_DCLASS001 (proxy srvCache/S_DB.vb): keeps the code table
+' Stands in for the cache web service S_DB of DCLASS001 (proxy srvCache/S_DB.vb): keeps the code table
 ' (参数表, as dsCsb) and the document tree (文档信息, as dsWdxx) read from the SQL Server stand-in, reloading
 ' them on a refresh; what a caller sets replaces the kept copy.
 Imports System.Web.Services

@@ -1,4 +1,4 @@
-' Stands in for the log web service S_LOG of 005_DCLASS001 (proxy srvLog/S_LOG.vb): each call adds one line
+' Stands in for the log web service S_LOG of DCLASS001 (proxy srvLog/S_LOG.vb): each call adds one line
 ' (time, kind, module, user, message, tab-separated) to the file named by the web.config key LogFile.
 Imports System.IO
 Imports System.Text

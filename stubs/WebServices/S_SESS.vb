@@ -1,4 +1,4 @@
-' Stands in for the session web service S_SESS of 005_DCLASS001 (proxy srvSess/Reference.vb): keeps each
+' Stands in for the session web service S_SESS of DCLASS001 (proxy srvSess/Reference.vb): keeps each
 ' user's state, as the page library sends it, under the cache id it is given, in this process.
 Imports System.Collections.Generic
 Imports System.Web.Services

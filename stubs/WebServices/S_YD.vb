@@ -1,4 +1,4 @@
-' Stands in for the data web service S_YD of 005_DCLASS001 (proxy srvData/S_YD.vb), with the two calls the
+' Stands in for the data web service S_YD of DCLASS001 (proxy srvData/S_YD.vb), with the two calls the
 ' page library makes: the employee records (员工信息) read and updated in the SQL Server stand-in.
 Imports System.Data.SqlClient
 Imports System.Web.Services

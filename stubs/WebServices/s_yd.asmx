@@ -1,2 +1,2 @@
-<%-- Stands in for the web service S_YD of 005_DCLASS001; the class is in S_YD.vb, built into bin. --%>
+<%-- Stands in for the web service S_YD of DCLASS001; the class is in S_YD.vb, built into bin. --%>
 <%@ WebService Class="WebServices.S_YD" %>
