@@ -15,7 +15,7 @@ PROJECTS=(
     010_libLog/src/libLog.vbproj
     011_libTmxx/src/libTmxx.vbproj
     DCLASS001/src/DCLASS001.vbproj
-    006_ralreMex/src/ralreMex.vbproj
+    ralreMex/src/ralreMex.vbproj
     008_POS/src/POS.vbproj
     CALDAVIO/src/CALDAVIO.vbproj
     stubs/xsp4/Xsp4Tls.vbproj

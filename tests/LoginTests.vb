@@ -5,7 +5,7 @@ Imports libReg
 Imports ralreMex
 
 ''' <summary>
-''' What the login dialogs of both programs (006_ralreMex) share for these tests: the settings file as a program
+''' What the login dialogs of both programs (ralreMex) share for these tests: the settings file as a program
 ''' ships it, members put straight into VVUSERS on the remote server stand-in (127.0.0.1:14330, which Tests.dll.config
 ''' names as RemoteServer for InitRemoteDb), and the Login dialog driven through UiDriver.
 ''' </summary>
