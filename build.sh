@@ -10,7 +10,7 @@ export ODBCSYSINI="$PWD/stubs/odbc" ODBCINI="$PWD/stubs/odbc/odbc.ini"
 PROJECTS=(
     stubs/SqlServer/SqlServer.vbproj
     libSpxx/src/libSpxx.vbproj
-    007_libCity/src/libCity.vbproj
+    libCity/src/libCity.vbproj
     009_libReg/src/libReg.vbproj
     010_libLog/src/libLog.vbproj
     011_libTmxx/src/libTmxx.vbproj
