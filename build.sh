@@ -16,7 +16,7 @@ PROJECTS=(
     011_libTmxx/src/libTmxx.vbproj
     DCLASS001/src/DCLASS001.vbproj
     ralreMex/src/ralreMex.vbproj
-    008_POS/src/POS.vbproj
+    POS/src/POS.vbproj
     CALDAVIO/src/CALDAVIO.vbproj
     stubs/xsp4/Xsp4Tls.vbproj
     stubs/WebServices/WebServices.vbproj
@@ -27,7 +27,7 @@ PROJECTS=(
 )
 for p in "${PROJECTS[@]}"; do dotnet build "$p" -nologo -v:q -clp:ErrorsOnly; done
 # 本机替身库(DES64.dll、kernel32、advapi32)放到测试与程序的输出目录
-for d in tests/bin CALDAVIO/src/bin/Debug 008_POS/src/bin/Debug; do make -s -C stubs/native OUT="$PWD/$d"; done
+for d in tests/bin CALDAVIO/src/bin/Debug POS/src/bin/Debug; do make -s -C stubs/native OUT="$PWD/$d"; done
 [ "${1:-}" = build ] && exit 0
 
 XUNIT="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"

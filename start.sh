@@ -8,7 +8,7 @@ export MONO_IOMAP=all
 export ODBCSYSINI="$PWD/stubs/odbc" ODBCINI="$PWD/stubs/odbc/odbc.ini"
 case "${1:-}" in
     CALDAVIO) dir=CALDAVIO/src/bin/Debug ;;
-    POS) dir=008_POS/src/bin/Debug ;;
+    POS) dir=POS/src/bin/Debug ;;
     *) echo "usage: $0 CALDAVIO|POS" >&2; exit 2 ;;
 esac
 mkdir -p .run

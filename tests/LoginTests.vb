@@ -13,7 +13,7 @@ Friend Module LoginUi
     Friend ReadOnly Safe As New clsTSafe
 
     ''' <summary>The settings file of the host exe (clsTConfig's), as the POS program ships it: VVID_List, ServerType, VVID, VVIDPWD empty.</summary>
-    Sub ShippedSettings(Optional ByVal program As String = "008_POS")
+    Sub ShippedSettings(Optional ByVal program As String = "POS")
         Dim strAppConfig As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", program, "src", "App.config"))
         File.Copy(strAppConfig, UiDriver.ExeConfig.FilePath, True)
     End Sub
@@ -223,7 +223,7 @@ Public Class LoginTests
 
     <Theory>
     <InlineData("CALDAVIO")>
-    <InlineData("008_POS")>
+    <InlineData("POS")>
     Public Sub EachProgramsShippedSettingsOpenTheDialogQuietly(ByVal program As String)
         ShippedSettings(program)
         For Each key As String In New String() {"VVID_List", "ServerType", "VVID", "VVIDPWD"}

@@ -659,7 +659,7 @@ Public Class PosTests
 
     <Fact>
     Public Sub F7SavesTheConfigWindowsSettingsWhenNoSaleIsOpen()
-        File.Copy(Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "008_POS", "src", "App.config")),
+        File.Copy(Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "POS", "src", "App.config")),
                   Path.Combine(Pos.Folder, "POS.exe.config"), True)
         Dim seen As New Dictionary(Of String, String)
         Dim answers As New List(Of UiDriver.Answer)
