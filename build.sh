@@ -11,7 +11,7 @@ PROJECTS=(
     stubs/SqlServer/SqlServer.vbproj
     libSpxx/src/libSpxx.vbproj
     libCity/src/libCity.vbproj
-    009_libReg/src/libReg.vbproj
+    libReg/src/libReg.vbproj
     010_libLog/src/libLog.vbproj
     011_libTmxx/src/libTmxx.vbproj
     DCLASS001/src/DCLASS001.vbproj
