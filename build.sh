@@ -12,7 +12,7 @@ PROJECTS=(
     libSpxx/src/libSpxx.vbproj
     libCity/src/libCity.vbproj
     libReg/src/libReg.vbproj
-    010_libLog/src/libLog.vbproj
+    libLog/src/libLog.vbproj
     011_libTmxx/src/libTmxx.vbproj
     DCLASS001/src/DCLASS001.vbproj
     ralreMex/src/ralreMex.vbproj
