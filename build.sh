@@ -13,7 +13,7 @@ PROJECTS=(
     libCity/src/libCity.vbproj
     libReg/src/libReg.vbproj
     libLog/src/libLog.vbproj
-    011_libTmxx/src/libTmxx.vbproj
+    libTmxx/src/libTmxx.vbproj
     DCLASS001/src/DCLASS001.vbproj
     ralreMex/src/ralreMex.vbproj
     POS/src/POS.vbproj
