@@ -1,4 +1,3 @@
-Imports PCLASS_B001.pub.clsGetSoap
 Public Class clsTDbSession
     Private Const GlobalSessionId As String = "31azdp55u42yrcfkzl3325np" '定义SessionID，以此区分不同系统的Session
     Public Sub SetState(ByVal HttpContextIn As System.Web.HttpContext, ByVal DataSetID As DataTables, ByVal dsIn As Object)
