@@ -39,7 +39,7 @@ Public Class frmCX_JHXX
     Private Function getSearchSql() As String
         Dim retSql As String
         '构造查询条件
-        If DbType = PCLASS_B001.pub.EnumDbType.DbType_LocalMdb Then
+        If DbType = PCLASS_B001.pub.EnumDbType.Access Then
             ' Appending 23:59:59 to the end date pulls in records from that whole day,
             ' and the local Mdb branch wraps dates in # instead of quotes.
             retSql = " and (a.操作时间 between #" & dtpStart.Text & "# and #" & dtpEnd.Text & " 23:59:59#)"

@@ -46,7 +46,7 @@ Public Class frmCX_SPXS
         Dim retSql As String
         Dim strStart As String = dtpStart.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
         Dim strEnd As String = dtpEnd.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & " 23:59:59"
-        If DbType = PCLASS_B001.pub.EnumDbType.DbType_LocalMdb Then
+        If DbType = PCLASS_B001.pub.EnumDbType.Access Then
             retSql = " and (a.操作时间 between #" & strStart & "# and #" & strEnd & "#)"
         Else
             retSql = " and (a.操作时间 between '" & strStart & "' and '" & strEnd & "')"

@@ -5,9 +5,6 @@ Imports System.Security.Cryptography
 ''' Database kinds: remote SQL, local SQL and local MDB, numbered 0 to 2.
 ''' </summary>
 Public Enum EnumDbType
-    DbType_RemoteSql = 0
-    DbType_LocalSql = 1
-    DbType_LocalMdb = 2
     SqlServer = 0
     LocalSqlServer = 1
     Access = 2

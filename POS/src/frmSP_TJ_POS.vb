@@ -40,7 +40,7 @@ Public Class frmSP_TJ_POS
         btnSearch_Click(sender, e)
     End Sub
     Private Function getSearchSql() As String
-        If pub.modPub.DbType = EnumDbType.ACCESS Then
+        If pub.modPub.DbType = EnumDbType.Access Then
             ' Access needs # around date literals, while other databases take quoted text, for
             ' example '<start date> <start time>'.
             Return " and (a.操作时间 between #" + dtStartDate.Text + " " + dtStartTime.Text + "# and #" + dtEndDate.Text + " " + dtEndTime.Text + "#) "

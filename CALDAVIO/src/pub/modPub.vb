@@ -200,19 +200,19 @@ Module modPub
         DataRemote.ConnToSQLServer(strServer, strDatabase, strUid, strPwd)
 
         If strSrvType = "远程服务器" Then
-            DbType = EnumDbType.DbType_RemoteSql
+            DbType = EnumDbType.SqlServer
             DataMe = DataRemote
 
             '初始化共用类
-            sSpxx.init(DbType.DbType_RemoteSql, DataMe, DataRemote)  '[update]商品基础信息套件类主体
-            sVvUser.init(DbType.DbType_RemoteSql, DataMe)
-            sCsb.init(DbType.DbType_RemoteSql, DataMe)
-            sLog.init(DbType.DbType_RemoteSql, DataMe)   '记录事件
-            sCity.init(DbType.DbType_RemoteSql, DataMe) '省市县镇基础资料
-            sTmxx.init(DbType.DbType_RemoteSql, DataMe) '条目信息
+            sSpxx.init(DbType.SqlServer, DataMe, DataRemote)  '[update]商品基础信息套件类主体
+            sVvUser.init(DbType.SqlServer, DataMe)
+            sCsb.init(DbType.SqlServer, DataMe)
+            sLog.init(DbType.SqlServer, DataMe)   '记录事件
+            sCity.init(DbType.SqlServer, DataMe) '省市县镇基础资料
+            sTmxx.init(DbType.SqlServer, DataMe) '条目信息
 
         ElseIf strSrvType = "本地服务器" Then
-            DbType = EnumDbType.DbType_LocalSql
+            DbType = EnumDbType.LocalSqlServer
             ' AppSettings returns Nothing when the Server key is absent from the config file.
             strServer = ConfigurationSettings.AppSettings("Server")
             strDatabase = "ydsale"
@@ -222,15 +222,15 @@ Module modPub
             DataMe = DataSql
 
             '初始化共用类 （数据的）
-            sSpxx.init(DbType.DbType_LocalSql, DataMe, DataRemote)  'remote 强制升级本地商品数据
-            sVvUser.init(DbType.DbType_RemoteSql, DataMe)
-            sCsb.init(DbType.DbType_RemoteSql, DataMe)
-            sLog.init(DbType.DbType_RemoteSql, DataMe)
-            sCity.init(DbType.DbType_RemoteSql, DataMe)   '城市单独处理,决定不用，采用传统方法
-            sTmxx.init(DbType.DbType_RemoteSql, DataMe)
+            sSpxx.init(DbType.LocalSqlServer, DataMe, DataRemote)  'remote 强制升级本地商品数据
+            sVvUser.init(DbType.SqlServer, DataMe)
+            sCsb.init(DbType.SqlServer, DataMe)
+            sLog.init(DbType.SqlServer, DataMe)
+            sCity.init(DbType.SqlServer, DataMe)   '城市单独处理,决定不用，采用传统方法
+            sTmxx.init(DbType.SqlServer, DataMe)
 
         Else
-            DbType = EnumDbType.DbType_LocalMdb
+            DbType = EnumDbType.Access
             ' The relative name is checked against the current directory, while sSpxx is asked to
             ' fetch the file over sFtp into the startup folder.
             If File.Exists("ydsale.mdb") = False Then
@@ -240,14 +240,14 @@ Module modPub
             DataMe = DataMdb
 
             '初始化共用类
-            sSpxx.init(DbType.DbType_LocalMdb, DataMdb, DataRemote) '参数顺序不变，传给类体的参数可变
+            sSpxx.init(DbType.Access, DataMdb, DataRemote) '参数顺序不变，传给类体的参数可变
             ' In Access mode, sVvUser and sTmxx use the remote connection. sCity gets DataMe,
             ' which is the Access connection here, and sCsb and sLog use the Access file.
-            sVvUser.init(DbType.DbType_RemoteSql, DataRemote)
-            sCsb.init(DbType.DbType_LocalMdb, DataMdb)
-            sLog.init(DbType.DbType_LocalMdb, DataMdb)
-            sCity.init(DbType.DbType_RemoteSql, DataMe)
-            sTmxx.init(DbType.DbType_RemoteSql, DataRemote)
+            sVvUser.init(DbType.SqlServer, DataRemote)
+            sCsb.init(DbType.Access, DataMdb)
+            sLog.init(DbType.Access, DataMdb)
+            sCity.init(DbType.SqlServer, DataMe)
+            sTmxx.init(DbType.SqlServer, DataRemote)
 
         End If
     End Sub
