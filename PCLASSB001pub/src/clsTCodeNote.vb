@@ -86,34 +86,34 @@ Public Class clsTCodeNote
         Select Case ntIn
             Case NoteType.NoteFunc
                 strFunc = "Public Function "
-                strNote &= "''' <summary>" & Chr(13) & Chr(10)
-                strNote &= "''' 注释类型:函数" & Chr(13) & Chr(10)
-                strNote &= "''' 功能说明:" & Chr(13) & Chr(10)
-                strNote &= "''' 修改时间:" & Now().ToString & Chr(13) & Chr(10)
-                strNote &= "''' 编码人员:admin" & Chr(13) & Chr(10)
-                strNote &= "''' 参数说明:" & Chr(13) & Chr(10)
-                strNote &= "''' 返回值说明:" & Chr(13) & Chr(10)
-                strNote &= "''' </summary>" & Chr(13) & Chr(10)
+                strNote &= "''' <summary>" & vbCrLf
+                strNote &= "''' 注释类型:函数" & vbCrLf
+                strNote &= "''' 功能说明:" & vbCrLf
+                strNote &= "''' 修改时间:" & Now().ToString & vbCrLf
+                strNote &= "''' 编码人员:admin" & vbCrLf
+                strNote &= "''' 参数说明:" & vbCrLf
+                strNote &= "''' 返回值说明:" & vbCrLf
+                strNote &= "''' </summary>" & vbCrLf
 
             Case NoteType.NoteSub
                 strFunc = "Public Sub "
-                strNote &= "''' <summary>" & Chr(13) & Chr(10)
-                strNote &= "''' 注释类型:子程序" & Chr(13) & Chr(10)
-                strNote &= "''' 功能说明:" & Chr(13) & Chr(10)
-                strNote &= "''' 修改时间:" & Now().ToString & Chr(13) & Chr(10)
-                strNote &= "''' 编码人员:admin" & Chr(13) & Chr(10)
-                strNote &= "''' 参数说明:" & Chr(13) & Chr(10)
-                strNote &= "''' 返回值说明:" & Chr(13) & Chr(10)
-                strNote &= "''' </summary>" & Chr(13) & Chr(10)
+                strNote &= "''' <summary>" & vbCrLf
+                strNote &= "''' 注释类型:子程序" & vbCrLf
+                strNote &= "''' 功能说明:" & vbCrLf
+                strNote &= "''' 修改时间:" & Now().ToString & vbCrLf
+                strNote &= "''' 编码人员:admin" & vbCrLf
+                strNote &= "''' 参数说明:" & vbCrLf
+                strNote &= "''' 返回值说明:" & vbCrLf
+                strNote &= "''' </summary>" & vbCrLf
 
             Case NoteType.NoteClass
                 strFunc = "Public Class "
-                strNote &= "''' <summary>" & Chr(13) & Chr(10)
-                strNote &= "''' 注释类型:类" & Chr(13) & Chr(10)
-                strNote &= "''' 功能说明:" & Chr(13) & Chr(10)
-                strNote &= "''' 修改时间:" & Now().ToString & Chr(13) & Chr(10)
-                strNote &= "''' 编码人员:admin" & Chr(13) & Chr(10)
-                strNote &= "''' </summary>" & Chr(13) & Chr(10)
+                strNote &= "''' <summary>" & vbCrLf
+                strNote &= "''' 注释类型:类" & vbCrLf
+                strNote &= "''' 功能说明:" & vbCrLf
+                strNote &= "''' 修改时间:" & Now().ToString & vbCrLf
+                strNote &= "''' 编码人员:admin" & vbCrLf
+                strNote &= "''' </summary>" & vbCrLf
         End Select
 
         clsTch.InsertFileCodeNote(strFile, strFunc, strNote)
@@ -277,34 +277,34 @@ Public Class clsTCodeNote
         Select Case ntIn
             Case NoteType.NoteFunc
                 strFunc = "public static "
-                strNote &= "/// <summary>" & Chr(13) & Chr(10)
-                strNote &= "/// 注释类型:函数" & Chr(13) & Chr(10)
-                strNote &= "/// 功能说明:" & Chr(13) & Chr(10)
-                strNote &= "/// 修改时间:" & Now().ToString & Chr(13) & Chr(10)
-                strNote &= "/// 编码人员:admin" & Chr(13) & Chr(10)
-                strNote &= "/// 参数说明:" & Chr(13) & Chr(10)
-                strNote &= "/// 返回值说明:" & Chr(13) & Chr(10)
-                strNote &= "/// </summary>" & Chr(13) & Chr(10)
+                strNote &= "/// <summary>" & vbCrLf
+                strNote &= "/// 注释类型:函数" & vbCrLf
+                strNote &= "/// 功能说明:" & vbCrLf
+                strNote &= "/// 修改时间:" & Now().ToString & vbCrLf
+                strNote &= "/// 编码人员:admin" & vbCrLf
+                strNote &= "/// 参数说明:" & vbCrLf
+                strNote &= "/// 返回值说明:" & vbCrLf
+                strNote &= "/// </summary>" & vbCrLf
 
             Case NoteType.NoteSub
                 strFunc = "public void "
-                strNote &= "/// <summary>" & Chr(13) & Chr(10)
-                strNote &= "/// 注释类型:子程序" & Chr(13) & Chr(10)
-                strNote &= "/// 功能说明:" & Chr(13) & Chr(10)
-                strNote &= "/// 修改时间:" & Now().ToString & Chr(13) & Chr(10)
-                strNote &= "/// 编码人员:admin" & Chr(13) & Chr(10)
-                strNote &= "/// 参数说明:" & Chr(13) & Chr(10)
-                strNote &= "/// 返回值说明:" & Chr(13) & Chr(10)
-                strNote &= "/// </summary>" & Chr(13) & Chr(10)
+                strNote &= "/// <summary>" & vbCrLf
+                strNote &= "/// 注释类型:子程序" & vbCrLf
+                strNote &= "/// 功能说明:" & vbCrLf
+                strNote &= "/// 修改时间:" & Now().ToString & vbCrLf
+                strNote &= "/// 编码人员:admin" & vbCrLf
+                strNote &= "/// 参数说明:" & vbCrLf
+                strNote &= "/// 返回值说明:" & vbCrLf
+                strNote &= "/// </summary>" & vbCrLf
 
             Case NoteType.NoteClass
                 strFunc = "public class "
-                strNote &= "/// <summary>" & Chr(13) & Chr(10)
-                strNote &= "/// 注释类型:类" & Chr(13) & Chr(10)
-                strNote &= "/// 功能说明:" & Chr(13) & Chr(10)
-                strNote &= "/// 修改时间:" & Now().ToString & Chr(13) & Chr(10)
-                strNote &= "/// 编码人员:admin" & Chr(13) & Chr(10)
-                strNote &= "/// </summary>" & Chr(13) & Chr(10)
+                strNote &= "/// <summary>" & vbCrLf
+                strNote &= "/// 注释类型:类" & vbCrLf
+                strNote &= "/// 功能说明:" & vbCrLf
+                strNote &= "/// 修改时间:" & Now().ToString & vbCrLf
+                strNote &= "/// 编码人员:admin" & vbCrLf
+                strNote &= "/// </summary>" & vbCrLf
         End Select
 
         clsTch.InsertFileCodeNote(strFile, strFunc, strNote)
