@@ -305,7 +305,7 @@ Public Class clsTComm
         rtn = Replace(rtn, " ", "&nbsp;&nbsp;")
         rtn = Replace(rtn, "<", "&lt;")
         rtn = Replace(rtn, ">", "&gt;")
-        rtn = Replace(rtn, Chr(10), "<br>")
+        rtn = Replace(rtn, vbLf, "<br>")
         Return rtn
     End Function
 
@@ -327,7 +327,7 @@ Public Class clsTComm
         rtn = Replace(rtn, "&nbsp;&nbsp;", " ")
         rtn = Replace(rtn, "&lt;", "<")
         rtn = Replace(rtn, "&gt;", ">")
-        rtn = Replace(rtn, "<br>", Chr(10))
+        rtn = Replace(rtn, "<br>", vbLf)
         Return rtn
     End Function
 
