@@ -343,7 +343,7 @@ Public Class clsTComm
     ''' </history>
     '''-----------------------------------------------------------------------------
     Public Sub KeyPressLimitNum(ByVal e As KeyPressEventArgs)
-        If Char.IsNumber(CType(e.KeyChar, Char)) Then
+        If Char.IsNumber(e.KeyChar) Then
             Exit Sub
         End If
 
@@ -357,7 +357,7 @@ Public Class clsTComm
         End If
 
         '允许控制键Ctrl的组合键操作
-        If Char.IsControl(CType(e.KeyChar, Char)) AndAlso e.KeyChar <> ChrW(Keys.Return) Then Exit Sub
+        If Char.IsControl(e.KeyChar) AndAlso e.KeyChar <> ChrW(Keys.Return) Then Exit Sub
 
         '禁止回车换行屏幕行数改变
         If e.KeyChar = ChrW(Keys.Return) Then
