@@ -65,8 +65,7 @@ Public Class clsTComm
     '''-----------------------------------------------------------------------------
     Public Function GetCZID(ByVal sTypeNum As String) As String
         sTypeNum = sTypeNum.Substring(0, 3)
-        Dim strID As String = sTypeNum + System.DateTime.Now.ToString("yyMMddHHmmssfff") + GetSeed()
-        Return strID
+        Return sTypeNum + System.DateTime.Now.ToString("yyMMddHHmmssfff") + GetSeed()
     End Function
 
     Public Function GetCZID(ByVal sTypeNum As String, ByVal iAdd As Integer) As String
@@ -99,8 +98,7 @@ Public Class clsTComm
     ''' </history>
     '''-----------------------------------------------------------------------------
     Public Function GetCZID() As String
-        Dim strID As String = "311" + System.DateTime.Now.ToString("yyMMddHHmmssfff") + GetSeed()
-        Return strID
+        Return "311" + System.DateTime.Now.ToString("yyMMddHHmmssfff") + GetSeed()
     End Function
 
 

@@ -134,9 +134,7 @@ Public Class clsTOdbc
 
     Public Function GetCZID(ByVal sTypeNum As String) As String
         sTypeNum = sTypeNum.Substring(0, 3)
-        Dim sCzid As String
-        sCzid = sTypeNum & Date.Now.ToString("yyMMddHHmmssfff")
-        Return sCzid
+        Return sTypeNum & Date.Now.ToString("yyMMddHHmmssfff")
     End Function
 
 End Class
