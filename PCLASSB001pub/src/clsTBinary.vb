@@ -19,8 +19,7 @@ Public Class clsTBinary
             Dim Strm As New MemoryStream()
             Dim serializer As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
             serializer.Serialize(Strm, objectIn)
-            Dim abytRet As Byte() = Strm.ToArray()
-            Return abytRet
+            Return Strm.ToArray()
         Catch ex As Exception
             Return Nothing
         End Try
@@ -36,8 +35,7 @@ Public Class clsTBinary
             Dim strm As New MemoryStream(byteIn)
             Dim serializer As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
             serializer.Binder = New DataSetBinder
-            Dim objRet As Object = serializer.Deserialize(strm)
-            Return objRet
+            Return serializer.Deserialize(strm)
         Catch ex As Exception
             Return Nothing
         End Try
