@@ -167,15 +167,15 @@ Public Class clsTExcel
             Dim sheet1 As Excel.Worksheet
 
             ' Walks every sheet in the base workbook, including the copy just added.
-            For Each sheet1 In CType(Workbook.Worksheets, Excel.Sheets)
+            For Each sheet1 In Workbook.Worksheets
                 '===============================================
                 If sheet1.Name.ToUpper = "TEMP" Then
-                    CType(sheet1, Excel.Worksheet).Delete()
+                    sheet1.Delete()
                     Continue For
                 End If
                 ' For names starting with 报表, that prefix is removed.
-                If CType(sheet1, Excel.Worksheet).Name.StartsWith("报表") Then
-                    CType(sheet1, Excel.Worksheet).Name = CType(sheet1, Excel.Worksheet).Name.Remove(0, 2)
+                If sheet1.Name.StartsWith("报表") Then
+                    sheet1.Name = sheet1.Name.Remove(0, 2)
                 End If
             Next
 
