@@ -197,14 +197,14 @@ Public Class clsTExcel
         Dim c As Integer = 0
         Dim pp As Process
         Dim ts As TimeSpan
-        Dim days As Integer
+        Dim secs As Integer
         Try
             For Each pp In proc
                 ' Number of seconds from the process's start to dStartTime, negative for processes
                 ' started after it.
-                days = DateDiff(DateInterval.Second, pp.StartTime, dStartTime)
+                secs = DateDiff(DateInterval.Second, pp.StartTime, dStartTime)
                 ts = pp.StartTime.Subtract(dStartTime)
-                If days < 1 And ts.TotalMilliseconds < 1000 Then
+                If secs < 1 And ts.TotalMilliseconds < 1000 Then
                     pp.Kill()
                     Console.WriteLine("EXCEL进程已关闭:" + pp.Handle.ToString)
                     c += 1
