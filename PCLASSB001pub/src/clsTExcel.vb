@@ -415,8 +415,7 @@ Public Class clsTExcel
     Public Function GetSheetCellValue(ByVal DataSheetIn As Excel.Worksheet, ByVal strCell As String) As String
         Try
             ' A bad address or a failed conversion to String returns an empty string.
-            Dim strV As String = DataSheetIn.Range(strCell).Value
-            Return strV
+            Return DataSheetIn.Range(strCell).Value
         Catch ex As Exception
             Return ""
         End Try
