@@ -36,7 +36,7 @@ Public Class clsTMail
     Public Function SendMails(ByVal MailTo As String, ByVal MailFrom As String, ByVal sSubject As String, ByVal sBody As String) As String
         Dim achrSeparate As String = " ,;:/\"
         Dim chrSeparate As Char() = achrSeparate.ToCharArray
-        Dim [iS] As Integer
+        Dim i As Integer
         Dim iTotal As Integer
         Dim strAddress, strError As String
         Dim aryMails() As String = Nothing
@@ -45,8 +45,8 @@ Public Class clsTMail
         aryMails = MailTo.Split(chrSeparate, 100)
         If Trim(MailFrom) = "" Then MailFrom = DefaulMailFrom
         iTotal = aryMails.GetLength(0)
-        For [iS] = 0 To iTotal - 1
-            strAddress = aryMails([iS])
+        For i = 0 To iTotal - 1
+            strAddress = aryMails(i)
             Try
                 If strAddress <> "" AndAlso SendMail(strAddress, MailFrom, sSubject, sBody) <> "发送成功" Then strError = strError & strAddress & ","
             Catch ex As IndexOutOfRangeException
