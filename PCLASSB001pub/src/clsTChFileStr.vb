@@ -41,9 +41,9 @@ Public Class clsTChFileStr
     ''' <summary>
     ''' 按起始字符串和结束字符串所在行修改文件内容
     ''' </summary>
-    Function ChangeFileContent(ByVal strFile As String, ByVal strOldStr As String, ByVal strNewStr As String)
-        strOldStr = strOldStr.Replace("?", " ")
-        strNewStr = strNewStr.Replace("?", " ")
+    Function ChangeFileContent(ByVal strFile As String, ByVal strStartStr As String, ByVal strEndStr As String)
+        strStartStr = strStartStr.Replace("?", " ")
+        strEndStr = strEndStr.Replace("?", " ")
         Dim blnNeedReplace = False
         Dim blnReadSuccess = False
         Dim Str = New StreamReader(strFile, System.Text.Encoding.GetEncoding("GB2312"))
@@ -55,14 +55,14 @@ Public Class clsTChFileStr
             ic46 = ic46 + 1
             If Not IsNothing(line) Then
                 lc4start = -1
-                lc4start = line.IndexOf(strOldStr)
+                lc4start = line.IndexOf(strStartStr)
                 If lc4start >= 0 And Not blnReadSuccess Then
                     blnReadSuccess = True
                     ir2 = ic46
                     ic2start = lc4start
                 End If
                 lc4start = -1
-                lc4start = line.IndexOf(strNewStr)
+                lc4start = line.IndexOf(strEndStr)
                 If lc4start >= 0 And blnReadSuccess Then
                     blnNeedReplace = True
                     ir4 = ic46
@@ -90,7 +90,7 @@ Public Class clsTChFileStr
                             Sw.WriteLine(line.Substring(0, ic2start))
                         End If
                         If ic46 = ir4 Then
-                            Sw.WriteLine(line.Substring(lc4end + strNewStr.Length, line.Length - lc4end - strNewStr.Length))
+                            Sw.WriteLine(line.Substring(lc4end + strEndStr.Length, line.Length - lc4end - strEndStr.Length))
                         End If
                         If ic46 > ir4 Then
                             Try
