@@ -185,7 +185,7 @@ Public Class clsTChFileStr
         Dim hasPath, hasResult As Hashtable
         Dim strFP, strPath0, strFGP As String
         Dim strCFile() As String
-        Dim strCodeNoteAllList, strCodeNoteLine As String
+        Dim strPatternUpper, strCodeNoteLine As String
         If strPath.Length = 0 Then
             Exit Function
         End If
@@ -193,7 +193,7 @@ Public Class clsTChFileStr
         hasPath = New Hashtable
         Dim i2 As Integer = 0
         hasResult = New Hashtable
-        strCodeNoteAllList = strPattern.ToUpper
+        strPatternUpper = strPattern.ToUpper
         i2 = 0
         hasPath = GetAllDirs(strPath, hasPath)
         For i As Integer = 0 To hasPath.Count - 1
@@ -202,7 +202,7 @@ Public Class clsTChFileStr
                 strCFile = System.IO.Directory.GetFiles(strFP)
                 For Each strFGP In strCFile
                     strFGP = strFGP.ToUpper
-                    If strFGP.EndsWith(strCodeNoteAllList) Then
+                    If strFGP.EndsWith(strPatternUpper) Then
                         ReplaceFileContent(strFGP, strOldStr, strNewStr)
                     End If
                 Next
