@@ -47,8 +47,7 @@ Public Class clsTSpxx
         If strWhere.Length > 0 Then
             strSql &= " and " & strWhere
         End If
-        Dim strTable As String = "商品信息"
-        dsSpxxIn.Merge(DataMe.GetDataSet(strSql, strTable))
+        dsSpxxIn.Merge(DataMe.GetDataSet(strSql, "商品信息"))
 
         Dim PkCol(1) As DataColumn
         PkCol(0) = dsSpxxIn.Tables("商品信息").Columns("操作ID")
@@ -106,8 +105,7 @@ Public Class clsTSpxx
         Else
             strSql &= " group by 所属类别 order by 所属类别"
         End If
-        Dim strTable As String = "商品信息"
-        dsIn.Merge(DataMe.GetDataSet(strSql, strTable))
+        dsIn.Merge(DataMe.GetDataSet(strSql, "商品信息"))
         Dim PkCol(1) As DataColumn
         PkCol(0) = dsIn.Tables("商品信息").Columns("所属类别")
         dsIn.Tables("商品信息").PrimaryKey = PkCol
@@ -118,8 +116,7 @@ Public Class clsTSpxx
     Public Function IsExistRemoteSpxxFindByCzid(ByVal dsSpxxIn As dsSpxx, ByVal strCzid As String) As Boolean
         Dim strSql As String = "select 操作ID from 商品信息 where 操作ID='" & Replace(strCzid, "'", "''") & "'"
         dsSpxxIn.Clear()
-        Dim ds1 As DataSet = DataRemote.GetDataSet(strSql, dsSpxxIn.Tables(0).TableName)
-        If ds1.Tables(0).Rows.Count > 0 Then
+        If DataRemote.GetDataSet(strSql, dsSpxxIn.Tables(0).TableName).Tables(0).Rows.Count > 0 Then
             Return True
         Else
             Return False
@@ -148,7 +145,6 @@ Public Class clsTSpxx
         Return DataRemote.InsertData(rowSpxxIn)
     End Function
     Public Sub InsertAllRemoteSpxx()
-        Dim strSql As String = "select * from 商品信息 where 所属类别<>''"
         Dim dsSpxx1 As New dsSpxx
         Dim dsSpxx2 As New dsSpxx
         dsSpxx1 = GetSpxxLocal(dsSpxx1, "所属类别<>''")
@@ -396,9 +392,8 @@ Public Class clsTSpxx
     Public Function BackupDb(ByVal strFilePath As String) As Boolean
         If DbType = pub.EnumDbType.SqlServer Then
             Dim strSql As Object = "backup   database   ydsale   to   disk='" & Replace(strFilePath, "'", "''") & "' "
-            Dim iFlag As Integer
             Try
-                iFlag = DataMe.ExecuteSQL(strSql)
+                DataMe.ExecuteSQL(strSql)
                 Return True
             Catch ex As Exception
                 Return False
