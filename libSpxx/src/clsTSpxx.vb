@@ -391,7 +391,7 @@ Public Class clsTSpxx
 #Region "update 本地数据库"
     Public Function BackupDb(ByVal strFilePath As String) As Boolean
         If DbType = pub.EnumDbType.SqlServer Then
-            Dim strSql As Object = "backup   database   ydsale   to   disk='" & Replace(strFilePath, "'", "''") & "' "
+            Dim strSql As String = "backup   database   ydsale   to   disk='" & Replace(strFilePath, "'", "''") & "' "
             Try
                 DataMe.ExecuteSQL(strSql)
                 Return True
