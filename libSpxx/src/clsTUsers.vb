@@ -70,65 +70,65 @@ Public Class clsTUsers
 
     Public Function GetUserList() As dsUser
         Dim ds As New dsUser
-        Dim mysql2 As String
+        Dim strSql As String
 
-        mysql2 = "select * from USERS"
-        ds.Merge(DataMe.GetDataSet(mysql2, "USERS"))
+        strSql = "select * from USERS"
+        ds.Merge(DataMe.GetDataSet(strSql, "USERS"))
         Return (ds)
     End Function
 
     Public Function GetUserGroupList() As dsUser
         Dim ds As New dsUser
-        Dim mysql2 As String
+        Dim strSql As String
 
-        mysql2 = "select * from USERGROUP"
-        ds.Merge(DataMe.GetDataSet(mysql2, "USERGROUP"))
+        strSql = "select * from USERGROUP"
+        ds.Merge(DataMe.GetDataSet(strSql, "USERGROUP"))
         Return (ds)
     End Function
 
     Public Function AddUser(ByVal strUserID As String, ByVal strFullName As String, _
     ByVal strDesc As String, ByVal strPass As String) As Integer
-        Dim mysql5 As String
+        Dim strSql As String
 
-        mysql5 = "insert into users values('" + SqlText(strUserID) + "','" + _
+        strSql = "insert into users values('" + SqlText(strUserID) + "','" + _
         SqlText(strFullName) + "','" + SqlText(strDesc) + "','','" + _
         SqlText(strPass) + "','True')"
-        Return (DataMe.ExecuteSQL(mysql5))
+        Return (DataMe.ExecuteSQL(strSql))
     End Function
 
     Public Function AddUser(ByRef struUserIn As struUser) As Integer
-        Dim mysql5 As String
+        Dim strSql As String
 
-        mysql5 = "insert into users values('" + SqlText(struUserIn.strID) + "','" + _
+        strSql = "insert into users values('" + SqlText(struUserIn.strID) + "','" + _
         SqlText(struUserIn.strName) + "','" + SqlText(struUserIn.strDesc) + "','" + _
         SqlText(struUserIn.strGroup) + "','" + SqlText(struUserIn.strPwd) + "','" + _
         CStr(struUserIn.bEnable) + "')"
-        Return (DataMe.ExecuteSQL(mysql5))
+        Return (DataMe.ExecuteSQL(strSql))
     End Function
 
     Public Function DelUser(ByVal strUserID As String) As Integer
-        Dim mysql9 As String
+        Dim strSql As String
 
-        mysql9 = "delete from  USERS where USER_ID='" + SqlText(strUserID) + "'"
-        Return (DataMe.ExecuteSQL(mysql9))
+        strSql = "delete from  USERS where USER_ID='" + SqlText(strUserID) + "'"
+        Return (DataMe.ExecuteSQL(strSql))
     End Function
 
     Public Function PassChg(ByVal strUserId As String, ByVal strNewPass As String) As Integer
-        Dim mysql9 As String
+        Dim strSql As String
 
-        mysql9 = "update users set user_pwd='" + SqlText(strNewPass) + "' where user_id='" & SqlText(strUserId) & _
+        strSql = "update users set user_pwd='" + SqlText(strNewPass) + "' where user_id='" & SqlText(strUserId) & _
         "'"
-        Return (DataMe.ExecuteSQL(mysql9))
+        Return (DataMe.ExecuteSQL(strSql))
     End Function
 
     Public Function CheckPass(ByRef struUserIn As struUser, ByVal strUserId As String, ByVal strPass As String) As Boolean
         Dim ds As New dsUser
-        Dim mysql As String
+        Dim strSql As String
         Dim user As dsUser.USERSRow
         Try
 
-            mysql = "select * from USERS where USER_ID='" + SqlText(strUserId) + "' and USER_PWD='" + SqlText(strPass) + "'"
-            ds.Merge(DataMe.GetDataSet(mysql, "USERS"))
+            strSql = "select * from USERS where USER_ID='" + SqlText(strUserId) + "' and USER_PWD='" + SqlText(strPass) + "'"
+            ds.Merge(DataMe.GetDataSet(strSql, "USERS"))
             If ds.Tables(0).Rows.Count > 0 Then
                 user = ds.USERS(0)
                 With struUserIn
@@ -154,11 +154,11 @@ Public Class clsTUsers
 
     Public Function GetUserProp(ByRef struUserIn As struUser, ByVal strUserId As String) As struUser
         Dim ds As New dsUser
-        Dim mysql2 As String
+        Dim strSql As String
         Dim user As dsUser.USERSRow
 
-        mysql2 = "select * from USERS where USER_ID='" + SqlText(strUserId) + "'"
-        ds.Merge(DataMe.GetDataSet(mysql2, "USERS"))
+        strSql = "select * from USERS where USER_ID='" + SqlText(strUserId) + "'"
+        ds.Merge(DataMe.GetDataSet(strSql, "USERS"))
         If ds.Tables(0).Rows.Count > 0 Then
             user = ds.USERS(0)
             struUserIn.strID = user.USER_ID
