@@ -154,7 +154,7 @@ Public Class clsTCsb
 		End Try
 	End Function
 
-	Function GetCsbTypeList(ByVal strReturn As Collections.Hashtable) As Collections.Hashtable
+	Function GetCsbTypeList(ByVal htReturn As Collections.Hashtable) As Collections.Hashtable
 		Dim ds As New DataSet
 		Dim strSql As String
 		strSql = "select distinct CS_TypeCode,CS_TypeName from  参数表 order by  CS_TypeCode,CS_TypeName"
@@ -165,11 +165,11 @@ Public Class clsTCsb
 				' DISTINCT covers the pair, so a name stored under two codes appears twice. A
 				' clash with an existing key throws, and the table is returned with the entries
 				' added so far.
-				strReturn.Add(strReturn.Count, row.Item(1))
+				htReturn.Add(htReturn.Count, row.Item(1))
 			Next
-			Return strReturn
+			Return htReturn
 		Catch myEx As Exception
-			Return strReturn
+			Return htReturn
 		End Try
 	End Function
 
