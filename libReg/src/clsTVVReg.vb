@@ -67,10 +67,8 @@ Public Class clsTVVReg
 
     '根据VVUSERNAME判断虚拟用户是否存在
     Public Function IsExistByUserName(ByVal strUsername As String) As Boolean
-        Dim dsVVUser As New dsVVUser
         Dim strSQL As String
 
-        dsVVUser.Clear()
         strSQL = "select * from VVUSERS where VV_NAME='" & SqlText(strUsername) & "'"
         Try
             If DataMe.GetDataSet(strSQL, "VVUSERS").Tables(0).Rows.Count > 0 Then
@@ -85,10 +83,8 @@ Public Class clsTVVReg
 
     '根据VVPHONE判断虚拟用户是否存在
     Public Function IsExistByPhone(ByVal strPhone As String) As Boolean
-        Dim dsVVUser As New dsVVUser
         Dim strSQL As String
 
-        dsVVUser.Clear()
         strSQL = "select * from VVUSERS where VV_MOBILE='" & SqlText(strPhone) & "'"
         Try
             If DataMe.GetDataSet(strSQL, "VVUSERS").Tables(0).Rows.Count > 0 Then
