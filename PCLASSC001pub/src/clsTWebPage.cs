@@ -53,8 +53,7 @@ namespace PCLASS_C001.pub
 		public Hashtable  MatchTable(string strWebPageContent)
 		{
 			string strPat = @"<table.*</table>";
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strWebPageContent,strPat);
+			Hashtable hasOut=MatchPat(strWebPageContent,strPat);
 			hasOut=RemoveUnUsedStr(hasOut,"</table>");
 			return hasOut;
 		}
@@ -79,89 +78,68 @@ namespace PCLASS_C001.pub
 		public Hashtable  MatchTableTh(string strWebPageContent)
 		{
 			string strPat = @"(?s)<th[^>]*>(?<content>.*?)</th>";
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strWebPageContent,strPat);
+			Hashtable hasOut=MatchPat(strWebPageContent,strPat);
 			hasOut=RemoveUnUsedStr(hasOut,"</th>");
 			return hasOut;	
 		}
 		public Hashtable  MatchTableTr(string strWebPageContent)
 		{
 			string strPat = @"(?s)<tr[^>]*>(?<content>.*?)</tr>";
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strWebPageContent,strPat);
+			Hashtable hasOut=MatchPat(strWebPageContent,strPat);
 			hasOut=RemoveUnUsedStr(hasOut,"</tr>");
 			return hasOut;	
 		}
 		public Hashtable  MatchTableTrTd(string strWebPageContent)
 		{
 			string strPat = @"(?s)<td[^>]*>(?<content>.*?)</td>";
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strWebPageContent,strPat);
+			Hashtable hasOut=MatchPat(strWebPageContent,strPat);
 			hasOut=RemoveUnUsedStr(hasOut,"</td>");
 			return hasOut;	
 		}
 		public Hashtable  MatchLink(string strWebPageContent)
 		{
 			string strPat = @"\<a.+?href=['""][^>]*?\""";
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strWebPageContent,strPat);
-			return hasOut;	
+			return MatchPat(strWebPageContent,strPat);	
 		}
 		public Hashtable  MatchLinkHttp(string strWebPageContent)
 		{
 			string strPat = @"\<a[^>]+?href=['""]http[^>]*?\""";
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strWebPageContent,strPat);
-			return hasOut;	
+			return MatchPat(strWebPageContent,strPat);	
 		}
 		public Hashtable  MatchLinkLocal(string strWebPageContent)
 		{
 			string strPat = @"\<a[^>]+?href=['""][/][^>]*?\""";
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strWebPageContent,strPat);
-			return hasOut;	
+			return MatchPat(strWebPageContent,strPat);	
 		}
 		public Hashtable  MatchLinkMailto(string strWebPageContent)
 		{
 			string strPat = @"\<a[^>]+?href=['""]mailto[^>]*?\""";
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strWebPageContent,strPat);
-			return hasOut;	
+			return MatchPat(strWebPageContent,strPat);	
 		}
 		public Hashtable  MatchTableTrTdLinkSign(string strWebPageContent)
 		{
 			string strPat = @"\<a.+?href=['""](?!http\:\/\/)[^>]*?\>";
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strWebPageContent,strPat);
-			return hasOut;	
+			return MatchPat(strWebPageContent,strPat);	
 		}
 		public Hashtable GetLinkContent(string strLinkStr)
 		{
 			string strPat=@">\S+<";
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strLinkStr,strPat);
-			return hasOut;
+			return MatchPat(strLinkStr,strPat);
 		}
 		public Hashtable GetChnContent(string strLinkStr)
 		{			
 			string strPat=@"[\u4e00-\u9fa5]+" ;
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strLinkStr,strPat);
-			return hasOut;
+			return MatchPat(strLinkStr,strPat);
 		}
 		public Hashtable GetNumContent(string strLinkStr)
 		{			
 			string strPat=@"[1-9]*[1-9][0-9]*" ;
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strLinkStr,strPat);
-			return hasOut;
+			return MatchPat(strLinkStr,strPat);
 		}
 		public Hashtable GetTmCodeContent(string strLinkStr)
 		{			
 			string strPat=@"[6][9][0-5][0-9]*" ;
-			Hashtable hasOut=null;
-			hasOut=MatchPat(strLinkStr,strPat);
-			return hasOut;
+			return MatchPat(strLinkStr,strPat);
 		}
 		private string RemoveUnUsedChar(string strIn)
 		{
