@@ -30,7 +30,7 @@ namespace PCLASS_C001.pub
 			}
 			catch(WebException e)
 			{
-				errStr=e.Message.ToString();
+				errStr=e.Message;
 			}
 			catch(Exception e)
 			{
