@@ -172,8 +172,7 @@ namespace PCLASS_C001.pub
 		private Hashtable  MatchPat(string strWebPageContent,string strPat)
 		{
 			Hashtable hasOut=new Hashtable();
-			string strTemp=strWebPageContent;
-			MatchCollection matches=Regex.Matches(strTemp, strPat, RegexOptions.IgnoreCase | RegexOptions.IgnorePatternWhitespace );
+			MatchCollection matches=Regex.Matches(strWebPageContent, strPat, RegexOptions.IgnoreCase | RegexOptions.IgnorePatternWhitespace );
 			int i=0;
 			foreach (Match match in matches)
 			{
@@ -184,9 +183,7 @@ namespace PCLASS_C001.pub
 		}
 		public string GetGridValues(string strGridContent)
 		{
-			string val="";
-			
-			return val;
+			return "";
 		}
 
 	}
