@@ -62,14 +62,14 @@ namespace PCLASS_C001.pub
             
 			try
 			{
-				string huray = null;
-				string path1 = null;
+				string filePath = null;
+				string physicalFolder = null;
 				string folder = path;
 
 				//判断是否需要建目录
 				if (creatDirectory)
                     folder = "\\" +DateTime.Now.ToString("yyyyMMdd") + "\\";
-                path1 = HttpContext.Current.Server.MapPath(".") + folder;
+                physicalFolder = HttpContext.Current.Server.MapPath(".") + folder;
 
 				string fileName=name.FileName.Trim();
 
@@ -82,7 +82,7 @@ namespace PCLASS_C001.pub
 				string extension=fileName.Substring(fileName.LastIndexOf(".")+1);
 				long iSize=name.ContentLength ;
 				string [] filetypes=fileType.Split('|');
-				bool flag=false;
+				bool typeAllowed=false;
 				if (iSize/1024>=sizes)
 				{
 					message("上传的图片不能大于"+sizes+"KB");
@@ -92,33 +92,33 @@ namespace PCLASS_C001.pub
 				{
 					if (string.Compare(s,extension,true)==0)
 					{
-						flag=true;
+						typeAllowed=true;
 						break;
 					}
 				}
-				if (!flag)
+				if (!typeAllowed)
 				{
 					message("目前本系统支持的格式为:"+fileType);
 					return null;
 				}
 				if (creatDirectory)
-					System.IO.Directory.CreateDirectory(path1);
-				System.IO.DirectoryInfo dir = new System.IO.DirectoryInfo(path1);
+					System.IO.Directory.CreateDirectory(physicalFolder);
+				System.IO.DirectoryInfo dir = new System.IO.DirectoryInfo(physicalFolder);
 				if(!dir.Exists)
 				{
 					message("程序设置的文件存放目录不存在！");
 					return null;
 				}
-				huray=System.IO.Path.GetFullPath(path1+strRemoteFileName+"."+extension);
-				if (!huray.StartsWith(System.IO.Path.GetFullPath(path1),StringComparison.OrdinalIgnoreCase))
+				filePath=System.IO.Path.GetFullPath(physicalFolder+strRemoteFileName+"."+extension);
+				if (!filePath.StartsWith(System.IO.Path.GetFullPath(physicalFolder),StringComparison.OrdinalIgnoreCase))
 				{
 					message("文件名不正确！");
 					return null;
 				}
-				name.SaveAs(huray);
-				huray =folder+strRemoteFileName+"."+extension;
-				huray=huray.Replace('\\','/');
-				return huray;
+				name.SaveAs(filePath);
+				filePath =folder+strRemoteFileName+"."+extension;
+				filePath=filePath.Replace('\\','/');
+				return filePath;
 			}
 			catch
 			{
