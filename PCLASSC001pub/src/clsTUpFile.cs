@@ -40,12 +40,12 @@ namespace PCLASS_C001.pub
 			}
 		}
 
-		public string SaveFileAs(HttpPostedFile name,bool creatDirectory)
+		public string SaveFileAs(HttpPostedFile postedFile,bool creatDirectory)
 		{
 
 			string filename = DateTime.Now.ToString("yyyyMMddHHssfffffff");
 
-			return SaveFile(name,filename,creatDirectory);
+			return SaveFile(postedFile,filename,creatDirectory);
 		}
 		private void  message(string msg,string url)
 		{
@@ -57,7 +57,7 @@ namespace PCLASS_C001.pub
 			HttpResponse h=HttpContext.Current.Response;
 			h.Write("<script language=javascript>alert('"+msg+"');</script>");
 		}
-		public string SaveFile(HttpPostedFile name,string strRemoteFileName,bool creatDirectory)
+		public string SaveFile(HttpPostedFile postedFile,string strRemoteFileName,bool creatDirectory)
 		{
             
 			try
@@ -71,7 +71,7 @@ namespace PCLASS_C001.pub
                     folder = "\\" +DateTime.Now.ToString("yyyyMMdd") + "\\";
                 physicalFolder = HttpContext.Current.Server.MapPath(".") + folder;
 
-				string fileName=name.FileName.Trim();
+				string fileName=postedFile.FileName.Trim();
 
 				if(fileName=="" || fileName==null)
 				{
@@ -80,7 +80,7 @@ namespace PCLASS_C001.pub
 				}
 				//文件扩展名
 				string extension=fileName.Substring(fileName.LastIndexOf(".")+1);
-				long iSize=name.ContentLength ;
+				long iSize=postedFile.ContentLength ;
 				string [] filetypes=fileType.Split('|');
 				bool typeAllowed=false;
 				if (iSize/1024>=sizes)
@@ -115,7 +115,7 @@ namespace PCLASS_C001.pub
 					message("文件名不正确！");
 					return null;
 				}
-				name.SaveAs(filePath);
+				postedFile.SaveAs(filePath);
 				filePath =folder+strRemoteFileName+"."+extension;
 				filePath=filePath.Replace('\\','/');
 				return filePath;
@@ -127,20 +127,20 @@ namespace PCLASS_C001.pub
 			}
 		}
 
-        public string SaveFile(HttpPostedFile name, bool creatDirectory)
+        public string SaveFile(HttpPostedFile postedFile, bool creatDirectory)
         {
-            string strRemoteFileName = System.IO.Path.GetFileNameWithoutExtension(name.FileName.Trim());
+            string strRemoteFileName = System.IO.Path.GetFileNameWithoutExtension(postedFile.FileName.Trim());
         
-            return SaveFile(name, strRemoteFileName,  creatDirectory);
+            return SaveFile(postedFile, strRemoteFileName,  creatDirectory);
         }
 
-        public string SavePicFile(HttpPostedFile name, string strRemoteFileName, bool creatDirectory) {
+        public string SavePicFile(HttpPostedFile postedFile, string strRemoteFileName, bool creatDirectory) {
             Sizes = 4000;
             Path = "upfiles";
 
             //没给文件名的时候，以源文件名保存
-            if (strRemoteFileName == string.Empty) return SaveFile(name, creatDirectory);
-            else return SaveFile(name, strRemoteFileName, creatDirectory);
+            if (strRemoteFileName == string.Empty) return SaveFile(postedFile, creatDirectory);
+            else return SaveFile(postedFile, strRemoteFileName, creatDirectory);
         }
 	}
 }
