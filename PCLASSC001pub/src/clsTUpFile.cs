@@ -40,12 +40,12 @@ namespace PCLASS_C001.pub
 			}
 		}
 
-		public string SaveFileAs(HttpPostedFile name,bool creatDirectory)
+		public string SaveFileAs(HttpPostedFile postedFile,bool creatDirectory)
 		{
 
 			string filename = DateTime.Now.ToString("yyyyMMddHHssfffffff");
 
-			return SaveFile(name,filename,creatDirectory);
+			return SaveFile(postedFile,filename,creatDirectory);
 		}
 		private void  message(string msg,string url)
 		{
@@ -57,21 +57,21 @@ namespace PCLASS_C001.pub
 			HttpResponse h=HttpContext.Current.Response;
 			h.Write("<script language=javascript>alert('"+msg+"');</script>");
 		}
-		public string SaveFile(HttpPostedFile name,string strRemoteFileName,bool creatDirectory)
+		public string SaveFile(HttpPostedFile postedFile,string strRemoteFileName,bool creatDirectory)
 		{
             
 			try
 			{
-				string huray = null;
-				string path1 = null;
+				string filePath = null;
+				string physicalFolder = null;
 				string folder = path;
 
 				//判断是否需要建目录
 				if (creatDirectory)
                     folder = "\\" +DateTime.Now.ToString("yyyyMMdd") + "\\";
-                path1 = HttpContext.Current.Server.MapPath(".") + folder;
+                physicalFolder = HttpContext.Current.Server.MapPath(".") + folder;
 
-				string fileName=name.FileName.Trim();
+				string fileName=postedFile.FileName.Trim();
 
 				if(fileName=="" || fileName==null)
 				{
@@ -80,9 +80,9 @@ namespace PCLASS_C001.pub
 				}
 				//文件扩展名
 				string extension=fileName.Substring(fileName.LastIndexOf(".")+1);
-				long iSize=name.ContentLength ;
+				long iSize=postedFile.ContentLength ;
 				string [] filetypes=fileType.Split('|');
-				bool flag=false;
+				bool typeAllowed=false;
 				if (iSize/1024>=sizes)
 				{
 					message("上传的图片不能大于"+sizes+"KB");
@@ -92,33 +92,33 @@ namespace PCLASS_C001.pub
 				{
 					if (string.Compare(s,extension,true)==0)
 					{
-						flag=true;
+						typeAllowed=true;
 						break;
 					}
 				}
-				if (!flag)
+				if (!typeAllowed)
 				{
 					message("目前本系统支持的格式为:"+fileType);
 					return null;
 				}
 				if (creatDirectory)
-					System.IO.Directory.CreateDirectory(path1);
-				System.IO.DirectoryInfo dir = new System.IO.DirectoryInfo(path1);
+					System.IO.Directory.CreateDirectory(physicalFolder);
+				System.IO.DirectoryInfo dir = new System.IO.DirectoryInfo(physicalFolder);
 				if(!dir.Exists)
 				{
 					message("程序设置的文件存放目录不存在！");
 					return null;
 				}
-				huray=System.IO.Path.GetFullPath(path1+strRemoteFileName+"."+extension);
-				if (!huray.StartsWith(System.IO.Path.GetFullPath(path1),StringComparison.OrdinalIgnoreCase))
+				filePath=System.IO.Path.GetFullPath(physicalFolder+strRemoteFileName+"."+extension);
+				if (!filePath.StartsWith(System.IO.Path.GetFullPath(physicalFolder),StringComparison.OrdinalIgnoreCase))
 				{
 					message("文件名不正确！");
 					return null;
 				}
-				name.SaveAs(huray);
-				huray =folder+strRemoteFileName+"."+extension;
-				huray=huray.Replace('\\','/');
-				return huray;
+				postedFile.SaveAs(filePath);
+				filePath =folder+strRemoteFileName+"."+extension;
+				filePath=filePath.Replace('\\','/');
+				return filePath;
 			}
 			catch
 			{
@@ -127,20 +127,20 @@ namespace PCLASS_C001.pub
 			}
 		}
 
-        public string SaveFile(HttpPostedFile name, bool creatDirectory)
+        public string SaveFile(HttpPostedFile postedFile, bool creatDirectory)
         {
-            string strRemoteFileName = System.IO.Path.GetFileNameWithoutExtension(name.FileName.Trim());
+            string strRemoteFileName = System.IO.Path.GetFileNameWithoutExtension(postedFile.FileName.Trim());
         
-            return SaveFile(name, strRemoteFileName,  creatDirectory);
+            return SaveFile(postedFile, strRemoteFileName,  creatDirectory);
         }
 
-        public string SavePicFile(HttpPostedFile name, string strRemoteFileName, bool creatDirectory) {
+        public string SavePicFile(HttpPostedFile postedFile, string strRemoteFileName, bool creatDirectory) {
             Sizes = 4000;
             Path = "upfiles";
 
             //没给文件名的时候，以源文件名保存
-            if (strRemoteFileName == string.Empty) return SaveFile(name, creatDirectory);
-            else return SaveFile(name, strRemoteFileName, creatDirectory);
+            if (strRemoteFileName == string.Empty) return SaveFile(postedFile, creatDirectory);
+            else return SaveFile(postedFile, strRemoteFileName, creatDirectory);
         }
 	}
 }
