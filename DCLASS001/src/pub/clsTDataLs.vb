@@ -25,63 +25,53 @@ Public Class clsTDataLs
     ''' Returns every type together, grouped by type, and newest-first by Cz_id within each type.
     ''' </summary>
     Public Function GetDsList() As DataSet
-        Dim dsRet As DataSet = GetDataSet("select Cz_id,type,Topic,summ,url,cruser,crdate from ldxw  order by type,Cz_id desc ", "ldxw")
-        Return dsRet
+        Return GetDataSet("select Cz_id,type,Topic,summ,url,cruser,crdate from ldxw  order by type,Cz_id desc ", "ldxw")
     End Function
 
     Public Function GetDsXwList() As DataSet
-        Dim dsRet As DataSet = GetDataSet("select Cz_id,Topic,summ,url,cruser,crdate from ldxw where type='news' order by Cz_id desc ", "ldxw")
-        Return dsRet
+        Return GetDataSet("select Cz_id,Topic,summ,url,cruser,crdate from ldxw where type='news' order by Cz_id desc ", "ldxw")
     End Function
     ''' <summary>
     ''' Case entries ('case') in the same listing shape as the news list.
     ''' </summary>
     Public Function GetDsALList() As DataSet
-        Dim dsRet As DataSet = GetDataSet("select Cz_id,Topic,summ,url,cruser,crdate from ldxw where type='case' order by Cz_id desc ", "ldxw")
-        Return dsRet
+        Return GetDataSet("select Cz_id,Topic,summ,url,cruser,crdate from ldxw where type='case' order by Cz_id desc ", "ldxw")
     End Function
     ''' <summary>
     ''' Study entries ('study') in the same listing shape.
     ''' </summary>
     Public Function GetDsWZList() As DataSet
-        Dim dsRet As DataSet = GetDataSet("select Cz_id,Topic,summ,url,cruser,crdate from ldxw where type='study' order by Cz_id desc ", "ldxw")
-        Return dsRet
+        Return GetDataSet("select Cz_id,Topic,summ,url,cruser,crdate from ldxw where type='study' order by Cz_id desc ", "ldxw")
     End Function
     ''' <summary>
     ''' Laws have no summ in the listing. Instead they carry subtype and are ordered by subtype
     ''' first, then by Cz_id descending.
     ''' </summary>
     Public Function GetDsFgList() As DataSet
-        Dim dsRet As DataSet = GetDataSet("select Cz_id,subtype,Topic,url,cruser,crdate from ldxw where type='laws' order by subtype,Cz_id desc ", "ldxw")
-        Return dsRet
+        Return GetDataSet("select Cz_id,subtype,Topic,url,cruser,crdate from ldxw where type='laws' order by subtype,Cz_id desc ", "ldxw")
     End Function
 
     ''' <summary>
     ''' All columns of every law row, in no set order.
     ''' </summary>
     Public Function GetDsFg() As DataSet
-        Dim dsRet As DataSet = GetDataSet("select * from ldxw where type='laws'", "ldxw")
-        Return dsRet
+        Return GetDataSet("select * from ldxw where type='laws'", "ldxw")
     End Function
     Public Function GetDsFg(ByVal strCZID As String) As DataSet
-        Dim dsRet As DataSet = GetDataSet("select * from ldxw where type='laws' and cz_id='" + SqlText(strCZID) + "'", "ldxw")
-        Return dsRet
+        Return GetDataSet("select * from ldxw where type='laws' and cz_id='" + SqlText(strCZID) + "'", "ldxw")
     End Function
     ''' <summary>
     ''' Unlike the same-named method in clsTDataYd, this returns full content rather than a
     ''' 25-character preview.
     ''' </summary>
     Public Function GetDsXw() As DataSet
-        Dim dsRet As DataSet = GetDataSet("select * from ldxw where type='news'", "ldxw")
-        Return dsRet
+        Return GetDataSet("select * from ldxw where type='news'", "ldxw")
     End Function
     Public Function GetDsXw(ByVal strCZID As String) As DataSet
-        Dim dsRet As DataSet = GetDataSet("select * from ldxw where type='news' and cz_id='" + SqlText(strCZID) + "'", "ldxw")
-        Return dsRet
+        Return GetDataSet("select * from ldxw where type='news' and cz_id='" + SqlText(strCZID) + "'", "ldxw")
     End Function
     Public Function GetDsAny(ByVal strCZID As String) As DataSet
-        Dim dsRet As DataSet = GetDataSet("select * from ldxw where cz_id='" + SqlText(strCZID) + "'", "ldxw")
-        Return dsRet
+        Return GetDataSet("select * from ldxw where cz_id='" + SqlText(strCZID) + "'", "ldxw")
     End Function
 
     ''' <summary>

@@ -20,31 +20,27 @@ Public Class clsTDataYd
     ''' Cz_id descending.
     ''' </summary>
     Public Function GetDsXwList() As DataSet
-        Dim dsRet As DataSet = GetDataSet("select Cz_id,Topic,summ,url,cruser,crdate from ldxw where type='news' order by Cz_id desc ", "ldxw")
-        Return dsRet
+        Return GetDataSet("select Cz_id,Topic,summ,url,cruser,crdate from ldxw where type='news' order by Cz_id desc ", "ldxw")
     End Function
     Public Function GetDsXw() As DataSet
         ' Each content value is cut to its first 25 characters and '...' is appended to every row,
         ' even when the content is already shorter. There is no order by, so row order is left to
         ' the database.
-        Dim dsRet As DataSet = GetDataSet("select Cz_id,Topic,summ,left(content,25)+'...' as content,url,cruser,crdate from ldxw where type='news'", "ldxw")
-        Return dsRet
+        Return GetDataSet("select Cz_id,Topic,summ,left(content,25)+'...' as content,url,cruser,crdate from ldxw where type='news'", "ldxw")
     End Function
     ''' <summary>
     ''' Looks up one entry by cz_id but also requires type 'news', so an ID belonging to a law, case
     ''' or study row gives an empty table.
     ''' </summary>
     Public Function GetDsXw(ByVal strCZID As String) As DataSet
-        Dim dsRet As DataSet = GetDataSet("select * from ldxw where type='news' and cz_id='" + SqlText(strCZID) + "'", "ldxw")
-        Return dsRet
+        Return GetDataSet("select * from ldxw where type='news' and cz_id='" + SqlText(strCZID) + "'", "ldxw")
     End Function
     ''' <summary>
     ''' Same lookup as GetDsXw(strCZID) without the type filter, so it returns a row of any type
     ''' with that ID.
     ''' </summary>
     Public Function GetDsAny(ByVal strCZID As String) As DataSet
-        Dim dsRet As DataSet = GetDataSet("select * from ldxw where cz_id='" + SqlText(strCZID) + "'", "ldxw")
-        Return dsRet
+        Return GetDataSet("select * from ldxw where cz_id='" + SqlText(strCZID) + "'", "ldxw")
     End Function
     ''' <summary>
     ''' Type is always 'news' and cruser is always 'guest'. crdate comes from the web server's
