@@ -112,8 +112,7 @@ Public Class clsTUser
     Public Function GetUserState(ByVal UserIdIn As String) As srvSess.UserInfo
         Dim Uinfo As New srvSess.UserInfo
         If Not IsNothing(UserIdIn) Then
-            Uinfo = svSess.GetUserState(UserIdIn)
-            Return Uinfo
+            Return svSess.GetUserState(UserIdIn)
         Else
             Return Uinfo
         End If
@@ -124,9 +123,7 @@ Public Class clsTUser
     '    目前包括：服务时间、服务器使用率等信息
     '***********************
     Public Function GetPubState() As srvSess.PubSessionInfo
-        Dim pInfo As New srvSess.PubSessionInfo
-        pInfo = svSess.GetPubState
-        Return pInfo
+        Return svSess.GetPubState
     End Function
 
     '***********************
