@@ -8,11 +8,11 @@ Public Class clsTCombo
 	'绑定CombBox数据源
 
     Sub SetComboBox(ByVal dsCsbIn As srvCache.dsCsb, ByVal cbxIn As ComboBox, ByVal TypeName As String)
-        Dim dr As DataView
+        Dim dv As DataView
 
-        dr = New DataView(dsCsbIn.参数表, "CS_TypeName='" & Replace(TypeName, "'", "''") & "'", "", DataViewRowState.CurrentRows)
+        dv = New DataView(dsCsbIn.参数表, "CS_TypeName='" & Replace(TypeName, "'", "''") & "'", "", DataViewRowState.CurrentRows)
         With cbxIn
-            .DataSource = dr
+            .DataSource = dv
             .DisplayMember = "CS_ParaName"
             .ValueMember = "CS_ParaCode"
         End With
