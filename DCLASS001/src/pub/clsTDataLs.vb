@@ -139,7 +139,7 @@ Namespace pub
 
 #Region "=====clsTDataEncry====="
 Public Class clsTDataEncry
-    Dim s As New PCLASS_C001.pub.clsTCryptStr
+    Dim sCryptStr As New PCLASS_C001.pub.clsTCryptStr
     ''' <summary>
     ''' Replaces strField in each row of the first table with its encrypted form, changing dsIn in
     ''' place and returning it. A row whose value cannot be read as a string, such as a DBNull,
