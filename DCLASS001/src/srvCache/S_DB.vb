@@ -28,8 +28,9 @@ Namespace srvCache
             ' The base constructor must run first so that protocol defaults such as the timeout
             ' and the cookie and credential settings exist before the endpoint is assigned.
             MyBase.New
-            ' Every new instance points at this fixed endpoint. To use another host, set Url on
-            ' the instance after construction and before the first call.
+            ' Every new instance points at this endpoint, or at the one the setting
+            ' DCLASS_001.srvCache.S_DB names. To use another host, set Url on the instance after
+            ' construction and before the first call.
             Me.Url = "http://www.service-host.example/service/s_db.asmx"
             Dim urlSetting As String = System.Configuration.ConfigurationSettings.AppSettings("DCLASS_001.srvCache.S_DB")
             If (Not (urlSetting) Is Nothing) Then

@@ -26,7 +26,8 @@ Namespace srvDoc
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
         
         ''' <summary>
-        ''' Every new instance starts with this endpoint, and each Invoke and BeginInvoke reads Url
+        ''' Every new instance starts with this endpoint, or with the one the setting
+        ''' DCLASS_001.srvDoc.S_DOC names, and each Invoke and BeginInvoke reads Url
         ''' when it is called, so callers can point an instance at another server by assigning Url
         ''' before calling.
         ''' </summary>

@@ -15,7 +15,8 @@ Public Class S_SESS
     '''<remarks/>
     Public Sub New()
         ' The base constructor sets up the SOAP-over-HTTP client, and the endpoint is assigned
-        ' after it, so every new instance starts at the same fixed address.
+        ' after it, so every new instance starts at the same address: this one, or the one the
+        ' setting DCLASS_001.srvSess.S_SESS names.
         MyBase.New
         ' Url is a plain settable property, so a caller can point an instance at another session
         ' server before its first call; the blocking and Begin methods all read it when they send.
