@@ -55,8 +55,7 @@ Public Class frmMemReg
         ' Any returned text stops registration before a row is built, so nothing reaches the
         ' database.
         If strCheck.Length > 0 Then
-            ' Style 64 is MsgBoxStyle.Information.
-            MsgBox(strCheck, 64, "系统提示")
+            MsgBox(strCheck, MsgBoxStyle.Information, "系统提示")
             Exit Sub
         End If
         '数据适配器
@@ -97,7 +96,7 @@ Public Class frmMemReg
         Try
             '插入新数据
             txtVV.Text = sVvUser.InsertVVUser(oRow)
-            MsgBox("注册成功！您的VV号为:" & txtVV.Text & ",请务必牢记！", 0, "提示")
+            MsgBox("注册成功！您的VV号为:" & txtVV.Text & ",请务必牢记！", MsgBoxStyle.OKOnly, "提示")
             ' Disabling submit keeps the same form from inserting a second member; the new number
             ' stays visible in txtVV.
             btnSubmit.Enabled = False
@@ -121,17 +120,17 @@ Public Class frmMemReg
     Private Sub btnFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFind.Click
         '查重
         If sVvUser.IsExistByUserName(txtName.Text) Then
-            MsgBox("姓名已被注册", 64, "提示")
+            MsgBox("姓名已被注册", MsgBoxStyle.Information, "提示")
         Else
-            MsgBox("该用户名可以使用!", 64, "提示")
+            MsgBox("该用户名可以使用!", MsgBoxStyle.Information, "提示")
         End If
     End Sub
     Private Sub btnFind2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFind2.Click
         '查重
         If sVvUser.IsExistByPhone(txtMobile.Text) Then
-            MsgBox("手机号已被注册", 64, "提示")
+            MsgBox("手机号已被注册", MsgBoxStyle.Information, "提示")
         Else
-            MsgBox("该手机号可以使用!", 64, "提示")
+            MsgBox("该手机号可以使用!", MsgBoxStyle.Information, "提示")
         End If
     End Sub
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click

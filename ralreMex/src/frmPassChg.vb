@@ -27,7 +27,7 @@ Public Class frmPassChg
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
                 Me.Close()
             Else
-                MsgBox("密码更新失败,请检查", 64, "系统提示")
+                MsgBox("密码更新失败,请检查", MsgBoxStyle.Information, "系统提示")
                 Exit Sub
             End If
         End If
@@ -54,7 +54,7 @@ Public Class frmPassChg
         End If
         ' Every check runs before this point, so the user sees all problems in one message box.
         If strError.Length > 0 Then
-            MsgBox(strError, 64, "系统提示")
+            MsgBox(strError, MsgBoxStyle.Information, "系统提示")
             Return False
         End If
         Return True

@@ -26,7 +26,7 @@ Public Class frmPassForget
             With CType(dsVV.VVUSERS.Rows(0), libReg.dsVVUser.VVUSERSRow)
                 '判断回答
                 If (.ANS1 = sSafe.EnCrypt(txtANS1.Text)) And (.ANS2 = sSafe.EnCrypt(txtANS2.Text)) And (.ANS3 = sSafe.EnCrypt(txtANS3.Text)) Then
-                    MsgBox("回答正确，验证通过", 0, "提示")
+                    MsgBox("回答正确，验证通过", MsgBoxStyle.OKOnly, "提示")
                     '显示修改密码窗口
                     Dim D2 As New frmPassForgetChg
                     D2.Owner = Me.Owner
@@ -34,7 +34,7 @@ Public Class frmPassForget
                     Me.Close()
                     D2.ShowDialog()
                 Else
-                    MsgBox("回答不正确，验证不通过", 0 Or 16, "提示")
+                    MsgBox("回答不正确，验证不通过", MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, "提示")
                 End If
             End With
         Else
