@@ -28,11 +28,11 @@ Public Class frmPassForget
                 If (.ANS1 = sSafe.EnCrypt(txtANS1.Text)) And (.ANS2 = sSafe.EnCrypt(txtANS2.Text)) And (.ANS3 = sSafe.EnCrypt(txtANS3.Text)) Then
                     MsgBox("回答正确，验证通过", MsgBoxStyle.OKOnly, "提示")
                     '显示修改密码窗口
-                    Dim D2 As New frmPassForgetChg
-                    D2.Owner = Me.Owner
-                    D2.gUserId = .VV_ID
+                    Dim dlgPwd As New frmPassForgetChg
+                    dlgPwd.Owner = Me.Owner
+                    dlgPwd.gUserId = .VV_ID
                     Me.Close()
-                    D2.ShowDialog()
+                    dlgPwd.ShowDialog()
                 Else
                     MsgBox("回答不正确，验证不通过", MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, "提示")
                 End If
