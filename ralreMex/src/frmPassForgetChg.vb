@@ -24,20 +24,20 @@ Partial Public Class frmPassForgetChg
     ''' nothing failed.
     ''' </summary>
     Private Function CheckForm() As Boolean
-        Dim s As String = ""
+        Dim strError As String = ""
         If Me.txtPass.Text.Length < 6 Then
-            s = s & "密码长度至少5位" & vbCrLf
+            strError = strError & "密码长度至少5位" & vbCrLf
         End If
         If Me.txtPass.Text <> Me.txtConfirmPass.Text Then
-            s = s & "确认密码不符" & vbCrLf
+            strError = strError & "确认密码不符" & vbCrLf
 
 
         End If
         If Trim(gUserId).Length < 3 Then
-            s = s & "用户名不正确" & vbCrLf
+            strError = strError & "用户名不正确" & vbCrLf
         End If
-        If s.Length > 0 Then
-            MsgBox(s, MsgBoxStyle.Information, "系统提示")
+        If strError.Length > 0 Then
+            MsgBox(strError, MsgBoxStyle.Information, "系统提示")
             Return False
         Else
             Return True
