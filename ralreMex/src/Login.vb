@@ -71,8 +71,6 @@ Public Class Login
             If sVvUser.GetDbState > 0 Then
                 If sVvUser.CheckPass(Me.gVvUser, cbxUser.Text, sSafe.EnCrypt(txtPass.Text)) Then
                     Me.gVvUserInfo = Me.gVvUser.VVUSERS.Item(0)
-                    Dim sCfgFile As String
-                    sCfgFile = System.IO.Path.GetFileName(Application.ExecutablePath) + ".config"
                     Dim sList As String
                     sList = sConfig.GetConfigValue("VVID_List")
                     If ("," & sList & ",").IndexOf("," & cbxUser.Text & ",") < 0 Then
