@@ -154,7 +154,7 @@ Public Class Login
         Try
             Dim sList As String
             sList = sConfig.GetConfigValue("VVID_List")
-            cbxUser.Items.AddRange(sList.Split(CType(",", Char)))
+            cbxUser.Items.AddRange(sList.Split(","c))
         Catch ex As Exception
             MsgBox("读取配置文件错误,请检查应用程序目录下的.config文件", MsgBoxStyle.OKOnly)
         End Try
