@@ -71,8 +71,6 @@ Public Class Login
             If sVvUser.GetDbState > 0 Then
                 If sVvUser.CheckPass(Me.gVvUser, cbxUser.Text, sSafe.EnCrypt(txtPass.Text)) Then
                     Me.gVvUserInfo = Me.gVvUser.VVUSERS.Item(0)
-                    Dim sCfgFile As String
-                    sCfgFile = System.IO.Path.GetFileName(Application.ExecutablePath) + ".config"
                     Dim sList As String
                     sList = sConfig.GetConfigValue("VVID_List")
                     If ("," & sList & ",").IndexOf("," & cbxUser.Text & ",") < 0 Then
@@ -156,7 +154,7 @@ Public Class Login
         Try
             Dim sList As String
             sList = sConfig.GetConfigValue("VVID_List")
-            cbxUser.Items.AddRange(sList.Split(CType(",", Char)))
+            cbxUser.Items.AddRange(sList.Split(","c))
         Catch ex As Exception
             MsgBox("读取配置文件错误,请检查应用程序目录下的.config文件", MsgBoxStyle.OKOnly)
         End Try
