@@ -59,7 +59,7 @@ Public Class frmSP_POS
 #Region "商品操作处理(商品编码、删除、插入、修改)  "
     '1显示商品信息
     Private Sub txtSpbm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSpbm.KeyDown
-        If e.KeyCode = 13 And txtSpbm.Text.Trim <> "" Then
+        If e.KeyCode = Keys.Enter And txtSpbm.Text.Trim <> "" Then
             GetSpxx()
             txtSpbm.Clear()
             txtSpbm.SelectAll()
@@ -84,30 +84,30 @@ Public Class frmSP_POS
     Private Sub frmSP_POS_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
     Handles MyBase.KeyDown
         Select Case e.KeyCode
-            Case 13   'Enter
+            Case Keys.Enter
                 txtSpbm.Focus()
                 txtSpbm.SelectAll()
 
-            Case 112 'F1
+            Case Keys.F1
 
-            Case 113 'F2
+            Case Keys.F2
 
-            Case 114 'F3
+            Case Keys.F3
 
-            Case 115 'F4
+            Case Keys.F4
                 Dim frmPosTJ As New frmSP_TJ_POS
                 frmPosTJ.Owner = Me
                 frmPosTJ.StartPosition = FormStartPosition.CenterParent
                 frmPosTJ.ShowDialog()
 
-            Case 116 'F5
+            Case Keys.F5
                 If lblJe.Text <> "0" Then
                     SaveXsxx()
                 End If
 
-            Case 117 'F6
+            Case Keys.F6
 
-            Case 118 'F7
+            Case Keys.F7
                 If bSaleState = False Then
                     Dim frmConfig As New Config
                     frmConfig.ShowDialog()
@@ -120,21 +120,21 @@ Public Class frmSP_POS
                     MsgBox("当前处理销售状态,不能进行参数配置", 64, "提示")
                 End If
 
-            Case 120 'F9
+            Case Keys.F9
 
-            Case 121 'F10
+            Case Keys.F10
                 Dim s1 As String
                 s1 = "http://www.evletec.example"
                 '在 Mono 上 Process.Start(网址) 不交给浏览器,直接用 xdg-open
                 If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", s1) Else System.Diagnostics.Process.Start(s1)
 
 
-            Case 122 'F11
+            Case Keys.F11
                 Dim rowfrmChoose As New frmSP_SPXZ
                 rowfrmChoose.Owner = Me
                 rowfrmChoose.ShowDialog()
 
-            Case 123 'F12
+            Case Keys.F12
                 Dim frmAb As New frmAbout
                 Try
                     sLog.AddLog("打开操作关于模块", gVvUserInfo.VV_ID, "")
@@ -144,7 +144,7 @@ Public Class frmSP_POS
                     MsgBox("出错:" & ex.Message)
                 End Try
 
-            Case 46 'Delete  暂时删除,调试用
+            Case Keys.Delete '暂时删除,调试用
                 If dgMain.CurrentRowIndex >= 0 And dgMain.CurrentRowIndex < dsSpxs1.POS销售商品.Count Then
                     rowSpxs_d = dsSpxs1.POS销售商品.Rows(dgMain.CurrentRowIndex)
                     dSpSum = dSpSum - rowSpxs_d.销售总金额
@@ -155,19 +155,19 @@ Public Class frmSP_POS
                 End If
 
 
-            Case 38 '上一行
+            Case Keys.Up '上一行
                 If dgMain.CurrentRowIndex > 0 Then
                     dgMain.CurrentRowIndex() = dgMain.CurrentRowIndex - 1
                 End If
-            Case 40 '下一行
+            Case Keys.Down '下一行
                 If dgMain.CurrentRowIndex < dsSpxs1.POS销售商品.Rows.Count - 1 Then
                     dgMain.CurrentRowIndex() = dgMain.CurrentRowIndex + 1
                 End If
 
-            Case 37 '上一屏
-            Case 35 '全部删除
+            Case Keys.Left '上一屏
+            Case Keys.End '全部删除
                 ClearAllData()
-            Case 33 '挂单 PAGE UP
+            Case Keys.PageUp '挂单
                 If bSaleState = True And dsSpxs1.POS销售商品.Count > 0 Then
                     DisKeep.KeepXsd(dsSpxs1, dSpSum)
                     InitFaceData()
@@ -175,7 +175,7 @@ Public Class frmSP_POS
                     bSaleState = False
                 End If
 
-            Case 36 '解挂 HOME
+            Case Keys.Home '解挂
                 If bSaleState = False Then
                     Dim frmKeep As New DisKeep
                     If frmKeep.ShowDialog() = DialogResult.OK Then
@@ -192,10 +192,10 @@ Public Class frmSP_POS
                     MsgBox("当前处理销售状态,不能解挂", 64, "提示")
                 End If
 
-            Case 107  '修改
+            Case Keys.Add '修改
                 txtSl.Focus()
                 txtSl.SelectAll()
-            Case 111
+            Case Keys.Divide
                 '折扣修改   
                 '处理修改
                 frmPosModi.Top = Me.dgMain.Parent.Top + 90 + dgMain.CurrentRowIndex * (dgMain.PreferredRowHeight + 6)
@@ -228,14 +228,14 @@ Public Class frmSP_POS
                     End If
                 End If
                 txtSpbm.Text = ""
-            Case 106 ' 结算 *小键盘
+            Case Keys.Multiply '结算
                 If lblJe.Text <> "0" Then
                     SaveXsxx()
                 End If
-            Case 109 '钱箱 -小键盘
+            Case Keys.Subtract '钱箱
                 sPrint.OpenMoneyBox()
 
-            Case 27  '退出ESC
+            Case Keys.Escape '退出
                 Me.Close()
         End Select
 
@@ -300,7 +300,7 @@ Public Class frmSP_POS
     End Sub
 
     Private Sub frmSP_POS_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
-        If e.KeyCode >= 48 And e.KeyCode <= 105 Then
+        If e.KeyCode >= Keys.D0 And e.KeyCode <= Keys.NumPad9 Then
         Else
             txtSpbm.Text = ""
         End If
