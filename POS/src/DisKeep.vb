@@ -32,7 +32,7 @@ Public Class DisKeep
         If dgMain.CurrentRowIndex >= 0 Then
             Me.DialogResult = DialogResult.OK
         Else
-            MsgBox("请选择你要解挂的销售单", 64, "提示")
+            MsgBox("请选择你要解挂的销售单", MsgBoxStyle.Information, "提示")
         End If
     End Sub
 

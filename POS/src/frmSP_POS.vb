@@ -75,7 +75,7 @@ Public Class frmSP_POS
             End If
             txtSl.Text = Decimal.Parse(txtSl.Text)
         Catch ex As Exception
-            MsgBox("数字格式有误，请检查", 16, "提示")
+            MsgBox("数字格式有误，请检查", MsgBoxStyle.Critical, "提示")
             txtSl.Focus()
             txtSl.SelectAll()
         End Try
@@ -117,7 +117,7 @@ Public Class frmSP_POS
                         End
                     End If
                 Else
-                    MsgBox("当前处理销售状态,不能进行参数配置", 64, "提示")
+                    MsgBox("当前处理销售状态,不能进行参数配置", MsgBoxStyle.Information, "提示")
                 End If
 
             Case Keys.F9
@@ -189,7 +189,7 @@ Public Class frmSP_POS
                         bSaleState = True
                     End If
                 Else
-                    MsgBox("当前处理销售状态,不能解挂", 64, "提示")
+                    MsgBox("当前处理销售状态,不能解挂", MsgBoxStyle.Information, "提示")
                 End If
 
             Case Keys.Add '修改
@@ -424,7 +424,7 @@ Public Class frmSP_POS
 
         Dim frmPay As New frmSP_POS_Pay
         If dSpSum >= 1000000 Then
-            MsgBox("总金额不允许超过1000000,请检查", 64, "提示")
+            MsgBox("总金额不允许超过1000000,请检查", MsgBoxStyle.Information, "提示")
             Exit Sub
         End If
         Dim strprntstr As String
@@ -459,7 +459,7 @@ Public Class frmSP_POS
                 '销售单没有保存:仍为销售状态,收银员可重新付款
                 sbpStatus.Text = "销售状态:销售状态"
                 bSaleState = True
-                MsgBox("出错了:" & ex.Message, 16, "提示")
+                MsgBox("出错了:" & ex.Message, MsgBoxStyle.Critical, "提示")
                 sFileLog.LogErr(Me.Name, gVvUserInfo.VV_ID, "", "SaveXsxx出错:" & ex.Message)
             End Try
 
@@ -573,7 +573,7 @@ Public Class frmSP_POS
             lblJe.Text = dSpSum.ToString
             txtSl.Text = "1"
         Catch ex As Exception
-            MsgBox("出错了:" & ex.Message, 16, "提示")
+            MsgBox("出错了:" & ex.Message, MsgBoxStyle.Critical, "提示")
             sFileLog.LogErr(Me.Name, gVvUserInfo.VV_ID, "", "AddNewRow方法出错" & ex.Message)
         End Try
 

@@ -104,7 +104,7 @@ Public Class frmSP_POS_Pay
             ' Allowed change is -0.1 up to, but not including, 100; for example, due 20 and paid
             ' 150 gives 130, which is rejected.
             If (Ret < -0.1 Or Ret >= 100) Then
-                MsgBox("找零一般不允许低于-0.1或大于100,请重新输入", 16 + 0, "提示")
+                MsgBox("找零一般不允许低于-0.1或大于100,请重新输入", MsgBoxStyle.Critical, "提示")
                 txtPay.Focus()
                 txtPay.SelectAll()
                 btnOk.Enabled = False
@@ -112,7 +112,7 @@ Public Class frmSP_POS_Pay
             End If
             btnOk.Enabled = True
         Catch ex As Exception
-            MsgBox("数字格式有误，请检查", 16 + 0, "提示")
+            MsgBox("数字格式有误，请检查", MsgBoxStyle.Critical, "提示")
             txtPay.Focus()
             txtPay.SelectAll()
         Finally
