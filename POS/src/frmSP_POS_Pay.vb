@@ -60,7 +60,7 @@ Public Class frmSP_POS_Pay
     ''' move to the next field.
     ''' </summary>
     Private Sub Pay_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             e.Handled = True
             SendKeys.Send("{TAB}")
         End If
