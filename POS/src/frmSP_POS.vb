@@ -541,7 +541,7 @@ Public Class frmSP_POS
     '提示全清
     Public Sub ClearAllData()
         If MessageBox.Show("是否清除全部销售记录?", "星辰网销售系统", MessageBoxButtons.YesNo, _
-        MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = vbYes Then
+        MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
             InitFaceData()
             sbpStatus.Text = "销售状态:待销售状态"
             bSaleState = False
