@@ -427,7 +427,6 @@ Public Class frmSP_POS
             MsgBox("总金额不允许超过1000000,请检查", MsgBoxStyle.Information, "提示")
             Exit Sub
         End If
-        Dim strprntstr As String
         frmPay.lblJe.Text = Decimal.Round(dSpSum, 1).ToString("C")
         frmPay.txtPay.Text = Decimal.Round(dSpSum, 1).ToString
         frmPay.txtPay.Focus()
@@ -447,8 +446,7 @@ Public Class frmSP_POS
                 rowSpxs_t.实付金额 = Decimal.Parse(frmPay.lblJe.Text, System.Globalization.NumberStyles.Currency)
                 If sSpxx.InsertSpxs(dsSpxs1) <= 0 Then Throw New Exception("销售单没有保存")
                 If frmPay.cbxPrint.Checked Then
-                    strprntstr = GetPrintStr(dsSpxs1)
-                    sPrint.PrintString(strprntstr)
+                    sPrint.PrintString(GetPrintStr(dsSpxs1))
                 End If
                 frmPay.Dispose()
                 iSalesCount += 1   '判断是否需要修改用户等级
