@@ -123,16 +123,16 @@ Public Class frmSP_POS
             Case Keys.F9
 
             Case Keys.F10
-                Dim s1 As String
-                s1 = "http://www.evletec.example"
+                Dim strUrl As String
+                strUrl = "http://www.evletec.example"
                 '在 Mono 上 Process.Start(网址) 不交给浏览器,直接用 xdg-open
-                If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", s1) Else System.Diagnostics.Process.Start(s1)
+                If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", strUrl) Else System.Diagnostics.Process.Start(strUrl)
 
 
             Case Keys.F11
-                Dim rowfrmChoose As New frmSP_SPXZ
-                rowfrmChoose.Owner = Me
-                rowfrmChoose.ShowDialog()
+                Dim frmChoose As New frmSP_SPXZ
+                frmChoose.Owner = Me
+                frmChoose.ShowDialog()
 
             Case Keys.F12
                 Dim frmAb As New frmAbout
@@ -253,11 +253,11 @@ Public Class frmSP_POS
         '退出保存
         If MessageBox.Show("确定退出POS系统?", "星辰网销售系统", MessageBoxButtons.YesNo) = DialogResult.Yes Then
             If bSaleState = True Then
-                Dim ok As System.Windows.Forms.DialogResult
-                ok = MessageBox.Show("所选商品没有保存,是否保存?", "星辰网销售系统", MessageBoxButtons.YesNoCancel)
-                If ok = Windows.Forms.DialogResult.Yes Then
+                Dim diag As System.Windows.Forms.DialogResult
+                diag = MessageBox.Show("所选商品没有保存,是否保存?", "星辰网销售系统", MessageBoxButtons.YesNoCancel)
+                If diag = Windows.Forms.DialogResult.Yes Then
                     SaveXsxx()
-                ElseIf ok = System.Windows.Forms.DialogResult.Cancel Then
+                ElseIf diag = System.Windows.Forms.DialogResult.Cancel Then
                     e.Cancel = True
                 End If
             End If
@@ -331,13 +331,13 @@ Public Class frmSP_POS
                     sbpStatus.Text = "销售状态:销售状态"
                     bSaleState = True
                     If dsSpxx1find.商品信息.Rows.Count > 0 Then
-                        Dim row1 As dsSpxx.商品信息Row
-                        row1 = dsSpxx1find.商品信息(0)
+                        Dim rowSpxx As dsSpxx.商品信息Row
+                        rowSpxx = dsSpxx1find.商品信息(0)
                         '可能有几条相同的信息,插入第一条有效信息(可以增加处理语句,动态判断主要信息是否齐全)
-                        If row1.预设售价 = 0 Then
+                        If rowSpxx.预设售价 = 0 Then
                             Dim frmPosSpxx As New frmSP_SPXX_Spxx
-                            frmPosSpxx.txtSpbm.Text = row1.商品条码
-                            frmPosSpxx.txtSPMC.Text = row1.商品名称
+                            frmPosSpxx.txtSpbm.Text = rowSpxx.商品条码
+                            frmPosSpxx.txtSPMC.Text = rowSpxx.商品名称
                             frmPosSpxx.txtSpbm.Enabled = False
                             frmPosSpxx.txtSPMC.Enabled = False
                             If frmPosSpxx.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -346,30 +346,30 @@ Public Class frmSP_POS
                                 dj = Decimal.Parse(frmPosSpxx.txtDj.Text)
                                 '向表中插入一行新记录
                                 Dim dsSptj1 As New dsSptj
-                                Dim row2 As dsSptj.商品调价Row
-                                row2 = dsSptj1.商品调价.NewRow
-                                row2.操作ID = sComm.GetCZID("311", 0)
-                                row2.门市编号 = gVvUserInfo.VV_ID
-                                row2.预设售价 = dj
-                                row2.原先售价 = 0
-                                row2.商品条码 = row1.商品条码
-                                row2.操作时间 = Now.ToString
+                                Dim rowSptj As dsSptj.商品调价Row
+                                rowSptj = dsSptj1.商品调价.NewRow
+                                rowSptj.操作ID = sComm.GetCZID("311", 0)
+                                rowSptj.门市编号 = gVvUserInfo.VV_ID
+                                rowSptj.预设售价 = dj
+                                rowSptj.原先售价 = 0
+                                rowSptj.商品条码 = rowSpxx.商品条码
+                                rowSptj.操作时间 = Now.ToString
                                 Try
                                     '插入前删除旧信息
-                                    sSpxx.DelSptj(row2.商品条码)
-                                    sSpxx.InsertSptj(row2)
-                                    sSpxx.UpdateSpxxPrice(row1.商品条码, dj)
+                                    sSpxx.DelSptj(rowSptj.商品条码)
+                                    sSpxx.InsertSptj(rowSptj)
+                                    sSpxx.UpdateSpxxPrice(rowSpxx.商品条码, dj)
                                 Catch ex As Exception
                                     sFileLog.LogErr(Me.Name, gVvUserInfo.VV_ID, "", "添加商品出错" & ex.Message)
                                 End Try
-                                row1.预设售价 = dj
+                                rowSpxx.预设售价 = dj
 
                             Else
                                 Exit Function
                             End If
                         End If
-                        AddNewRow(row1)
-                        sFileLog.LogOper(Me.Name, gVvUserInfo.VV_ID, "", "添加商品:" & row1.商品条码)
+                        AddNewRow(rowSpxx)
+                        sFileLog.LogOper(Me.Name, gVvUserInfo.VV_ID, "", "添加商品:" & rowSpxx.商品条码)
                     Else
                         If MessageBox.Show("没有该商品信息,是否添加未知商品?", "星辰网销售系统", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
                             If AddNewLocalSpxxRow(txtSpbm.Text, "未知", "0.0") > 0 Then
@@ -549,15 +549,15 @@ Public Class frmSP_POS
 #End Region
 
     '添加一个新数据行到POS销售表中
-    Public Sub AddNewRow(ByVal row1 As dsSpxx.商品信息Row)
+    Public Sub AddNewRow(ByVal rowSpxx As dsSpxx.商品信息Row)
         Try
             rowSpxs_d = dsSpxs1.POS销售商品.NewPOS销售商品Row
             rowSpxs_d.操作ID = sComm.GetCZID("XSP", dsSpxs1.POS销售商品.Rows.Count)
-            rowSpxs_d.商品操作ID = row1.操作ID
-            rowSpxs_d.商品名称 = row1.商品名称
-            rowSpxs_d.销售单价 = row1.预设售价
+            rowSpxs_d.商品操作ID = rowSpxx.操作ID
+            rowSpxs_d.商品名称 = rowSpxx.商品名称
+            rowSpxs_d.销售单价 = rowSpxx.预设售价
             rowSpxs_d.打折率 = 1
-            rowSpxs_d.折后金额 = row1.预设售价 * 1
+            rowSpxs_d.折后金额 = rowSpxx.预设售价 * 1
             rowSpxs_d.销售数量 = Decimal.Parse(txtSl.Text)
             rowSpxs_d.销售总金额 = rowSpxs_d.折后金额 * rowSpxs_d.销售数量
             rowSpxs_d.销售操作ID = lblCzid.Text
