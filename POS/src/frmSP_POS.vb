@@ -157,11 +157,11 @@ Public Class frmSP_POS
 
             Case Keys.Up '上一行
                 If dgMain.CurrentRowIndex > 0 Then
-                    dgMain.CurrentRowIndex() = dgMain.CurrentRowIndex - 1
+                    dgMain.CurrentRowIndex = dgMain.CurrentRowIndex - 1
                 End If
             Case Keys.Down '下一行
                 If dgMain.CurrentRowIndex < dsSpxs1.POS销售商品.Rows.Count - 1 Then
-                    dgMain.CurrentRowIndex() = dgMain.CurrentRowIndex + 1
+                    dgMain.CurrentRowIndex = dgMain.CurrentRowIndex + 1
                 End If
 
             Case Keys.Left '上一屏
