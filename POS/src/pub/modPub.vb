@@ -149,11 +149,11 @@ Module modPub
         Dim strDbSrv As String = "203.0.113.10"
         If ConfigurationSettings.AppSettings("RemoteServer") <> "" Then strDbSrv = ConfigurationSettings.AppSettings("RemoteServer")
         Dim strDbName As String = "sq_shop"
-        Dim Serial As String = ConfigurationSettings.AppSettings("RemoteDbUser")
+        Dim strUser As String = ConfigurationSettings.AppSettings("RemoteDbUser")
         Dim password As String = ConfigurationSettings.AppSettings("RemoteDbPassword")
         ' The remote connection is opened for every server type, because all three branches hand
         ' DataRemote to at least one module.
-        DataRemote.ConnToSQLServer(strDbSrv, strDbName, Serial, password)
+        DataRemote.ConnToSQLServer(strDbSrv, strDbName, strUser, password)
 
         If strSrvType = "远程服务器" Then
             DbType = PCLASS_B001.pub.EnumDbType.SqlServer
@@ -169,9 +169,9 @@ Module modPub
             DbType = PCLASS_B001.pub.EnumDbType.LocalSqlServer
             strDbSrv = ConfigurationSettings.AppSettings("Server")
             strDbName = "ydsale"
-            Serial = ConfigurationSettings.AppSettings("LocalDbUser")
+            strUser = ConfigurationSettings.AppSettings("LocalDbUser")
             password = ConfigurationSettings.AppSettings("LocalDbPassword")
-            DataSql.ConnToSQLServer(strDbSrv, strDbName, Serial, password)
+            DataSql.ConnToSQLServer(strDbSrv, strDbName, strUser, password)
             DataMe = DataSql
             ' Only sSpxx is told it runs on a local server; the other modules get the SqlServer
             ' type with the local connection.
