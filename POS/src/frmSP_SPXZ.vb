@@ -136,12 +136,12 @@ Public Class frmSP_SPXZ
         Try
             If pub.modPub.sComm.CheckIsConnectToNet Then
                 iCount = 0
-                Dim strdate As String
-                strdate = "操作ID >='" & getDateCzid(Me.dtStartDate.Value) & "' "
-                strdate = strdate & " and 操作ID <'" & getDateCzid(dtEndDate.Value.AddDays(1)) & "' "
+                Dim strWhereSql As String
+                strWhereSql = "操作ID >='" & getDateCzid(Me.dtStartDate.Value) & "' "
+                strWhereSql = strWhereSql & " and 操作ID <'" & getDateCzid(dtEndDate.Value.AddDays(1)) & "' "
                 Dim DsSpxxLocal As New dsSpxx
                 Dim DsSpxxR As New dsSpxx
-                DsSpxxLocal = pub.modPub.sSpxx.GetSpxxLocal(DsSpxxLocal, strdate)
+                DsSpxxLocal = pub.modPub.sSpxx.GetSpxxLocal(DsSpxxLocal, strWhereSql)
                 If DsSpxxLocal.商品信息.Rows.Count < 1 Then
                     MessageBox.Show("没有可上传的数据", "示例商城零售平台", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
@@ -149,7 +149,7 @@ Public Class frmSP_SPXZ
                 ProgressBar1.Maximum = DsSpxxLocal.商品信息.Count
                 ProgressBar1.Value = 0
                 Dim DsSpxxRemote As New DataSet
-                DsSpxxRemote = pub.modPub.sSpxx.GetRemoteSpxxCzidList(DsSpxxRemote, strdate)
+                DsSpxxRemote = pub.modPub.sSpxx.GetRemoteSpxxCzidList(DsSpxxRemote, strWhereSql)
                 If DsSpxxRemote.Tables(0).Rows.Count > 0 Then
                     For Each drSpxx In DsSpxxLocal.商品信息
                         ProgressBar1.Value = ProgressBar1.Value + 1
@@ -196,12 +196,12 @@ Public Class frmSP_SPXZ
 
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         '传递到查询所用的时间格式是字符串格式
-        Dim strdate As String
+        Dim strWhereSql As String
 
-        strdate = "操作ID >='" & getDateCzid(Me.dtStartDate.Value) & "' "
-        strdate = strdate & " and 操作ID <'" & getDateCzid(dtEndDate.Value.AddDays(1)) & "' "
+        strWhereSql = "操作ID >='" & getDateCzid(Me.dtStartDate.Value) & "' "
+        strWhereSql = strWhereSql & " and 操作ID <'" & getDateCzid(dtEndDate.Value.AddDays(1)) & "' "
         Dim dsNet As New DataSet
-        dsNet = pub.modPub.sSpxx.GetRemoteSpxxSplbCount(dsNet, strdate)
+        dsNet = pub.modPub.sSpxx.GetRemoteSpxxSplbCount(dsNet, strWhereSql)
         Dim iCount As Integer
         Dim DsCsbNet As New dsCsb
         For iCount = 0 To dsNet.Tables("商品信息").Rows.Count - 1
@@ -217,7 +217,7 @@ Public Class frmSP_SPXZ
         pub.modPub.sCombo.SetComboBoxAddAll(DsCsbNet, CheckedListBox1, "商品类别")
 
         Dim dsLocal As New DataSet
-        dsLocal = pub.modPub.sSpxx.GetLocalSpxxSplbCount(dsLocal, strdate)
+        dsLocal = pub.modPub.sSpxx.GetLocalSpxxSplbCount(dsLocal, strWhereSql)
 
         Dim DsCsb1 As New dsCsb
         For iCount = 0 To dsLocal.Tables("商品信息").Rows.Count - 1
