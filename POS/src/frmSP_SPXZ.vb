@@ -80,7 +80,7 @@ Public Class frmSP_SPXZ
                 End If
                 If iSpAddCount > 0 Then
                     MessageBox.Show("已完成数据下载！商品品种增加" & iSpAddCount.ToString & "条", "示例商城零售平台", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    pub.modPub.sConfig.SetConfigValue("SpxxDownloadMaxId", (drSpxx.操作ID))
+                    pub.modPub.sConfig.SetConfigValue("SpxxDownloadMaxId", drSpxx.操作ID)
                 Else
                     MessageBox.Show("已完成数据下载！商品品种没有增加", "示例商城零售平台", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
@@ -168,7 +168,7 @@ Public Class frmSP_SPXZ
                 If iCount > 0 Then
 
                     MessageBox.Show("已完成数据上传！上传商品品种增加" & iCount.ToString & "条", "示例商城零售平台", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    pub.modPub.sConfig.SetConfigValue("SpxxUploadMaxId", (drSpxx.操作ID))
+                    pub.modPub.sConfig.SetConfigValue("SpxxUploadMaxId", drSpxx.操作ID)
                     If pub.modPub.sVvUser.GetDbState > 0 Then
                         While iCount > 0
                             pub.modPub.sVvUser.AddGrade(pub.modPub.gVvUserInfo.VV_ID)
