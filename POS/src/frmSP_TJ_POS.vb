@@ -54,12 +54,12 @@ Public Class frmSP_TJ_POS
             dsSpxs1 = pub.modPub.sSpxx.GetQryPosSpxs(dsSpxs1, getSearchSql)
             ' The totals are computed before the row is added, so they cover only real rows;
             ' quantities 2, 1 and 4 give a count of 3 and a quantity of 7.
-            Dim rr As DataRow = dsSpxs1.Tables("POS销售商品").NewRow
-            rr("商品条码") = "合计："
-            rr("商品名称") = dsSpxs1.Tables("POS销售商品").Compute("count(商品名称)", "")
-            rr("商品数量") = dsSpxs1.Tables("POS销售商品").Compute("sum(商品数量)", "")
-            rr("商品金额") = dsSpxs1.Tables("POS销售商品").Compute("sum(商品金额)", "")
-            dsSpxs1.Tables("POS销售商品").Rows.Add(rr)
+            Dim rowSum As DataRow = dsSpxs1.Tables("POS销售商品").NewRow
+            rowSum("商品条码") = "合计："
+            rowSum("商品名称") = dsSpxs1.Tables("POS销售商品").Compute("count(商品名称)", "")
+            rowSum("商品数量") = dsSpxs1.Tables("POS销售商品").Compute("sum(商品数量)", "")
+            rowSum("商品金额") = dsSpxs1.Tables("POS销售商品").Compute("sum(商品金额)", "")
+            dsSpxs1.Tables("POS销售商品").Rows.Add(rowSum)
 
             Me.dgSpxx.DataSource = dsSpxs1
             Me.dgSpxx.DataMember = "POS销售商品"
