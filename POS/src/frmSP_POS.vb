@@ -59,7 +59,7 @@ Public Class frmSP_POS
 #Region "商品操作处理(商品编码、删除、插入、修改)  "
     '1显示商品信息
     Private Sub txtSpbm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSpbm.KeyDown
-        If e.KeyCode = 13 And txtSpbm.Text.Trim <> "" Then
+        If e.KeyCode = Keys.Enter And txtSpbm.Text.Trim <> "" Then
             GetSpxx()
             txtSpbm.Clear()
             txtSpbm.SelectAll()
@@ -75,7 +75,7 @@ Public Class frmSP_POS
             End If
             txtSl.Text = Decimal.Parse(txtSl.Text)
         Catch ex As Exception
-            MsgBox("数字格式有误，请检查", 16, "提示")
+            MsgBox("数字格式有误，请检查", MsgBoxStyle.Critical, "提示")
             txtSl.Focus()
             txtSl.SelectAll()
         End Try
@@ -84,30 +84,30 @@ Public Class frmSP_POS
     Private Sub frmSP_POS_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
     Handles MyBase.KeyDown
         Select Case e.KeyCode
-            Case 13   'Enter
+            Case Keys.Enter
                 txtSpbm.Focus()
                 txtSpbm.SelectAll()
 
-            Case 112 'F1
+            Case Keys.F1
 
-            Case 113 'F2
+            Case Keys.F2
 
-            Case 114 'F3
+            Case Keys.F3
 
-            Case 115 'F4
+            Case Keys.F4
                 Dim frmPosTJ As New frmSP_TJ_POS
                 frmPosTJ.Owner = Me
                 frmPosTJ.StartPosition = FormStartPosition.CenterParent
                 frmPosTJ.ShowDialog()
 
-            Case 116 'F5
+            Case Keys.F5
                 If lblJe.Text <> "0" Then
                     SaveXsxx()
                 End If
 
-            Case 117 'F6
+            Case Keys.F6
 
-            Case 118 'F7
+            Case Keys.F7
                 If bSaleState = False Then
                     Dim frmConfig As New Config
                     frmConfig.ShowDialog()
@@ -117,24 +117,24 @@ Public Class frmSP_POS
                         End
                     End If
                 Else
-                    MsgBox("当前处理销售状态,不能进行参数配置", 64, "提示")
+                    MsgBox("当前处理销售状态,不能进行参数配置", MsgBoxStyle.Information, "提示")
                 End If
 
-            Case 120 'F9
+            Case Keys.F9
 
-            Case 121 'F10
-                Dim s1 As String
-                s1 = "http://www.evletec.example"
+            Case Keys.F10
+                Dim strUrl As String
+                strUrl = "http://www.evletec.example"
                 '在 Mono 上 Process.Start(网址) 不交给浏览器,直接用 xdg-open
-                If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", s1) Else System.Diagnostics.Process.Start(s1)
+                If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", strUrl) Else System.Diagnostics.Process.Start(strUrl)
 
 
-            Case 122 'F11
-                Dim rowfrmChoose As New frmSP_SPXZ
-                rowfrmChoose.Owner = Me
-                rowfrmChoose.ShowDialog()
+            Case Keys.F11
+                Dim frmChoose As New frmSP_SPXZ
+                frmChoose.Owner = Me
+                frmChoose.ShowDialog()
 
-            Case 123 'F12
+            Case Keys.F12
                 Dim frmAb As New frmAbout
                 Try
                     sLog.AddLog("打开操作关于模块", gVvUserInfo.VV_ID, "")
@@ -144,7 +144,7 @@ Public Class frmSP_POS
                     MsgBox("出错:" & ex.Message)
                 End Try
 
-            Case 46 'Delete  暂时删除,调试用
+            Case Keys.Delete '暂时删除,调试用
                 If dgMain.CurrentRowIndex >= 0 And dgMain.CurrentRowIndex < dsSpxs1.POS销售商品.Count Then
                     rowSpxs_d = dsSpxs1.POS销售商品.Rows(dgMain.CurrentRowIndex)
                     dSpSum = dSpSum - rowSpxs_d.销售总金额
@@ -155,19 +155,19 @@ Public Class frmSP_POS
                 End If
 
 
-            Case 38 '上一行
+            Case Keys.Up '上一行
                 If dgMain.CurrentRowIndex > 0 Then
-                    dgMain.CurrentRowIndex() = dgMain.CurrentRowIndex - 1
+                    dgMain.CurrentRowIndex = dgMain.CurrentRowIndex - 1
                 End If
-            Case 40 '下一行
+            Case Keys.Down '下一行
                 If dgMain.CurrentRowIndex < dsSpxs1.POS销售商品.Rows.Count - 1 Then
-                    dgMain.CurrentRowIndex() = dgMain.CurrentRowIndex + 1
+                    dgMain.CurrentRowIndex = dgMain.CurrentRowIndex + 1
                 End If
 
-            Case 37 '上一屏
-            Case 35 '全部删除
+            Case Keys.Left '上一屏
+            Case Keys.End '全部删除
                 ClearAllData()
-            Case 33 '挂单 PAGE UP
+            Case Keys.PageUp '挂单
                 If bSaleState = True And dsSpxs1.POS销售商品.Count > 0 Then
                     DisKeep.KeepXsd(dsSpxs1, dSpSum)
                     InitFaceData()
@@ -175,7 +175,7 @@ Public Class frmSP_POS
                     bSaleState = False
                 End If
 
-            Case 36 '解挂 HOME
+            Case Keys.Home '解挂
                 If bSaleState = False Then
                     Dim frmKeep As New DisKeep
                     If frmKeep.ShowDialog() = DialogResult.OK Then
@@ -189,13 +189,13 @@ Public Class frmSP_POS
                         bSaleState = True
                     End If
                 Else
-                    MsgBox("当前处理销售状态,不能解挂", 64, "提示")
+                    MsgBox("当前处理销售状态,不能解挂", MsgBoxStyle.Information, "提示")
                 End If
 
-            Case 107  '修改
+            Case Keys.Add '修改
                 txtSl.Focus()
                 txtSl.SelectAll()
-            Case 111
+            Case Keys.Divide
                 '折扣修改   
                 '处理修改
                 frmPosModi.Top = Me.dgMain.Parent.Top + 90 + dgMain.CurrentRowIndex * (dgMain.PreferredRowHeight + 6)
@@ -228,14 +228,14 @@ Public Class frmSP_POS
                     End If
                 End If
                 txtSpbm.Text = ""
-            Case 106 ' 结算 *小键盘
+            Case Keys.Multiply '结算
                 If lblJe.Text <> "0" Then
                     SaveXsxx()
                 End If
-            Case 109 '钱箱 -小键盘
+            Case Keys.Subtract '钱箱
                 sPrint.OpenMoneyBox()
 
-            Case 27  '退出ESC
+            Case Keys.Escape '退出
                 Me.Close()
         End Select
 
@@ -253,11 +253,11 @@ Public Class frmSP_POS
         '退出保存
         If MessageBox.Show("确定退出POS系统?", "星辰网销售系统", MessageBoxButtons.YesNo) = DialogResult.Yes Then
             If bSaleState = True Then
-                Dim ok As System.Windows.Forms.DialogResult
-                ok = MessageBox.Show("所选商品没有保存,是否保存?", "星辰网销售系统", MessageBoxButtons.YesNoCancel)
-                If ok = Windows.Forms.DialogResult.Yes Then
+                Dim diag As System.Windows.Forms.DialogResult
+                diag = MessageBox.Show("所选商品没有保存,是否保存?", "星辰网销售系统", MessageBoxButtons.YesNoCancel)
+                If diag = Windows.Forms.DialogResult.Yes Then
                     SaveXsxx()
-                ElseIf ok = System.Windows.Forms.DialogResult.Cancel Then
+                ElseIf diag = System.Windows.Forms.DialogResult.Cancel Then
                     e.Cancel = True
                 End If
             End If
@@ -300,7 +300,7 @@ Public Class frmSP_POS
     End Sub
 
     Private Sub frmSP_POS_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
-        If e.KeyCode >= 48 And e.KeyCode <= 105 Then
+        If e.KeyCode >= Keys.D0 And e.KeyCode <= Keys.NumPad9 Then
         Else
             txtSpbm.Text = ""
         End If
@@ -331,13 +331,13 @@ Public Class frmSP_POS
                     sbpStatus.Text = "销售状态:销售状态"
                     bSaleState = True
                     If dsSpxx1find.商品信息.Rows.Count > 0 Then
-                        Dim row1 As dsSpxx.商品信息Row
-                        row1 = dsSpxx1find.商品信息(0)
+                        Dim rowSpxx As dsSpxx.商品信息Row
+                        rowSpxx = dsSpxx1find.商品信息(0)
                         '可能有几条相同的信息,插入第一条有效信息(可以增加处理语句,动态判断主要信息是否齐全)
-                        If row1.预设售价 = 0 Then
+                        If rowSpxx.预设售价 = 0 Then
                             Dim frmPosSpxx As New frmSP_SPXX_Spxx
-                            frmPosSpxx.txtSpbm.Text = row1.商品条码
-                            frmPosSpxx.txtSPMC.Text = row1.商品名称
+                            frmPosSpxx.txtSpbm.Text = rowSpxx.商品条码
+                            frmPosSpxx.txtSPMC.Text = rowSpxx.商品名称
                             frmPosSpxx.txtSpbm.Enabled = False
                             frmPosSpxx.txtSPMC.Enabled = False
                             If frmPosSpxx.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -346,30 +346,30 @@ Public Class frmSP_POS
                                 dj = Decimal.Parse(frmPosSpxx.txtDj.Text)
                                 '向表中插入一行新记录
                                 Dim dsSptj1 As New dsSptj
-                                Dim row2 As dsSptj.商品调价Row
-                                row2 = dsSptj1.商品调价.NewRow
-                                row2.操作ID = sComm.GetCZID("311", 0)
-                                row2.门市编号 = gVvUserInfo.VV_ID
-                                row2.预设售价 = dj
-                                row2.原先售价 = 0
-                                row2.商品条码 = row1.商品条码
-                                row2.操作时间 = Now.ToString
+                                Dim rowSptj As dsSptj.商品调价Row
+                                rowSptj = dsSptj1.商品调价.NewRow
+                                rowSptj.操作ID = sComm.GetCZID("311", 0)
+                                rowSptj.门市编号 = gVvUserInfo.VV_ID
+                                rowSptj.预设售价 = dj
+                                rowSptj.原先售价 = 0
+                                rowSptj.商品条码 = rowSpxx.商品条码
+                                rowSptj.操作时间 = Now.ToString
                                 Try
                                     '插入前删除旧信息
-                                    sSpxx.DelSptj(row2.商品条码)
-                                    sSpxx.InsertSptj(row2)
-                                    sSpxx.UpdateSpxxPrice(row1.商品条码, dj)
+                                    sSpxx.DelSptj(rowSptj.商品条码)
+                                    sSpxx.InsertSptj(rowSptj)
+                                    sSpxx.UpdateSpxxPrice(rowSpxx.商品条码, dj)
                                 Catch ex As Exception
                                     sFileLog.LogErr(Me.Name, gVvUserInfo.VV_ID, "", "添加商品出错" & ex.Message)
                                 End Try
-                                row1.预设售价 = dj
+                                rowSpxx.预设售价 = dj
 
                             Else
                                 Exit Function
                             End If
                         End If
-                        AddNewRow(row1)
-                        sFileLog.LogOper(Me.Name, gVvUserInfo.VV_ID, "", "添加商品:" & row1.商品条码)
+                        AddNewRow(rowSpxx)
+                        sFileLog.LogOper(Me.Name, gVvUserInfo.VV_ID, "", "添加商品:" & rowSpxx.商品条码)
                     Else
                         If MessageBox.Show("没有该商品信息,是否添加未知商品?", "星辰网销售系统", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
                             If AddNewLocalSpxxRow(txtSpbm.Text, "未知", "0.0") > 0 Then
@@ -424,10 +424,9 @@ Public Class frmSP_POS
 
         Dim frmPay As New frmSP_POS_Pay
         If dSpSum >= 1000000 Then
-            MsgBox("总金额不允许超过1000000,请检查", 64, "提示")
+            MsgBox("总金额不允许超过1000000,请检查", MsgBoxStyle.Information, "提示")
             Exit Sub
         End If
-        Dim strprntstr As String
         frmPay.lblJe.Text = Decimal.Round(dSpSum, 1).ToString("C")
         frmPay.txtPay.Text = Decimal.Round(dSpSum, 1).ToString
         frmPay.txtPay.Focus()
@@ -447,8 +446,7 @@ Public Class frmSP_POS
                 rowSpxs_t.实付金额 = Decimal.Parse(frmPay.lblJe.Text, System.Globalization.NumberStyles.Currency)
                 If sSpxx.InsertSpxs(dsSpxs1) <= 0 Then Throw New Exception("销售单没有保存")
                 If frmPay.cbxPrint.Checked Then
-                    strprntstr = GetPrintStr(dsSpxs1)
-                    sPrint.PrintString(strprntstr)
+                    sPrint.PrintString(GetPrintStr(dsSpxs1))
                 End If
                 frmPay.Dispose()
                 iSalesCount += 1   '判断是否需要修改用户等级
@@ -459,7 +457,7 @@ Public Class frmSP_POS
                 '销售单没有保存:仍为销售状态,收银员可重新付款
                 sbpStatus.Text = "销售状态:销售状态"
                 bSaleState = True
-                MsgBox("出错了:" & ex.Message, 16, "提示")
+                MsgBox("出错了:" & ex.Message, MsgBoxStyle.Critical, "提示")
                 sFileLog.LogErr(Me.Name, gVvUserInfo.VV_ID, "", "SaveXsxx出错:" & ex.Message)
             End Try
 
@@ -541,7 +539,7 @@ Public Class frmSP_POS
     '提示全清
     Public Sub ClearAllData()
         If MessageBox.Show("是否清除全部销售记录?", "星辰网销售系统", MessageBoxButtons.YesNo, _
-        MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = vbYes Then
+        MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
             InitFaceData()
             sbpStatus.Text = "销售状态:待销售状态"
             bSaleState = False
@@ -551,15 +549,15 @@ Public Class frmSP_POS
 #End Region
 
     '添加一个新数据行到POS销售表中
-    Public Sub AddNewRow(ByVal row1 As dsSpxx.商品信息Row)
+    Public Sub AddNewRow(ByVal rowSpxx As dsSpxx.商品信息Row)
         Try
             rowSpxs_d = dsSpxs1.POS销售商品.NewPOS销售商品Row
             rowSpxs_d.操作ID = sComm.GetCZID("XSP", dsSpxs1.POS销售商品.Rows.Count)
-            rowSpxs_d.商品操作ID = row1.操作ID
-            rowSpxs_d.商品名称 = row1.商品名称
-            rowSpxs_d.销售单价 = row1.预设售价
+            rowSpxs_d.商品操作ID = rowSpxx.操作ID
+            rowSpxs_d.商品名称 = rowSpxx.商品名称
+            rowSpxs_d.销售单价 = rowSpxx.预设售价
             rowSpxs_d.打折率 = 1
-            rowSpxs_d.折后金额 = row1.预设售价 * 1
+            rowSpxs_d.折后金额 = rowSpxx.预设售价 * 1
             rowSpxs_d.销售数量 = Decimal.Parse(txtSl.Text)
             rowSpxs_d.销售总金额 = rowSpxs_d.折后金额 * rowSpxs_d.销售数量
             rowSpxs_d.销售操作ID = lblCzid.Text
@@ -573,7 +571,7 @@ Public Class frmSP_POS
             lblJe.Text = dSpSum.ToString
             txtSl.Text = "1"
         Catch ex As Exception
-            MsgBox("出错了:" & ex.Message, 16, "提示")
+            MsgBox("出错了:" & ex.Message, MsgBoxStyle.Critical, "提示")
             sFileLog.LogErr(Me.Name, gVvUserInfo.VV_ID, "", "AddNewRow方法出错" & ex.Message)
         End Try
 
