@@ -8,7 +8,7 @@ Imports libReg
 Imports PCLASS_B001.pub
 
 ''' <summary>
-''' CALDAVIO (002) for tests. <see cref="Login"/> does what pub.modPub.ShowLogin does once its login dialog has said
+''' CALDAVIO for tests. <see cref="Login"/> does what pub.modPub.ShowLogin does once its login dialog has said
 ''' OK: InitDb with the chosen server type, gVvUser/gVvUserInfo from a VVUSERS row, a new frmMain with its status bar
 ''' filled, GetCsb, the admin menu. <see cref="Run"/> shows that frmMain modally under UiDriver, as ShowLogin does,
 ''' and the answers then drive it; <see cref="Open"/> opens a window from frmMain's menus as a user does (a click on

@@ -3,7 +3,7 @@ Imports System.Text
 Imports PCLASS_B001.pub
 
 ' The native stand-ins of stubs/native (DES64.dll, libadvapi32.so, libkernel32.so), built into
-' this folder by `make -C stubs/native OUT=tests/bin`, reached through 004's own Declare statements.
+' this folder by `make -C stubs/native OUT=tests/bin`, reached through PCLASSB001pub's own Declare statements.
 ' Tests of other classes that print through LPT1 belong in the "LPT1" collection, since
 ' LPT1_FILE is one setting for the whole process.
 <Collection("LPT1")>

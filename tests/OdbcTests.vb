@@ -3,7 +3,7 @@ Imports System.Data.Odbc
 Imports PCLASS_B001.pub
 
 ''' <summary>
-''' 004's ODBC classes through unixODBC and FreeTDS (Debian's unixodbc, tdsodbc) with the DSN wtsb of stubs/odbc,
+''' PCLASSB001pub's ODBC classes through unixODBC and FreeTDS (Debian's unixodbc, tdsodbc) with the DSN wtsb of stubs/odbc,
 ''' which points at the SQL Server stand-in: clsTData with its own connection string, clsTOdbc on the same DSN.
 ''' </summary>
 Public Class OdbcTests

@@ -18,7 +18,7 @@ Public Class PosCollection
 End Class
 
 ''' <summary>
-''' POS (008) for tests, as a user has it: a folder of its own as the current directory, with a fresh ydsale.mdb (what
+''' POS for tests, as a user has it: a folder of its own as the current directory, with a fresh ydsale.mdb (what
 ''' the FTP stand-in serves, so InitDb's Access branch opens it without fetching), the settings file as the program
 ''' ships it (clsTConfig's <c>&lt;exe&gt;.config</c>, IsPosPrint True) and LPT1_FILE pointing at LPT1.txt there.
 ''' <see cref="Run"/> starts the program as its Sub Main does (InitSrv, ShowLogin: the login dialog, InitDb, GetCsb,
@@ -246,7 +246,7 @@ Friend NotInheritable Class PosHost
 End Class
 
 ''' <summary>
-''' POS (008) through frmSP_POS as the program opens it, on the stand-ins: a sale paid and printed, goods added and
+''' POS through frmSP_POS as the program opens it, on the stand-ins: a sale paid and printed, goods added and
 ''' priced at the till, lines deleted and cleared, a sale held and recalled, the day's statistics, download and upload,
 ''' the Config window, the web site and leaving with a sale open. Test goods (db/schema.sql): 99001 矿泉水 1.50,
 ''' 99002 纯牛奶 3.00, 99003 可乐 2.50, 99005 毛巾 12.00.

@@ -125,7 +125,7 @@ End Class
 ''' <summary>
 ''' clsTSpxx's stock (库存信息), purchases (商品采购) and sales (POS销售单/POS销售商品): on the remote server
 ''' stand-in, and GetQryKcxx also on a fresh ydsale.mdb.
-''' A purchase is filled as frmSetup_spcg fills it, a sale as 008's frmSP_POS (AddXsxx, AddNewRow, the
+''' A purchase is filled as frmSetup_spcg fills it, a sale as POS's frmSP_POS (AddXsxx, AddNewRow, the
 ''' change dialog's discount, SaveXsxx) fills it.
 ''' </summary>
 Public Class SpxxStockTests

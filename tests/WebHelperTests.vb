@@ -111,7 +111,7 @@ Friend Module AspNet
 End Module
 
 ''' <summary>
-''' The ASP.NET helpers of 004 (clsTCook, clsTDbSession, clsTComm's counters and HTML text) and of 003 (clsTWebMsg,
+''' The ASP.NET helpers of PCLASSB001pub (clsTCook, clsTDbSession, clsTComm's counters and HTML text) and of PCLASSC001pub (clsTWebMsg,
 ''' clsTUpFile) on a request the test builds (module AspNet); clsTWebPage against a page an HttpListener serves on 127.0.0.1.
 ''' </summary>
 Public Class WebHelperTests

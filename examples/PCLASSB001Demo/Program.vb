@@ -4,7 +4,7 @@ Imports System.IO
 Imports PCLASS_B001.pub
 
 ''' <summary>
-''' 004 PCLASS_B001 的调用示例:商品表存为 XML 再读回(clsTXml),条码画成 PNG(clsTBarCode),
+''' PCLASSB001pub(PCLASS_B001) 的调用示例:商品表存为 XML 再读回(clsTXml),条码画成 PNG(clsTBarCode),
 ''' 再把结果发一封信(clsTMail,SMTP 服务器取自 PCLASSB001Demo.exe.config)。文件写到参数给的目录,缺省为当前目录。
 ''' </summary>
 Module Program

@@ -3,7 +3,7 @@ Imports System.Text
 Imports PCLASS_C001.pub
 
 ''' <summary>
-''' 003 PCLASS_C001 的调用示例:取一个网页(clsTWebPage,按 GB2312 读),找出表格里的商品名与条码,
+''' PCLASSC001pub(PCLASS_C001) 的调用示例:取一个网页(clsTWebPage,按 GB2312 读),找出表格里的商品名与条码,
 ''' 再给商品名配拼音简码(clsTChn)。网址由参数给出;不给时本程序自己在 127.0.0.1 上放一页价目表再去取。
 ''' </summary>
 Module Program

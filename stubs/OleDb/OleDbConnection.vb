@@ -1,6 +1,6 @@
-' Stands in for System.Data.OleDb.OleDbConnection and the OLE DB providers 004 names: Microsoft Jet 4.0
+' Stands in for System.Data.OleDb.OleDbConnection and the OLE DB providers PCLASSB001pub names: Microsoft Jet 4.0
 ' (an Access .mdb, here an SQLite file, see JetDatabase.vb) and SQLOLEDB (SQL Server, handed to
-' System.Data.SqlClient). Mono has no OLE DB; declared in 004's own sources, this class takes the place of Mono's.
+' System.Data.SqlClient). Mono has no OLE DB; declared in PCLASSB001pub's own sources, this class takes the place of Mono's.
 Imports System.Data.Common
 Imports System.Data.SqlClient
 Imports System.IO
