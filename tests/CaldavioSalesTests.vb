@@ -209,7 +209,7 @@ Public Class CaldavioSalesTests
     ''' <summary>
     ''' Access mode: PosH (初级流程 › 第三步:商品POS端) sells 1 矿泉水 (1.50) and 2 纯牛奶 (3.00), and a 毛巾 taken off
     ''' again with Delete; F5 opens Pay with 7.50 due; F5 there before anything is paid, or with the amount box emptied,
-    ''' does not close it (GAPS 9(b)15);
+    ''' does not close it;
     ''' 10 paid gives 2.50 change and F5 saves the sale; 销售查询统计 (第四步) then shows both goods with their quantities
     ''' and amounts, a 合计 row of 3 and 7.50, the same totals in its status bar and on the 销售明细 page, and a search by
     ''' name narrows it to 纯牛奶.
@@ -638,7 +638,7 @@ Public Class CaldavioSalesTests
     ''' <summary>
     ''' Access mode: a barcode the goods list lacks, typed into PosH: the till asks whether to add it (Yes), the goods
     ''' dialog (frmSP_SPXX_Spxx) comes with the barcode, 未知 and 0.0; with a name and a price typed and OK, the goods is
-    ''' stored and sold (GAPS 9(b)23).
+    ''' stored and sold.
     ''' </summary>
     <Fact>
     Public Sub UnknownBarcodeAddedAtTheTillIsSold()
