@@ -48,6 +48,16 @@ Public Class BarCodeTests
     End Sub
 
     <Fact>
+    Public Sub DrawsCode39SymbolsWithThreeWideSpaces()
+        Dim g As Graphics = Nothing
+        Dim bmp As Bitmap = Blank(112, 40, g)
+        Dim b As New clsTBarCode
+        b.SetBarCodePara("$/+%", 30, 112, "", 1)
+        b.PrintBarCode(g, "")
+        Assert.Equal("1000100010001010" & "1000100010100010" & "1000101000100010" & "1010001000100010", Row(bmp, 10, 20, 83))
+    End Sub
+
+    <Fact>
     Public Sub DrawsUpcAWithGuardsAndTheDigitsBelow()
         Dim g As Graphics = Nothing
         Dim bmp As Bitmap = Blank(104, 40, g)

@@ -280,10 +280,10 @@ Public Class clsTBarCode
             Case "." : pattern = "1110001010111010"
             Case " " : pattern = "1000111010111010"
             Case "*" : pattern = "1000101110111010"
-            Case "$" : pattern = "...credit card number obscured..."
-            Case "/" : pattern = "...credit card number obscured..."
-            Case "+" : pattern = "...credit card number obscured..."
-            Case "%" : pattern = "...credit card number obscured..."
+            Case "$" : pattern = "1000100010001010"
+            Case "/" : pattern = "1000100010100010"
+            Case "+" : pattern = "1000101000100010"
+            Case "%" : pattern = "1010001000100010"
         End Select
         Return pattern
     End Function
