@@ -1,7 +1,5 @@
 Option Strict Off
 Option Explicit On 
-Imports SSO.dao
-Imports CALDAVIO.pub.modDataAccess
 Imports CALDAVIO.pub.modPub
 
 ''' <summary>

@@ -1,5 +1,4 @@
 Imports CALDAVIO.pub
-Imports libCity.clsPublic
 Imports libSpxx
 ''' <summary>
 ''' Shows one product, found by the operation code passed to Init, and saves a new selling price for
