@@ -247,7 +247,7 @@ Public Class PosH
                 '销售单没有保存:仍为销售状态,可重新付款
                 sbpStatus.Text = "销售状态:销售状态"
                 bSaleState = True
-                MsgBox("出错了:销售单没有保存", 16, "提示")
+                MsgBox("出错了:销售单没有保存", MsgBoxStyle.Critical, "提示")
                 Exit Sub
             End If
             frmPay.Dispose()

@@ -67,7 +67,7 @@ Public Class frmCSB_ADD
 
         If txtParaName.Text.Trim.Length = 0 Then sError &= "参数名称" & vbCrLf
         If sError.Length > 0 Then
-            MsgBox("未保存,请检查以下项:" & vbCrLf & sError, 64, "提示信息")
+            MsgBox("未保存,请检查以下项:" & vbCrLf & sError, MsgBoxStyle.Information, "提示信息")
             Return True
         Else
             Return False

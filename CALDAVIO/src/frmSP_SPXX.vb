@@ -84,11 +84,11 @@ Public Class frmSP_SPXX
         ' The fields are trimmed first, so input of only spaces counts as empty. The other fields
         ' may be blank.
         If txtSptm.Text.Trim = "" Or txtSpmc.Text.Trim = "" Or cbxSplb.Text.Trim = "" Then
-            MsgBox("商品类型,商品名称,商品条码不能为空", 0, "提示")
+            MsgBox("商品类型,商品名称,商品条码不能为空", MsgBoxStyle.OKOnly, "提示")
             Exit Sub
         End If
         If txtCksj.Text.Trim.Length > 0 And Not IsNumeric(txtCksj.Text) Then
-            MsgBox("数字格式有误，请检查", 0, "提示")
+            MsgBox("数字格式有误，请检查", MsgBoxStyle.OKOnly, "提示")
             Exit Sub
         End If
         Dim rowSpxx As libSpxx.dsSpxx.商品信息Row = DsSpxx.商品信息.NewRow
@@ -145,7 +145,7 @@ Public Class frmSP_SPXX
             Me.DialogResult = DialogResult.OK
         Else
             If Not IsNothing(growSpxx) Then pub.modPub.DataMe.InsertData(growSpxx)
-            MsgBox("很抱歉,保存失败", 0, "提示")
+            MsgBox("很抱歉,保存失败", MsgBoxStyle.OKOnly, "提示")
         End If
     End Sub
     '*****************************************************************
@@ -172,7 +172,7 @@ Public Class frmSP_SPXX
                 ' When the barcode exists, focus goes back to it with the text selected, and the
                 ' maker is not filled in.
                 If dsSpxx.商品信息.Rows.Count > 0 Then
-                    MsgBox("该商品已存在", 0, "提示")
+                    MsgBox("该商品已存在", MsgBoxStyle.OKOnly, "提示")
                     txtSptm.Focus()
                     txtSptm.SelectAll()
                     Exit Sub
@@ -262,11 +262,11 @@ Public Class frmSP_SPXX
             Dim dsSpxx As New libSpxx.dsSpxx
             dsSpxx = pub.modPub.sSpxx.GetLocalSpxxFindByBarCode(dsSpxx, txtSptm.Text.Trim)
             If dsSpxx.商品信息.Rows.Count > 0 Then
-                MsgBox("该商品已存在", 0, "提示")
+                MsgBox("该商品已存在", MsgBoxStyle.OKOnly, "提示")
                 txtSptm.Focus()
                 txtSptm.SelectAll()
             Else
-                MsgBox("该商品尚未存在", 0, "提示")
+                MsgBox("该商品尚未存在", MsgBoxStyle.OKOnly, "提示")
             End If
         End If
     End Sub

@@ -61,11 +61,11 @@ Public Class frmSetup_spjg
     End Sub
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         If txtYssj.Text = txtYxsj.Text Then
-            MsgBox("预设价与原先价相同", 0, "提示")
+            MsgBox("预设价与原先价相同", MsgBoxStyle.OKOnly, "提示")
             Exit Sub
         End If
         If Not IsNumeric(txtYssj.Text) Then
-            MsgBox("预设售价须是数字", 0, "提示")
+            MsgBox("预设售价须是数字", MsgBoxStyle.OKOnly, "提示")
             Exit Sub
         End If
         Dim ds As New dsSptj, dr As dsSptj.商品调价Row
@@ -87,9 +87,9 @@ Public Class frmSetup_spjg
         If sSpxx.InsertSptj(dr) > 0 Then
             sSpxx.UpdateSpxxPrice(dr.商品条码, dr.预设售价)
             Me.GetSpxx(gCzid)
-            MsgBox("保存成功", 0, "提示")
+            MsgBox("保存成功", MsgBoxStyle.OKOnly, "提示")
         Else
-            MsgBox("很抱歉,保存失败", 0, "提示")
+            MsgBox("很抱歉,保存失败", MsgBoxStyle.OKOnly, "提示")
         End If
 
 
