@@ -17,11 +17,11 @@ Public Class frmDealData
 		Sqlstr = "所属类别>'00' and 所属类别<'99'"
 		ds = pub.modPub.sSpxx.GetSpxxLocal(ds, Sqlstr)
 		If ds.商品信息.Rows.Count > 0 Then
-			txtMemo.Text = txtMemo.Text.Insert(0, "部分商品的商品类别不正确，请清理数据" & Chr(13) + Chr(10))
+			txtMemo.Text = txtMemo.Text.Insert(0, "部分商品的商品类别不正确，请清理数据" & vbCrLf)
 			bFind = True
 		End If
 		If bFind = False Then
-			txtMemo.Text = txtMemo.Text.Insert(0, "未发现需要清理的数据" & Chr(13) + Chr(10))
+			txtMemo.Text = txtMemo.Text.Insert(0, "未发现需要清理的数据" & vbCrLf)
 		End If
 	End Sub
 
@@ -36,10 +36,10 @@ Public Class frmDealData
 		Sqlstr = "所属类别>'00' and 所属类别<'99'"
 		ds = pub.modPub.sSpxx.GetSpxxLocal(ds, Sqlstr)
 		If ds.商品信息.Rows.Count > 0 Then
-			txtMemo.Text = txtMemo.Text.Insert(0, "开始清理商品类型不正确数据" & Chr(13) + Chr(10))
+			txtMemo.Text = txtMemo.Text.Insert(0, "开始清理商品类型不正确数据" & vbCrLf)
 			' The number shown is the return value of UpdateSpxxSplbNull, which runs only when the
 			' query found rows.
-			txtMemo.Text = txtMemo.Text.Insert(0, "完成数据清理条数:" & pub.modPub.sSpxx.UpdateSpxxSplbNull & Chr(13) + Chr(10))
+			txtMemo.Text = txtMemo.Text.Insert(0, "完成数据清理条数:" & pub.modPub.sSpxx.UpdateSpxxSplbNull & vbCrLf)
 		End If
 	End Sub
 
