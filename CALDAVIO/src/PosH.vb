@@ -242,7 +242,7 @@ Public Class PosH
             rowSpxs_t.备注 = frmPay.txtBz.Text
             rowSpxs_t.操作时间 = Now.ToString
             rowSpxs_t.销售日期 = Now.ToString
-            rowSpxs_t.实付金额 = CDec(Decimal.Parse(frmPay.lblJe.Text, Globalization.NumberStyles.Currency))
+            rowSpxs_t.实付金额 = Decimal.Parse(frmPay.lblJe.Text, Globalization.NumberStyles.Currency)
             If sSpxx.InsertSpxs(dsSpxs1) <= 0 Then
                 '销售单没有保存:仍为销售状态,可重新付款
                 sbpStatus.Text = "销售状态:销售状态"

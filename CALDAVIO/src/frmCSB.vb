@@ -56,18 +56,18 @@ Partial Public Class frmCSB
         Dim lv As ListViewItem
         Try
             For Each drCsb In ds.参数表.Rows
-                lv = New ListViewItem(CType(drCsb.CS_ParaCode, String))
+                lv = New ListViewItem(drCsb.CS_ParaCode)
                 ' A null name or memo becomes an empty cell, so every item has three subitems,
                 ' which mnuModi_Click reads by index.
                 If drCsb.IsCS_ParaNameNull Then
                     lv.SubItems.Add("")
                 Else
-                    lv.SubItems.Add(CType(drCsb.CS_ParaName, String))
+                    lv.SubItems.Add(drCsb.CS_ParaName)
                 End If
                 If drCsb.IsCS_MemoNull Then
                     lv.SubItems.Add("")
                 Else
-                    lv.SubItems.Add(CType(drCsb.CS_Memo, String))
+                    lv.SubItems.Add(drCsb.CS_Memo)
                 End If
                 lvPara.Items.AddRange(New ListViewItem() {lv})
             Next
