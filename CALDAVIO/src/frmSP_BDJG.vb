@@ -84,11 +84,11 @@ Public Class frmSP_BDJG
             ' untrimmed search text and is locked, and its btnAdd is hidden. The grid is not
             ' requeried after this dialog closes.
             If dsSpxx1.Tables(0).Rows.Count = 0 Then
-                Dim dr11 As DialogResult
+                Dim drAdd As DialogResult
                 Dim sstr1 As String = "是否添加新商品?"
 
-                dr11 = MessageBox.Show(sstr1, "商品销售系统", MessageBoxButtons.YesNo)
-                If dr11 = DialogResult.Yes Then
+                drAdd = MessageBox.Show(sstr1, "商品销售系统", MessageBoxButtons.YesNo)
+                If drAdd = DialogResult.Yes Then
                     Dim frmAdd1 As New frmSP_SPXX
                     Try
                         sLog.AddLog("打开商品信息录入模块", gVvUserInfo.VV_ID, "")
@@ -265,8 +265,8 @@ Public Class frmSP_BDJG
         Try
             nCount = dsSpxx1.Tables(0).Rows.Count
             Dim drD As DialogResult
-            Dim nopqr As Boolean
-            nopqr = False
+            Dim bDeleted As Boolean
+            bDeleted = False
             drD = MessageBox.Show("是否每条商品删除前都进行提示?", "商品销售系统", MessageBoxButtons.YesNo)
 
             ' Iterating downward visits grid rows by index from the end.
@@ -274,12 +274,12 @@ Public Class frmSP_BDJG
                 If dgSpxx.IsSelected(i) Then
                     drt = dsSpxx1.Tables(0).Rows.Find(dgSpxx.Item(i, 0))
                     If drD = DialogResult.Yes Then
-                        Dim sMdh1 As String = "条码:" & drt("商品条码") & ";品名:" & drt("商品名称")
-                        dr = MessageBox.Show("确定是否删除商品:" & vbCrLf & sMdh1 & "?", "商品销售系统", MessageBoxButtons.YesNoCancel)
+                        Dim strSpxx As String = "条码:" & drt("商品条码") & ";品名:" & drt("商品名称")
+                        dr = MessageBox.Show("确定是否删除商品:" & vbCrLf & strSpxx & "?", "商品销售系统", MessageBoxButtons.YesNoCancel)
                         If dr = DialogResult.Yes Then
                             sSpxx.DelSpxx(drt("操作ID"))
 
-                            nopqr = True
+                            bDeleted = True
                         ElseIf dr = DialogResult.Cancel Then
                             ' Cancel stops at once: the remaining selected rows are kept, and the
                             ' list is still requeried below if earlier rows were already deleted.
@@ -288,13 +288,13 @@ Public Class frmSP_BDJG
                     Else
                         sSpxx.DelSpxx(drt("操作ID"))
 
-                        nopqr = True
+                        bDeleted = True
                     End If
 
                 End If
             Next
             ' The list is requeried only if at least one row was deleted.
-            If nopqr = True Then
+            If bDeleted = True Then
                 ExecuteFilter()
                 btnFind_Click(sender, e)
             End If
