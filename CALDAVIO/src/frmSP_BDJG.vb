@@ -85,9 +85,8 @@ Public Class frmSP_BDJG
             ' requeried after this dialog closes.
             If dsSpxx1.Tables(0).Rows.Count = 0 Then
                 Dim drAdd As DialogResult
-                Dim sstr1 As String = "是否添加新商品?"
 
-                drAdd = MessageBox.Show(sstr1, "商品销售系统", MessageBoxButtons.YesNo)
+                drAdd = MessageBox.Show("是否添加新商品?", "商品销售系统", MessageBoxButtons.YesNo)
                 If drAdd = DialogResult.Yes Then
                     Dim frmAdd1 As New frmSP_SPXX
                     Try
