@@ -10,7 +10,7 @@ Public Class frmSetup_spjg
     Inherits System.Windows.Forms.Form
 
     Private gCzid As String
-    Dim dsSpxx1 As New LibSpxx.dsSpxx
+    Dim dsSpxx1 As New libSpxx.dsSpxx
     Dim dsSptj1 As New libSpxx.dsSptj
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         Me.Close()
