@@ -1,5 +1,5 @@
 ''' <summary>
-''' Code half of the senior-high study window; its constructor only runs the designer setup.
+''' Code half of the primary-school study window; its constructor only runs the designer setup.
 ''' </summary>
 Public Class frmMainGrade0
 
