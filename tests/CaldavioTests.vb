@@ -368,7 +368,9 @@ Public Class CaldavioTests
                     tv.SelectedNode = tv.Nodes(0)
                     Assert.NotNull(GridRow(dg, "商品名称", strOther))
                     Assert.NotNull(GridRow(dg, "操作ID", strCzid))
-                    ' delete the item: its row clicked in its category's list, filled again
+                    ' delete the item: its row clicked in its category's list, filled again; the last row of all
+                    ' categories, picked first, leaves no stale pick for that click
+                    SelectGridRow(dg, CaldavioHost.GridRows(dg).Count - 1)
                     tv.SelectedNode = CategoryNode(tv, "文具办公")
                     SelectGridRow(dg, IndexOf(dg, "操作ID", strCzid))
                     UiDriver.Click(f, "btnDel")
@@ -408,10 +410,11 @@ Public Class CaldavioTests
                 Sub(m)
                     strCzid = NewGoods("文具办公", strName, strBarcode, 3D)
                     Dim f As frmSP_JHXX = CaldavioHost.Open(Of frmSP_JHXX)(m, "中级流程", "商品进货信息")
-                    ' its category, then its row
+                    ' the last row of all categories picked, then its category, then its row
+                    Dim dg As DataGrid = UiDriver.Find(Of DataGrid)(f, "dgSpxx")
+                    SelectGridRow(dg, CaldavioHost.GridRows(dg).Count - 1)
                     Dim tv As TreeView = UiDriver.Find(Of TreeView)(f, "TreeView1")
                     tv.SelectedNode = CategoryNode(tv, "文具办公")
-                    Dim dg As DataGrid = UiDriver.Find(Of DataGrid)(f, "dgSpxx")
                     SelectGridRow(dg, IndexOf(dg, "操作ID", strCzid))
                     UiDriver.Click(f, "btnJh")
                 End Sub),

@@ -52,6 +52,7 @@ Public Class frmSP_BDJG
         ' (a refilled bound set leaves Mono's DataGrid on row 0).
         dsSpxx1 = New DataSet
         dsSpxx1 = sSpxx.GetQrySpxxLocal(dsSpxx1, If(strNode = "所有类别", "", "所属类别='" & strNode.Replace("'", "''") & "'"))
+        UnSelectGridRows(dgSpxx)
         dgSpxx.DataSource = dsSpxx1
         dgSpxx.DataMember = "商品信息"
         If strNode = "其它" Then
@@ -78,6 +79,7 @@ Public Class frmSP_BDJG
             dsSpxx1 = New DataSet
             dsSpxx1 = sSpxx.GetQrySpxxLocal(dsSpxx1, sLast)
 
+            UnSelectGridRows(dgSpxx)
             dgSpxx.DataSource = dsSpxx1
             dgSpxx.DataMember = "商品信息"
             ' With no match, the user is offered a new-goods form. Its barcode box gets the

@@ -76,6 +76,7 @@ Public Class frmSP_JHXX
         Try
             '每次装进新的数据集再绑定:重装已绑定的数据集后,Mono 的 DataGrid 点别的行仍停在第一行
             dsSpxx1 = sSpxx.GetQrySpxxLocal(New libSpxx.dsSpxx, strWhere)
+            UnSelectGridRows(dgSpxx)
             dgSpxx.DataSource = dsSpxx1
             dgSpxx.DataMember = "商品信息"
         Catch ex As Exception

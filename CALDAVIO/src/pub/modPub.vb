@@ -128,6 +128,15 @@ Module modPub
         If New ThreadExceptionDialog(e.Exception).ShowDialog() = DialogResult.Abort Then Application.Exit()
     End Sub
 
+    '绑定新的数据集前取消按行头选中的行:如 Windows 上换数据源即不再选中;Mono 的 DataGrid 仍记着这些行号,
+    '列表变短后下次点表格即越界
+    Public Sub UnSelectGridRows(ByVal dg As DataGrid)
+        If dg.DataSource Is Nothing Then Exit Sub
+        For i As Integer = 0 To dg.BindingContext(dg.DataSource, dg.DataMember).Count - 1
+            dg.UnSelect(i)
+        Next
+    End Sub
+
     Public Function ShowLogin() As Boolean
         '显示登陆窗口，接受用户登陆名称和密码
         Dim dropResult As System.Windows.Forms.DialogResult
